@@ -1,0 +1,88 @@
+Namespace Views
+    Public Class DovizKurlari
+        Dim myUrl As String = "https://www.tcmb.gov.tr/kurlar/today.xml"
+        Dim myxml As New System.Xml.XmlDocument
+        Dim tarih As System.Xml.XmlNode
+        Dim mylist, adi, kod As System.Xml.XmlNodeList
+        Dim doviz_alis, doviz_satis, efektif_alis, efektif_satis As System.Xml.XmlNodeList
+        Public Sub New()
+            Try
+                '' Trying to perform an SSL/TLS initiate error. 
+                System.Net.ServicePointManager.Expect100Continue = True
+                ' This sets the protocol for the whole process, so every later connection in the
+                ' application is limited to TLS 1.2.
+                System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
+                ' The list is downloaded once, here. A network or parse failure makes construction
+                ' throw, and later calls reuse this snapshot.
+                myxml.Load(myUrl)
+                tarih = myxml.SelectSingleNode("/Tarih_Date/Tarih")
+                mylist = myxml.SelectNodes("/Tarih_Date/Currency")
+                ' These lists are matched by position, so row i lines up only while every Currency
+                ' element has each of these children.
+                adi = myxml.SelectNodes("/Tarih_Date/Currency/Isim")
+                kod = myxml.SelectNodes("/Tarih_Date/Currency/@Kod")
+                doviz_alis = myxml.SelectNodes("/Tarih_Date/Currency/ForexBuying")
+                doviz_satis = myxml.SelectNodes("/Tarih_Date/Currency/ForexSelling")
+                efektif_alis = myxml.SelectNodes("/Tarih_Date/Currency/BanknoteBuying")
+                efektif_satis = myxml.SelectNodes("/Tarih_Date/Currency/BanknoteSelling")
+            Catch ex As Exception
+                Throw ex
+            End Try
+        End Sub
+        Public Function List() As DataTable
+            Try
+                Dim t As New DataTable
+                t.Columns.Add("Cinsi")
+                t.Columns.Add("Kisaltma")
+                t.Columns.Add("Alis")
+                t.Columns.Add("Satis")
+                t.Columns.Add("Efektif Alis")
+                t.Columns.Add("Efektif Satis")
+                Dim r As DataRow
+                ' Indexes 0 to 18 need at least nineteen Currency entries. With fewer, Item(i)
+                ' returns Nothing and the call fails.
+                For i As Integer = 0 To 18
+                    r = t.NewRow
+                    r.Item(0) = adi.Item(i).InnerText.ToString
+                    r.Item(1) = kod.Item(i).InnerText.ToString
+                    r.Item(2) = Replace(doviz_alis.Item(i).InnerText.ToString, ".", ",")
+                    r.Item(3) = Replace(doviz_satis.Item(i).InnerText.ToString, ".", ",")
+                    r.Item(4) = Replace(efektif_alis.Item(i).InnerText.ToString, ".", ",")
+                    r.Item(5) = Replace(efektif_satis.Item(i).InnerText.ToString, ".", ",")
+                    t.Rows.Add(r)
+                Next
+                Return t
+            Catch ex As Exception
+                Throw ex
+            End Try
+        End Function
+        Public Function Detay() As IResult
+            Try
+                Dim r As New IResult
+                For i As Integer = 0 To 18
+                    ' Only the first nineteen entries are searched. A missing USD or EUR leaves
+                    ' its rates at zero.
+                    If kod.Item(i).InnerText.ToString = "USD" Then
+                        ' CDec parses with the current culture, so this needs a comma decimal
+                        ' mark. An empty rate throws.
+                        r.UsdAlis = CDec(Replace(doviz_alis.Item(i).InnerText.ToString, ".", ","))
+                        r.UsdSatis = CDec(Replace(doviz_satis.Item(i).InnerText.ToString, ".", ","))
+                    End If
+                    If kod.Item(i).InnerText.ToString = "EUR" Then
+                        r.EuroAlis = CDec(Replace(doviz_alis.Item(i).InnerText.ToString, ".", ","))
+                        r.EuroSatis = CDec(Replace(doviz_satis.Item(i).InnerText.ToString, ".", ","))
+                    End If
+                Next
+                Return r
+            Catch ex As Exception
+                Throw ex
+            End Try
+        End Function
+        Public Class IResult
+            Public Property UsdAlis As Decimal
+            Public Property UsdSatis As Decimal
+            Public Property EuroAlis As Decimal
+            Public Property EuroSatis As Decimal
+        End Class
+    End Class
+End Namespace
