@@ -133,7 +133,7 @@ Public Class Convert
 
             Dim yaz As String = ""
 
-            Dim birler As String() = {"", "BİR", "İKİ", "Üç", "DÖRT", "BEŞ", "ALTI", "YEDİ", "SEKİZ", "DOKUZ"}
+            Dim birler As String() = {"", "BİR", "İKİ", "ÜÇ", "DÖRT", "BEŞ", "ALTI", "YEDİ", "SEKİZ", "DOKUZ"}
             Dim onlar As String() = {"", "ON", "YİRMİ", "OTUZ", "KIRK", "ELLİ", "ALTMIŞ", "YETMİŞ", "SEKSEN", "DOKSAN"}
             Dim br As String() = {"KATRİLYON", "TRİLYON", "MİLYAR", "MİLYON", "BİN", ""}
 

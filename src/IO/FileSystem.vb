@@ -104,7 +104,7 @@ Public Class FileSystem
             Try
                 ' Decoding comes before the existence check, so malformed base64 throws before an
                 ' existing file is deleted. The folder may already have been created by then.
-                Dim bytes() As Byte = Convert.FromBase64String(base64String)
+                Dim bytes() As Byte = System.Convert.FromBase64String(base64String)
                 If System.IO.File.Exists(tamDosyaYolu) Then
                     If DosyaVarMiKontrol = True Then Return False
                     System.IO.File.Delete(tamDosyaYolu)
@@ -237,7 +237,7 @@ Public Class FileSystem
                 Throw New Exception($"Belirtilen yol mevcut değil veya erişilemez: {fullName}")
             End If
             Dim fileBytes As Byte() = System.IO.File.ReadAllBytes(fullName)
-            Dim base64String As String = Convert.ToBase64String(fileBytes)
+            Dim base64String As String = System.Convert.ToBase64String(fileBytes)
             Return base64String
         Catch ex As Exception
             Throw ex

@@ -1,6 +1,6 @@
 Namespace Views
     Public Class DovizKurlari
-        Dim myUrl As String = "https://www.tcmb.gov.tr/kurlar/today.xml"
+        Dim myUrl As String = My.Settings.DovizKurlariAdresi
         Dim myxml As New System.Xml.XmlDocument
         Dim tarih As System.Xml.XmlNode
         Dim mylist, adi, kod As System.Xml.XmlNodeList

@@ -1,0 +1,32 @@
+#!/usr/bin/env bash
+# Builds the library, its stand-ins and its tests, and runs the tests under Mono and Xvfb.
+# Installs what a new machine lacks. The last line it prints is "N passed, N failed".
+set -euo pipefail
+cd "$(dirname "$0")"
+
+need=()
+command -v mono >/dev/null || need+=(mono-devel)
+dpkg -s libmono-system-windows-forms4.0-cil >/dev/null 2>&1 || need+=(libmono-system-windows-forms4.0-cil)
+command -v xvfb-run >/dev/null || need+=(xvfb)
+command -v xauth >/dev/null || need+=(xauth)
+if ((${#need[@]})); then
+  apt-get update -qq >/dev/null
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
+fi
+
+dotnet build ElleVelObredex.slnx -nologo -v q -clp:ErrorsOnly
+
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+mkdir -p .out
+export MONO_IOMAP=all
+set +e
+xvfb-run -a mono "$runner" tests/bin/Debug/net48/ElleVelObredex.Tests.dll -noshadow -xml .out/tests.xml "$@"
+rc=$?
+set -e
+python3 - <<'PY'
+import xml.etree.ElementTree as ET
+a = ET.parse('.out/tests.xml').getroot().find('assembly')
+print(f"{a.get('passed')} passed, {int(a.get('failed')) + int(a.get('errors', '0'))} failed")
+PY
+exit $rc
