@@ -9,6 +9,8 @@ command -v mono >/dev/null || need+=(mono-devel)
 dpkg -s libmono-system-windows-forms4.0-cil >/dev/null 2>&1 || need+=(libmono-system-windows-forms4.0-cil)
 command -v xvfb-run >/dev/null || need+=(xvfb)
 command -v xauth >/dev/null || need+=(xauth)
+command -v pdftotext >/dev/null || need+=(poppler-utils)
+[ -e /usr/share/fonts/truetype/dejavu/DejaVuSans.ttf ] || need+=(fonts-dejavu-core)
 if ((${#need[@]})); then
   apt-get update -qq >/dev/null
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null

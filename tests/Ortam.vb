@@ -1,6 +1,8 @@
 Imports System.Globalization
 Imports System.Threading
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' What every test shares: the Turkish culture the calling programs run under, the checkout's
 ''' folders and a fresh temporary folder.

@@ -27,6 +27,7 @@ Public Class Alert
             MyAlerter.FormLocation = AlertFormLocation.BottomRight
             MyAlerter.LookAndFeel.UseDefaultLookAndFeel = False
             MyAlerter.ShowPinButton = True
+            AddHandler MyAlerter.AlertClick, AddressOf AlertClick
             MyAlerter.Show(Form, alertInfo)
 
         Catch ex As Exception

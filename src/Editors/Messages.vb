@@ -243,7 +243,7 @@ Public Class Messages
             ' works offline.
             If String.IsNullOrWhiteSpace(basePath) Then basePath = Application.StartupPath
 
-            Dim logDir As String = IO.Path.Combine(basePath, "Log")
+            Dim logDir As String = System.IO.Path.Combine(basePath, "Log")
 
             ' 2. Klasör yoksa oluştur
             If Not My.Computer.FileSystem.DirectoryExists(logDir) Then
@@ -253,7 +253,7 @@ Public Class Messages
 
             ' 3. Log dosya adı (tarihli)
             Dim logFileName As String = Now.ToString("yyyy_MM_dd") & ".obredex"
-            Dim logFilePath As String = IO.Path.Combine(logDir, logFileName)
+            Dim logFilePath As String = System.IO.Path.Combine(logDir, logFileName)
 
             ' 4. Log içeriği hazırla
             Dim logText As String = Now.ToString("dd.MM.yyyy HH:mm:ss") & " - " & Islemler.KulKod & " - " & Islemler.KulAdi & " - " & My.Computer.Name & vbCrLf

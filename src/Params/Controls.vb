@@ -109,10 +109,10 @@ Public Class Controls
             End If
 
             ''Dönem Bitiş Kontrolleri
-            If GelenTarih.ToString("yyyyMMdd") > BitTar.ToString("yyyyMMdd") And BitDurum = 0 And BasTar.Year <> 1900 Then
+            If GelenTarih.ToString("yyyyMMdd") > BitTar.ToString("yyyyMMdd") And BitDurum = 0 And BitTar.Year <> 1900 Then
                 msg.Mesaj("Dönem Bitiş Tarihinden (" & BitTar.ToShortDateString & ") Sonraya Fiş Kayıt Edilemez ...", True)
                 Donem = False
-            ElseIf GelenTarih.ToString("yyyyMMdd") > BitTar.ToString("yyyyMMdd") And BitDurum = 2 And BasTar.Year <> 1900 Then
+            ElseIf GelenTarih.ToString("yyyyMMdd") > BitTar.ToString("yyyyMMdd") And BitDurum = 2 And BitTar.Year <> 1900 Then
                 If msg.Sor("Dönem Bitiş Tarihinden (" & BitTar.ToShortDateString & ") Sonraya Fiş Kayıt Etmek İstediğinizde Emin Misiniz ...", True) = DialogResult.OK Then
                     Donem = True
                 Else

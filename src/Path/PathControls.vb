@@ -263,10 +263,10 @@ Public Class PathControls
     ''' not stop the rest. An empty or Nothing entry fails to create and is skipped.
     ''' </summary>
     Public Sub PathKontrol(directoryPaths As String())
-        For Each dir In directoryPaths
+        For Each dizin In directoryPaths
             Try
-                If My.Computer.FileSystem.DirectoryExists(dir) = False Then
-                    My.Computer.FileSystem.CreateDirectory(dir)
+                If My.Computer.FileSystem.DirectoryExists(dizin) = False Then
+                    My.Computer.FileSystem.CreateDirectory(dizin)
                 End If
             Catch ex As Exception
             End Try

@@ -173,7 +173,7 @@ Public Class Grid
                     AddHandler CType(obj, BandedGridView).CustomDrawRowIndicator, New DevExpress.XtraGrid.Views.Grid.RowIndicatorCustomDrawEventHandler(AddressOf Indicator)
                 Case GetType(TreeList)
                     CType(obj, TreeList).IndicatorWidth = IndicatorWitdh
-                    AddHandler CType(obj, TreeList).CustomDrawNodeIndicator, New CustomDrawNodeIndicatorEventHandler(Sub() Indicator())
+                    AddHandler CType(obj, TreeList).CustomDrawNodeIndicator, New CustomDrawNodeIndicatorEventHandler(Sub(s, e) e.Info.DisplayText = (CType(s, TreeList).GetVisibleIndexByNode(e.Node) + 1).ToString())
             End Select
         Catch ex As Exception
             Throw ex
