@@ -18,6 +18,8 @@ fi
 
 dotnet build ElleVelObredex.slnx -nologo -v q -clp:ErrorsOnly
 
+# The SQL Server stand-in, on a fresh data folder, for the length of the run.
+source stubs/SqlServer/start.sh
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 mkdir -p .out

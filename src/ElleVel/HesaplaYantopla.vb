@@ -13,7 +13,7 @@ Namespace Global.ElleVel
 ''' </summary>
 Public Class HesaplaYantopla
 
-    Dim View As Views.Grid.GridView
+    Dim View As GridView
     Dim Komut As New SqlCommand
     ''' <summary>
     ''' Built when the object is constructed, so Islemler.Command must already have a connection at
@@ -31,7 +31,7 @@ Public Class HesaplaYantopla
     Dim FStkCins As String = ""
     Dim FStkBirim As String = ""
     Dim FMiktar As String = ""
-    Public Sub New(_View As Views.Grid.GridView)
+    Public Sub New(_View As GridView)
         View = _View
         AddHandler View.CellValueChanged, AddressOf view_changed
 

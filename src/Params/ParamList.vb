@@ -50,6 +50,15 @@ Public Class ParamList
         Public Shared GDevirFisTipi As Int32 = 0
         Public Shared GStokKartBakiyeKontroluOnayFlagi As Int32 = 0
         Public Shared GDepoKartBakiyeKontroluOnayFlagi As Int32 = 0
+        ''' <summary>
+        ''' What GDepoKartBakiyeKontroluOnayFlagi asks for when a voucher takes a depot below zero:
+        ''' block it, let it pass, or ask. The values are those of Enums.Eta.IzinVerKullaniciSor.
+        ''' </summary>
+        Public Enum GDepoKartBakiyeKontroluOnayFlagEnum
+            Engelle = Enums.Eta.IzinVerKullaniciSor.IzinVerme
+            OnaysizGecis = Enums.Eta.IzinVerKullaniciSor.IzinVer
+            Sor = Enums.Eta.IzinVerKullaniciSor.KullaniciyaSor
+        End Enum
         Public Shared GKritikSeviyeKontroluKontroluOnayFlagi As Int32 = 0
         Public Shared GRenkBedenBoyutBakiyeKontrolu As Int32 = 0
         Public Shared GAlisSiparisiRezerviUygulaFlagi As Int32 = 0

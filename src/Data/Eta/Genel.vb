@@ -406,7 +406,7 @@ Namespace Data.Eta
                 If bytes Is Nothing Then Return Nothing
                 ' The stream is not disposed, because Image.FromStream needs it open for as long
                 ' as the image is used.
-                Dim ms As IO.MemoryStream = New System.IO.MemoryStream(bytes)
+                Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream(bytes)
                 Return System.Drawing.Image.FromStream(ms)
             Catch ex As Exception
                 Return Nothing

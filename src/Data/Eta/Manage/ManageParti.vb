@@ -10,7 +10,7 @@ Public Class ManageParti
     Private MasterName As String
     Private KulKod As String
     Dim Msg As New Editors.Messages
-    Dim Con As New Convert
+    Dim Con As New Obredex.Convert
     Private General As Genel
     Private Mizan As Mizan
 

@@ -296,6 +296,9 @@ Public Class ModelYardimciAraclarGrup
         Public HIZEKDATE2 As Date
         Public HIZEKDBL1 As Decimal
         Public HIZEKDBL2 As Decimal
+        Public HIZALSTEVKOD As String
+        Public HIZSATTEVKOD As String
+        Public HIZTEVMUHKOD As String
 
     End Class
 
