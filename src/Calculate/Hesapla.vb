@@ -251,10 +251,10 @@ Public Class Hesapla
                     ilk9MinusIlkHane = ilk9MinusIlkHane + CInt(chars(i).ToString())
                 Next i
                 ilk9ModTen = ilk10BirlerToplami - ilk9MinusIlkHane
-                ilk9ModTen = ilk9ModTen Mod 10
-                ' The tenth digit is (7 * sum of digits 1,3,5,7,9 - sum of digits 2,4,6,8) Mod 10.
-                ' For first nine digits 123456789 that is (7*25 - 20) Mod 10 = 5. VB Mod keeps the
-                ' sign, so a negative difference never matches a digit.
+                ilk9ModTen = (ilk9ModTen Mod 10 + 10) Mod 10
+                ' The tenth digit is (7 * sum of digits 1,3,5,7,9 - sum of digits 2,4,6,8) mod 10.
+                ' For first nine digits 123456789 that is (7*25 - 20) mod 10 = 5. VB Mod keeps the
+                ' sign, so 10 is added before the second Mod: -29 gives 1.
                 If CInt(chars(9).ToString()) <> ilk9ModTen Then  'onbirler mod 10 = 10. haneyi sağlama. 
                     F = False : Return F
                 End If

@@ -13,3 +13,25 @@ CREATE TABLE TBILDIRIMAKT (
     OKUNMATARIHI datetime
 )
 GO
+CREATE TABLE TSABITLER (
+    SABITMODUL int,
+    SABITKONU int,
+    SABITINT int,
+    SABITSTR varchar(250),
+    SABITDBL decimal(28,8),
+    SABITDATE datetime,
+    SABITKULKOD varchar(20)
+)
+GO
+CREATE TABLE TSTKHAROZELLIK (
+    STKFISID int,
+    STKMODUL int,
+    STKHAROZSTKKOD varchar(100),
+    STKHAROZELLIK varchar(100),
+    STKHARDEGER varchar(250),
+    STKHARDEGER2 varchar(250),
+    STKHARDEGER3 varchar(250),
+    STKHARDEGER4 varchar(250),
+    STKHARDEGER5 varchar(250)
+)
+GO

@@ -287,8 +287,8 @@ Namespace Data.Eta
                                           "CASE WHEN [MUHHARBATIPI]=2 THEN [MUHHARTUTAR] ELSE 0 END AS MUHALACAK from " & sirket & "..MUHHAR WHERE MUHHARTUTAR<>0 AND MUHHARMUHKOD LIKE @MUHKOD +'%'" & vbCrLf &
                                           "UNION ALL" & vbCrLf &
                                           "select MUHHARMUHKOD,YEAR(MUHHARTAR)YIL,MONTH (MUHHARTAR) AY,2 AS MUHRAKTIP,MUHHARDOVKOD AS MUHDOVKOD," & vbCrLf &
-                                          "CASE WHEN [MUHHARBATIPI]=1 THEN [MUHHARTUTAR] ELSE 0 END AS MUHBORC, " &
-                                          "CASE WHEN [MUHHARBATIPI]=2 THEN [MUHHARTUTAR] ELSE 0 END AS MUHALACAK from " & sirket & "..MUHHAR WHERE MUHHARDOVTUTAR<>0 AND MUHHARMUHKOD LIKE @MUHKOD +'%')SS" & vbCrLf &
+                                          "CASE WHEN [MUHHARBATIPI]=1 THEN [MUHHARDOVTUTAR] ELSE 0 END AS MUHBORC, " &
+                                          "CASE WHEN [MUHHARBATIPI]=2 THEN [MUHHARDOVTUTAR] ELSE 0 END AS MUHALACAK from " & sirket & "..MUHHAR WHERE MUHHARDOVTUTAR<>0 AND MUHHARMUHKOD LIKE @MUHKOD +'%')SS" & vbCrLf &
                                           "GROUP BY YIL,AY,MUHRAKTIP,MUHDOVKOD"
                     ' The trailing space added by the loop is trimmed here, so the stored and
                     ' matched prefix is "100 01", not "100 01 ".
