@@ -57,7 +57,7 @@ Namespace Data.Eta.Manage
                     Dim HesapKartExist As Boolean = False
 
                     Command.CommandText = "select top 1 BANHESKOD " &
-                        " from " & SirketName & "..BANKHESAP WITH(NOLOCK) WHERE BANHESKOD=@BanHesKod"
+                        " from " & Islemler.SirketName & "..BANKHESAP WITH(NOLOCK) WHERE BANHESKOD=@BanHesKod"
                     Command.Parameters.Clear()
                     Command.Parameters.AddWithValue("@BanHesKod", BanHesKod)
                     Dim DreKart As SqlDataReader = Command.ExecuteReader
@@ -88,7 +88,7 @@ Namespace Data.Eta.Manage
         Public Sub InsertBankaHesap(BanHes As BANKHESAP)
             Try
 
-                Command.CommandText = "INSERT INTO " & SirketName & "..BANKHESAP(BANHESKOD,BANHESADI,BANHESADI2,BANHESADI3,BANHESTIPKOD,BANHESBANKOD,
+                Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKHESAP(BANHESKOD,BANHESADI,BANHESADI2,BANHESADI3,BANHESTIPKOD,BANHESBANKOD,
 BANHESSUBKOD,BANHESOZKOD1,BANHESOZKOD2,BANHESOZKOD3,BANHESOZKOD4,BANHESOZKOD5,BANHESDOVKOD,BANHESDOVTUR,BANHESACIK1,BANHESACIK2,
 BANHESACIK3,BANHESACIK4,BANHESACIK5,BANHESHESAPNO,BANHESCEKEVRAKNO,BANHESVADEGUN,BANHESKOMTUTAR,BANHESKOMORAN,BANHESFAIZORAN,
 BANHESFAIZKOMTUTAR,BANHESFAIZKOMORAN,BANHESFAIZDVORAN,BANHESBSMVORAN,BANHESKAYKULORAN,BANHESMUTABAKATTAR,BANHESMUTABAKATTUT,
@@ -164,7 +164,7 @@ BanHes.BANHESPOSKIRDIRMASEKLI & "','" & BanHes.BANHESHESAPIBANNO & "')"
 
                 If Kontrol Then
                     Command.CommandText = "select COUNT(*) " &
-                    "FROM " & SirketName & "..BANKAHAR WITH(NOLOCK) WHERE BANHARHESKOD=@BanHesKod"
+                    "FROM " & Islemler.SirketName & "..BANKAHAR WITH(NOLOCK) WHERE BANHARHESKOD=@BanHesKod"
                     Dim kontrol2 As Integer = Command.ExecuteScalar
 
                     If kontrol2 <> 0 Then
@@ -175,9 +175,9 @@ BanHes.BANHESPOSKIRDIRMASEKLI & "','" & BanHes.BANHESHESAPIBANNO & "')"
                 End If
 
 
-                Command.CommandText = "DELETE FROM " & SirketName & "..BANKHESAP WHERE BANHESKOD=@BanHesKod"
+                Command.CommandText = "DELETE FROM " & Islemler.SirketName & "..BANKHESAP WHERE BANHESKOD=@BanHesKod"
                 Command.ExecuteNonQuery()
-                Command.CommandText = "DELETE FROM " & SirketName & "..BANKHESMIZDEGER WHERE BANHESKOD=@BanHesKod"
+                Command.CommandText = "DELETE FROM " & Islemler.SirketName & "..BANKHESMIZDEGER WHERE BANHESKOD=@BanHesKod"
                 Command.ExecuteNonQuery()
                 Command.Parameters.Clear()
 
@@ -189,7 +189,7 @@ BanHes.BANHESPOSKIRDIRMASEKLI & "','" & BanHes.BANHESHESAPIBANNO & "')"
         Public Sub InsertBankaHareket(BankHar As List(Of BANKAHAR))
             Try
                 For Each bHar As BANKAHAR In BankHar
-                    Command.CommandText = "INSERT INTO " & SirketName & "..BANKAHAR(BANHARTAR,BANHARREFNO,BANHARTIPI,BANHARKAYONC,
+                    Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAHAR(BANHARTAR,BANHARREFNO,BANHARTIPI,BANHARKAYONC,
 BANHAROZELFIS,BANHARKAYNAK,BANHARGCFLAG,BANHARKARREFNO,BANHARMUHREFNO,BANHARHESKOD,BANHARHESADI,BANHARHESKARSIKOD,
 BANHARHESKARSIADI,BANHARSIRANO,BANHARISTIPNO,BANHARISTIPKOD,BANHARKARTIP,BANHARKARKOD,BANHARKARUNVAN,BANHARKARMUHKOD,
 BANHARMUHADI,BANHAREVRAKNO,BANHARACIKLAMA,BANHARTUTAR,BANHARDOVKOD,BANHARDOVTUR,BANHARDOVTUTAR,BANHARVALORTAR,BANHARVADETAR,
@@ -453,7 +453,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                                 BanFisKarHar.Add(BHar)
                             End If
                         Next
-                        Command.CommandText = "INSERT INTO " & SirketName & "..BANKAFIS(
+                        Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAFIS(
             BANFISTAR,BANFISREFNO,BANFISTIPI,BANFISKAYONC,
             BANFISOZELFIS,BANFISKAYNAK,BANFISGCFLAG,BANFISKARREFNO,
             BANFISMUHREFNO,
@@ -497,7 +497,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                         InsertBankaHareket(BanFisKarHar)
                     End If
 
-                    Command.CommandText = "INSERT INTO " & SirketName & "..BANKAFIS(
+                    Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAFIS(
             BANFISTAR,BANFISREFNO,BANFISTIPI,BANFISKAYONC,
             BANFISOZELFIS,BANFISKAYNAK,BANFISGCFLAG,BANFISKARREFNO,
             BANFISMUHREFNO,BANFISHESKOD,BANFISHESADI,BANFISHESKARSIKOD,
@@ -541,14 +541,14 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                         BanFisTopKasRefNo = KSR.BankaToKasa(BFis).RefNo
                     End If
 
-                    Command.CommandText = "SELECT BANHARHESKOD FROM " & SirketName & "..BANKAHAR WITH(NOLOCK) WHERE BANHARREFNO='" & BanFisRefNo & "' GROUP BY BANHARHESKOD"
+                    Command.CommandText = "SELECT BANHARHESKOD FROM " & Islemler.SirketName & "..BANKAHAR WITH(NOLOCK) WHERE BANHARREFNO='" & BanFisRefNo & "' GROUP BY BANHARHESKOD"
                     DaHesap.SelectCommand = Command
                     DaHesap.Fill(DtHesap)
 
-                    Command.CommandText = "update " & SirketName & "..BANKAFIS SET BANFISTOPCARREFNO='" & BanFisTopCarRefNo & "',BANFISTOPKASREFNO='" & BanFisTopKasRefNo & "',BANFISMUHREFNO='" & BanFisMuhRefNo & "' WHERE BANFISREFNO='" & BanFisRefNo & "'"
+                    Command.CommandText = "update " & Islemler.SirketName & "..BANKAFIS SET BANFISTOPCARREFNO='" & BanFisTopCarRefNo & "',BANFISTOPKASREFNO='" & BanFisTopKasRefNo & "',BANFISMUHREFNO='" & BanFisMuhRefNo & "' WHERE BANFISREFNO='" & BanFisRefNo & "'"
                     Command.ExecuteNonQuery()
 
-                    Command.CommandText = "update " & SirketName & "..BANKAHAR SET BANHARTOPCARREFNO='" & BanFisTopCarRefNo & "',BANHARTOPKASREFNO='" & BanFisTopKasRefNo & "',BANHARMUHREFNO='" & BanFisMuhRefNo & "' WHERE BANHARREFNO='" & BanFisRefNo & "'"
+                    Command.CommandText = "update " & Islemler.SirketName & "..BANKAHAR SET BANHARTOPCARREFNO='" & BanFisTopCarRefNo & "',BANHARTOPKASREFNO='" & BanFisTopKasRefNo & "',BANHARMUHREFNO='" & BanFisMuhRefNo & "' WHERE BANHARREFNO='" & BanFisRefNo & "'"
                     Command.ExecuteNonQuery()
 
 
@@ -581,7 +581,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                 Dim TrnKodRefNo As Integer = 0
 
                 Dim DRE As SqlDataReader
-                Command.CommandText = "select top 1 * from " & SirketName & "..BANKAFIS WITH(NOLOCK) WHERE BANFISREFNO='" & BanFisRefNo & "'"
+                Command.CommandText = "select top 1 * from " & Islemler.SirketName & "..BANKAFIS WITH(NOLOCK) WHERE BANFISREFNO='" & BanFisRefNo & "'"
                 DRE = Command.ExecuteReader
                 If DRE.Read Then
                     TopCarRefNo = DRE("BANFISTOPCARREFNO").ToString.Trim
@@ -606,7 +606,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                     Muh.DeleteMuhasebeFis(MuhRefNo)
                 End If
 
-                Command.CommandText = "DELETE FROM " & SirketName & "..BANKAFIS WHERE BANFISREFNO='" & BanFisRefNo & "'"
+                Command.CommandText = "DELETE FROM " & Islemler.SirketName & "..BANKAFIS WHERE BANFISREFNO='" & BanFisRefNo & "'"
                 Command.ExecuteNonQuery()
 
 
@@ -618,12 +618,12 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
         End Sub
         Public Sub DeleteBankaHar(BanFisRefNo As Integer)
             Try
-                Command.CommandText = "select BANHARHESKOD from " & SirketName & "..BANKAHAR WITH(NOLOCK) WHERE BANHARREFNO='" & BanFisRefNo & "' GROUP BY BANHARHESKOD"
+                Command.CommandText = "select BANHARHESKOD from " & Islemler.SirketName & "..BANKAHAR WITH(NOLOCK) WHERE BANHARREFNO='" & BanFisRefNo & "' GROUP BY BANHARHESKOD"
                 Dim Da As New SqlDataAdapter(Command)
                 Dim Dt As New DataTable
                 Da.Fill(Dt)
 
-                Command.CommandText = "delete from " & SirketName & "..BANKAHAR WHERE BANHARREFNO='" & BanFisRefNo & "'"
+                Command.CommandText = "delete from " & Islemler.SirketName & "..BANKAHAR WHERE BANHARREFNO='" & BanFisRefNo & "'"
                 Command.ExecuteNonQuery()
 
                 Dim M As New Mizan(Command)
@@ -650,7 +650,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
 
                     Dim BanHesKod As String = DrTable(0)("BANHESKOD").ToString
                     Dim BanHesAdi As String = DrTable(0)("BANHESADI").ToString
-                    Command.CommandText = "INSERT INTO " & SirketName & "..BANKAFIS(
+                    Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAFIS(
 BANFISTAR,BANFISREFNO,BANFISTIPI,BANFISKAYONC,
 BANFISOZELFIS,BANFISKAYNAK,BANFISGCFLAG,
 BANFISMUHREFNO,BANFISHESKOD,BANFISHESADI,BANFISEVRAKNO1,
@@ -700,7 +700,7 @@ VALUES(
 
                         Dim _BANHARBASLİK As String = DrTable(i)("FFTBASLIK").ToString
 
-                        Command.CommandText = "INSERT INTO " & SirketName & "..BANKAHAR(
+                        Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAHAR(
 BANHARTAR,BANHARREFNO,BANHARTIPI,BANHARKAYONC,
 BANHAROZELFIS,BANHARKAYNAK,BANHARGCFLAG,
 BANHARMUHREFNO,BANHARHESKOD,BANHARHESADI,
@@ -735,9 +735,9 @@ VALUES(
 
         Public Function FatfisToplamGetir(FatRefNo As String) As DataTable
             Try
-                Command.CommandText = "SELECT FFTTAMSAYI2,FFTTUTAR,  ISNULL((SELECT TOP 1 BANHESKOD FROM " & SirketName & "..BANKHESAP WITH(NOLOCK) WHERE BANHESKOD=FTOP.FFTKARTKOD ),'') AS BANHESKOD,
-                                            ISNULL((SELECT TOP 1 BANHESADI FROM " & SirketName & "..BANKHESAP WITH(NOLOCK) WHERE BANHESKOD=FTOP.FFTKARTKOD ),'') AS BANHESADI,
-                                            * FROM " & SirketName & "..FATFISTOPLAM FTOP WITH(NOLOCK) WHERE FFTREFNO=@FatRefNo and FFTTAMSAYI2='6' " &
+                Command.CommandText = "SELECT FFTTAMSAYI2,FFTTUTAR,  ISNULL((SELECT TOP 1 BANHESKOD FROM " & Islemler.SirketName & "..BANKHESAP WITH(NOLOCK) WHERE BANHESKOD=FTOP.FFTKARTKOD ),'') AS BANHESKOD,
+                                            ISNULL((SELECT TOP 1 BANHESADI FROM " & Islemler.SirketName & "..BANKHESAP WITH(NOLOCK) WHERE BANHESKOD=FTOP.FFTKARTKOD ),'') AS BANHESADI,
+                                            * FROM " & Islemler.SirketName & "..FATFISTOPLAM FTOP WITH(NOLOCK) WHERE FFTREFNO=@FatRefNo and FFTTAMSAYI2='6' " &
                                             " /*6 Ödeme tiplerinde Banka*/"
                 Command.Parameters.Clear()
                 Command.Parameters.AddWithValue("@FatRefNo", If(FatRefNo, ""))

@@ -29,7 +29,7 @@ Public Class ManageFatura
     Dim Command As SqlCommand
     Dim MasterName, KulKod As String
     Dim Msg As New Editors.Messages
-    Dim Con As New Convert
+    Dim Con As New Obredex.Convert
     Dim General As Genel
     Dim Mizan As Mizan
     ''' <summary>

@@ -17,7 +17,7 @@ Namespace Data.Eta.Manage
         Private MasterName As String
         Private KulKod As String
         Dim Msg As New Messages
-        Dim Con As New Convert
+        Dim Con As New Obredex.Convert
 
         Public Sub New(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String)
             NewMethod(_Command, _MasterName, _KulKod)
@@ -69,7 +69,7 @@ Namespace Data.Eta.Manage
                 Dim MizManage As New Mizan(Command)
                 Dim dtKasTop As New DataTable
                 Dim da As New SqlDataAdapter
-                Dim Con As New Convert
+                Dim Con As New Obredex.Convert
                 Dim KasaList As New List(Of IResult)
 
                 ' The lock is taken before any number is read or reserved and is released only

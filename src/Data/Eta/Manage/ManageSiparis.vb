@@ -8,7 +8,7 @@ Public Class ManageSiparis
     Dim Command As SqlClient.SqlCommand
     Dim MasterName, KulKod As String
     Dim Msg As Editors.Messages = New Editors.Messages
-    Dim Con As New Convert
+    Dim Con As New Obredex.Convert
     Dim General As Genel
     Dim Mizan As Mizan
 

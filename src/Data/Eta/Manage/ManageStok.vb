@@ -11,7 +11,7 @@ Public Class ManageStok
     Private KulKod As String
 
     Dim Msg As New Editors.Messages
-    Private Con As New Convert
+    Private Con As New Obredex.Convert
 
 #Region "Sabit Özellikler"
 
@@ -533,7 +533,7 @@ Public Class ManageStok
                 Islemler.SirketName = sirketname
             End If
             Dim Command_1 As New Genel(Command)
-            Dim Con As New Convert
+            Dim Con As New Obredex.Convert
 
             Dim Command_2 As New Genel(Command)
             Command_2.GetLockTable(Enums.Moduller.Stok)
@@ -1550,7 +1550,7 @@ STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) values (
 
             ' PDM vault bağlantısı
             Dim vault As EdmVault5 = New EdmVault5()
-            Dim targetFolder As String = Path.Combine(Islemler.Path.SatinalmaPath, "PDM")
+            Dim targetFolder As String = System.IO.Path.Combine(Islemler.Path.SatinalmaPath, "PDM")
 
             Dim islemYapilacak As Boolean = Not String.IsNullOrWhiteSpace(DosyaYolu)
 
@@ -1612,7 +1612,7 @@ STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) values (
             End If
 
             ' Kopyalanacak yeni isim
-            Dim destFileName As String = "PDM Teknik Resim - " & Path.GetFileName(localPath)
+            Dim destFileName As String = "PDM Teknik Resim - " & System.IO.Path.GetFileName(localPath)
 
             ' 1) Her zaman hedef klasöre (targetFolder) kopyala
             Dim destPath As String = PdfKopyala(localPath, KlasorYolu_Target, destFileName)
@@ -1642,21 +1642,21 @@ STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) values (
             Throw New Exception("Hedef klasör boş olamaz.")
         End If
 
-        If Not IO.Directory.Exists(targetFolder) Then
-            IO.Directory.CreateDirectory(targetFolder)
+        If Not System.IO.Directory.Exists(targetFolder) Then
+            System.IO.Directory.CreateDirectory(targetFolder)
         End If
 
-        Dim destPath As String = IO.Path.Combine(targetFolder, destFileName)
+        Dim destPath As String = System.IO.Path.Combine(targetFolder, destFileName)
 
-        If IO.File.Exists(destPath) Then
-            Dim attr As IO.FileAttributes = IO.File.GetAttributes(destPath)
-            If (attr And IO.FileAttributes.ReadOnly) = IO.FileAttributes.ReadOnly Then
-                IO.File.SetAttributes(destPath, attr And (Not IO.FileAttributes.ReadOnly))
+        If System.IO.File.Exists(destPath) Then
+            Dim attr As System.IO.FileAttributes = System.IO.File.GetAttributes(destPath)
+            If (attr And System.IO.FileAttributes.ReadOnly) = System.IO.FileAttributes.ReadOnly Then
+                System.IO.File.SetAttributes(destPath, attr And (Not System.IO.FileAttributes.ReadOnly))
             End If
-            IO.File.Delete(destPath)
+            System.IO.File.Delete(destPath)
         End If
 
-        IO.File.Copy(localPath, destPath, True)
+        System.IO.File.Copy(localPath, destPath, True)
 
         Return destPath
     End Function
