@@ -89,6 +89,11 @@ Namespace Enums
         Fatura2 = 41
         <System.ComponentModel.Description("Satınalma")>
         SatinAlma = 43
+        ''' <summary>
+        ''' The module of an activity, and of its related row, that no other module owns.
+        ''' </summary>
+        <System.ComponentModel.Description("Genel")>
+        GenelModul = 100
         <System.ComponentModel.Description("Teklif")>
         Teklif = 101
         <System.ComponentModel.Description("Planlama Teklifi")>

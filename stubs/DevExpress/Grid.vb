@@ -3,7 +3,6 @@
 ' serves the row, column, selection, editing, layout and export members the library calls.
 Imports DevExpress.Internal
 Imports DevExpress.Utils
-Imports DevExpress.Utils.Drawing
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Base
 Imports DevExpress.XtraGrid.Views.Grid

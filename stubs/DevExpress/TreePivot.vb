@@ -3,7 +3,6 @@
 ' handles, and keep, save and restore their column layout.
 Imports DevExpress.Internal
 Imports DevExpress.Utils
-Imports DevExpress.Utils.Drawing
 
 Namespace DevExpress.XtraTreeList
     Public Enum TreeListNewItemRowPosition

@@ -152,7 +152,7 @@ Namespace DevExpress.Utils.Html
     End Class
 End Namespace
 
-Namespace DevExpress.Utils.Drawing
+Namespace DevExpress.Utils
     Public Class IndicatorObjectInfoArgs
         Public Property DisplayText As String = ""
         Public Property IsRowIndicator As Boolean

@@ -38,8 +38,8 @@ Public Class ManageBildirim
     Public Sub BildirimYaz(Modul As Integer, Konu As Integer, Tipi As Integer, KytKod As String, KytRefNo As Integer, Optional mesaj As String = "")
         Try
             Dim Path As String = Islemler.Path.BildirimPath
-            If Not IO.Directory.Exists(Path) Then
-                IO.Directory.CreateDirectory(Path)
+            If Not System.IO.Directory.Exists(Path) Then
+                System.IO.Directory.CreateDirectory(Path)
             End If
             Dim BildirimResult = BildirimAciklamaGetir(Modul, Konu, KulAdi)
             Dim Aciklama As String = BildirimResult.Aciklama
@@ -91,7 +91,7 @@ Public Class ManageBildirim
                     vbCrLf & "AÇIKLAMA: " & Aciklama &
                     vbCrLf & "OLUŞTURAN: " & KulKod &
                     vbCrLf & "TARİH: " & Now
-                IO.File.WriteAllText(BildirimFullName, BildirimText)
+                System.IO.File.WriteAllText(BildirimFullName, BildirimText)
             Next
 
         Catch ex As Exception
@@ -101,8 +101,8 @@ Public Class ManageBildirim
     Public Sub BildirimYaz(Baslik As String, BildirimIcerik As String, GonderilecekKullanicilar As List(Of String))
         Try
             Dim Path As String = Islemler.Path.BildirimPath
-            If Not IO.Directory.Exists(Path) Then
-                IO.Directory.CreateDirectory(Path)
+            If Not System.IO.Directory.Exists(Path) Then
+                System.IO.Directory.CreateDirectory(Path)
             End If
             Dim Aciklama As String = ""
             Command.CommandText = $"INSERT INTO {SirketName}..TBILDIRIM(MODUL,KONU,TIPI,ACIKLAMA,KYTKOD,KYTREFNO,OLUSTURAN,OLUSTURMATARIHI) VALUES(@MODUL,@KONU,@TIPI,@ACIKLAMA,@KYTKOD,@KYTREFNO,@OLUSTURAN,@OLUSTURMATARIHI) SELECT SCOPE_IDENTITY()"
@@ -138,7 +138,7 @@ Public Class ManageBildirim
                     vbCrLf & "AÇIKLAMA: " & BildirimIcerik &
                     vbCrLf & "OLUŞTURAN: " & KulKod &
                     vbCrLf & "TARİH: " & Now
-                IO.File.WriteAllText(BildirimFullName, BildirimText)
+                System.IO.File.WriteAllText(BildirimFullName, BildirimText)
             Next
 
 
@@ -149,8 +149,8 @@ Public Class ManageBildirim
     Public Sub BildirimYazAkt(Konu As Integer, Tipi As Integer, KytKod As String, KytRefNo As Integer, KytSiraNo As Integer, KytModul As Integer, Tarih As Date, Gonderilecekler As String, HatirlatmaMi As Boolean, HatAciklama As String)
         Try
             Dim Path As String = Islemler.Path.BildirimPath
-            If Not IO.Directory.Exists(Path) Then
-                IO.Directory.CreateDirectory(Path)
+            If Not System.IO.Directory.Exists(Path) Then
+                System.IO.Directory.CreateDirectory(Path)
             End If
             Dim Aciklama As String = ""
             Command.CommandText = $"SELECT TOP 1 CARUNVAN FROM {Islemler.SirketName}..CARKART WHERE CARKOD=@KYTKOD"
@@ -230,7 +230,7 @@ Public Class ManageBildirim
                         vbCrLf & "AKTİVİTE REF NO: " & KytRefNo &
                         vbCrLf & "TARİH: " & Tarih
                 End If
-                IO.File.WriteAllText(BildirimFullName, BildirimText)
+                System.IO.File.WriteAllText(BildirimFullName, BildirimText)
             Next
         Catch ex As Exception
             Throw ex

@@ -214,14 +214,14 @@ VALUES(@TALHARFISID,@TALHARTAKIPNO,@TALHARSTKKOD,@TALHARSTKCINS,@TALHARSTKBRM,
 				' SABITLER is checked first. TSABITLER is read only when SABITLER has no matching
 				' row.
 				command.CommandText = "select TOP 1 SABITINT from " & Islemler.SirketName & "..SABITLER WITH(NOLOCK) 
-WHERE SABITMODUL='" & ElleVel.Obredex.Enums.Moduller.Depo & "' AND SABITKONU='" & ElleVel.Obredex.Enums.Parameters.Depo_IlkTalepNoKaynak & "'"
+WHERE SABITMODUL='" & ElleVel.Obredex.Enums.Moduller.Depo & "' AND SABITKONU='" & ElleVel.Obredex.Enums.Params.ParamKonu.Depo.GDepoTalepTakipNo & "'"
 				dr = command.ExecuteReader
 				If dr.Read Then
 					result = dr("SABITINT").ToString
 				Else
 					dr.Close()
 					command.CommandText = "select TOP 1 SABITINT from " & Islemler.SirketName & "..TSABITLER WITH(NOLOCK) 
-WHERE SABITMODUL='" & ElleVel.Obredex.Enums.Moduller.Depo & "' AND SABITKONU='" & ElleVel.Obredex.Enums.Parameters.Depo_IlkTalepNoKaynak & "'"
+WHERE SABITMODUL='" & ElleVel.Obredex.Enums.Moduller.Depo & "' AND SABITKONU='" & ElleVel.Obredex.Enums.Params.ParamKonu.Depo.GDepoTalepTakipNo & "'"
 					dr = command.ExecuteReader
 					If dr.Read Then
 						result = dr("SABITINT").ToString

@@ -147,7 +147,7 @@ Namespace Data.PrileZo.Manage
 
         Private Shared Function DosyaAdiParcasi(ad As String) As String
             If ad Is Nothing Then Return ad
-            Return String.Join("_", ad.Split(Path.GetInvalidFileNameChars()))
+            Return String.Join("_", ad.Split(System.IO.Path.GetInvalidFileNameChars()))
         End Function
 
         Public Sub DeleteFuarHar(RefNo As Integer)

@@ -288,18 +288,18 @@ Public Class ManageIseAlim
             Command.Parameters.Clear()
             Command.Parameters.AddWithValue("@ADAYID", AdayId)
             Command.ExecuteNonQuery()
-            For Each Ogrenim In Ogrenimler
+            For Each OgrenimSatiri In Ogrenimler
                 Command.CommandText = "INSERT INTO " & IKName & "..TIK_ISEALIMOGRENIM (" &
                                         "ADAYID,OGROKUL,OGROKULBOLUM,OGRIL,OGRBASTAR,OGRBITTAR,OGRNOTORT) VALUES (" & _
                                         "@ADAYID,@OGROKUL,@OGROKULBOLUM,@OGRIL,@OGRBASTAR,@OGRBITTAR,@OGRNOTORT)"
                 Command.Parameters.Clear()
                 Command.Parameters.AddWithValue("@ADAYID", AdayId)
-                Command.Parameters.AddWithValue("@OGROKUL", Ogrenim.OGROKUL)
-                Command.Parameters.AddWithValue("@OGROKULBOLUM", Ogrenim.OGROKULBOLUM)
-                Command.Parameters.AddWithValue("@OGRIL", Ogrenim.OGRIL)
-                Command.Parameters.AddWithValue("@OGRBASTAR", Ogrenim.OGRBASTAR)
-                Command.Parameters.AddWithValue("@OGRBITTAR", Ogrenim.OGRBITTAR)
-                Command.Parameters.AddWithValue("@OGRNOTORT", Ogrenim.OGRNOTORT)
+                Command.Parameters.AddWithValue("@OGROKUL", OgrenimSatiri.OGROKUL)
+                Command.Parameters.AddWithValue("@OGROKULBOLUM", OgrenimSatiri.OGROKULBOLUM)
+                Command.Parameters.AddWithValue("@OGRIL", OgrenimSatiri.OGRIL)
+                Command.Parameters.AddWithValue("@OGRBASTAR", OgrenimSatiri.OGRBASTAR)
+                Command.Parameters.AddWithValue("@OGRBITTAR", OgrenimSatiri.OGRBITTAR)
+                Command.Parameters.AddWithValue("@OGRNOTORT", OgrenimSatiri.OGRNOTORT)
                 Command.ExecuteNonQuery()
             Next
 

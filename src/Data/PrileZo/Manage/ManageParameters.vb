@@ -32,7 +32,7 @@ Namespace Data.PrileZo.Manage
         End Sub
         Public Sub Delete(_Mdl As Moduller, Konu As Integer, KulKod As String)
             Try
-                Command.CommandText = $"DELETE FROM {SirketName}..TSABITLER 
+                Command.CommandText = $"DELETE FROM {Islemler.SirketName}..TSABITLER 
 WHERE SABITMODUL='{CInt(_Mdl)}' AND SABITKONU='{Konu}'  AND SABITKULKOD='{SqlText(KulKod)}'"
                 Command.ExecuteNonQuery()
             Catch ex As Exception
@@ -41,14 +41,14 @@ WHERE SABITMODUL='{CInt(_Mdl)}' AND SABITKONU='{Konu}'  AND SABITKULKOD='{SqlTex
         End Sub
         Public Function DeleteStr(_Mdl As Moduller, Konu As Integer, KulKod As String) As String
             Try
-                Return $"DELETE FROM {SirketName}..TSABITLER WHERE SABITMODUL='{CInt(_Mdl)}' AND SABITKONU='{Konu}'  AND SABITKULKOD='{SqlText(KulKod)}'"
+                Return $"DELETE FROM {Islemler.SirketName}..TSABITLER WHERE SABITMODUL='{CInt(_Mdl)}' AND SABITKONU='{Konu}'  AND SABITKULKOD='{SqlText(KulKod)}'"
             Catch ex As Exception
                 Throw ex
             End Try
         End Function
         Public Sub DeleteUser(_Mdl As Moduller, KulKod As String)
             Try
-                Command.CommandText = $"DELETE FROM {SirketName}..TSABITLER 
+                Command.CommandText = $"DELETE FROM {Islemler.SirketName}..TSABITLER 
 WHERE SABITMODUL='{CInt(_Mdl)}' AND SABITKULKOD='{SqlText(KulKod)}'"
                 Command.ExecuteNonQuery()
             Catch ex As Exception
@@ -57,7 +57,7 @@ WHERE SABITMODUL='{CInt(_Mdl)}' AND SABITKULKOD='{SqlText(KulKod)}'"
         End Sub
         Public Sub DeleteUser(KulKod As String)
             Try
-                Command.CommandText = $"DELETE FROM {SirketName}..TSABITLER 
+                Command.CommandText = $"DELETE FROM {Islemler.SirketName}..TSABITLER 
 WHERE SABITKULKOD='{SqlText(KulKod)}'"
                 Command.ExecuteNonQuery()
             Catch ex As Exception

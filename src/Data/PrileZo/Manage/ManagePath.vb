@@ -17,7 +17,7 @@ Namespace Data.PrileZo.Manage
             Try
                 Command.CommandText = ""
                 For Each item In _PathList
-                    Command.CommandText += $" INSERT INTO {SirketName}..TPATH([PATH],[PATHMODUL],[PATHKONU]) 
+                    Command.CommandText += $" INSERT INTO {Islemler.SirketName}..TPATH([PATH],[PATHMODUL],[PATHKONU]) 
                     VALUES('{item.PATH.Replace("'", "''")}','{item.PATHMODUL}','{item.PATHKONU}') "
                 Next
                 Command.ExecuteNonQuery()
@@ -27,7 +27,7 @@ Namespace Data.PrileZo.Manage
         End Sub
         Public Sub Delete()
             Try
-                Command.CommandText = $"DELETE FROM {SirketName}..TPATH"
+                Command.CommandText = $"DELETE FROM {Islemler.SirketName}..TPATH"
                 Command.ExecuteNonQuery()
             Catch ex As Exception
                 Throw ex

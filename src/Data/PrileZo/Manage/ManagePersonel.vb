@@ -10,7 +10,7 @@ Namespace Data.PrileZo.Manage
 
         Private Command As SqlCommand
         Private PerId As Integer
-        Private Msg As New Messages(ApplicationName)
+        Private Msg As New Messages(Islemler.ApplicationName)
         Private Con As New Convert
         Private PerIzinId As Integer = 0
         Private DatabaseName As String
@@ -32,7 +32,7 @@ Namespace Data.PrileZo.Manage
                         Throw New Exception("İzin Başlangıç Tarihi İzin Bitiş Tarihinden Büyük Girdiniz...")
                     End If
                     If item.PERIZINID = 0 Then
-                        Command.CommandText = $"INSERT INTO {IKName}..TIK_PERIZIN(PERIZINPERID,PERIZINTAR,PERIZINTUR,PERIZINTURTIPI,
+                        Command.CommandText = $"INSERT INTO {Islemler.IKName}..TIK_PERIZIN(PERIZINPERID,PERIZINTAR,PERIZINTUR,PERIZINTURTIPI,
                         PERIZINBASTAR,PERIZINBITTAR,PERIZINTOPSUREGUN,
                         PERIZINTOPSURESAAT,PERIZINTEL1,PERIZINTEL2,PERIZINPERGOREV,PERIZINPERDEP,
                         PERIZINAMIR,PERIZINADRES,PERIZINSEBEP,PERIZINACIKLAMA) 
@@ -53,7 +53,7 @@ Namespace Data.PrileZo.Manage
         End Function
         Public Function PerIzinUpdate(_perIzin As PERIZIN) As Integer
             Try
-                Command.CommandText = $"UPDATE {IKName}..TIK_PERIZIN SET 
+                Command.CommandText = $"UPDATE {Islemler.IKName}..TIK_PERIZIN SET 
                             PERIZINPERID='{PerId}',
                             PERIZINTAR='{Con.DateToSting(_perIzin.PERIZINTAR)}',
                             PERIZINTUR='{_perIzin.PERIZINTUR}',
@@ -79,7 +79,7 @@ Namespace Data.PrileZo.Manage
         End Function
         Public Sub PerIzinDelete(_perIzinId As Integer)
             Try
-                Command.CommandText = $"DELETE FROM {IKName}..TIK_PERIZIN WHERE PERIZINID = {If(_perIzinId = 0, "PERIZINID", _perIzinId)} AND PERIZINPERID='{PerId}'"
+                Command.CommandText = $"DELETE FROM {Islemler.IKName}..TIK_PERIZIN WHERE PERIZINID = {If(_perIzinId = 0, "PERIZINID", _perIzinId)} AND PERIZINPERID='{PerId}'"
                 Command.ExecuteNonQuery()
             Catch ex As Exception
                 Throw ex

@@ -22,7 +22,7 @@ Namespace Data.PrileZo.Manage
         ''' </summary>
         Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String, _SirketName As String)
             NewMethod(_Command, _MasterName, _KulKod)
-            SirketName = _SirketName
+            Islemler.SirketName = _SirketName
         End Sub
 
         ''' <summary>
@@ -57,7 +57,7 @@ Namespace Data.PrileZo.Manage
                 ' INSERT, which becomes RefNo for the part lines and the log.
                 If RefNo = 0 Then
                     Command.Parameters.Clear()
-                    Command.CommandText = "INSERT INTO " & SirketName & "..TSERVISAKT(
+                    Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..TSERVISAKT(
                 SERAKTSERID, SERAKTTARIH, SERAKTDURUM, SERAKTGONTIP, 
                 SERAKTEKIP, SERAKTARAC, SERAKTARACKM, SERAKTBASTAR, 
                 SERAKTBASSAAT, SERAKTSERSAAT,SERAKTMAKSAAT, SERAKTACIKLAMA, 
@@ -73,7 +73,7 @@ Namespace Data.PrileZo.Manage
                     RefNo = CInt(Command.ExecuteScalar)
                 Else
                     Command.Parameters.Clear()
-                    Command.CommandText = "UPDATE " & SirketName & "..TSERVISAKT SET 
+                    Command.CommandText = "UPDATE " & Islemler.SirketName & "..TSERVISAKT SET 
                 SERAKTSERID=" & Prm(ServisAkt.SERAKTSERID) & ", 
                 SERAKTTARIH=" & Prm(Con.DateToSting(Date.Now, True)) & ",
                 SERAKTDURUM=" & Prm(ServisAkt.SERAKTDURUM) & ", 
@@ -94,7 +94,7 @@ Namespace Data.PrileZo.Manage
                     ' TSERVISHARPAR. The list must therefore be complete. Nothing or an empty list
                     ' leaves the visit with no lines.
                     Command.Parameters.Clear()
-                    Command.CommandText = "DELETE FROM " & SirketName & "..TSERVISHARPAR WHERE SERHARPARFISID='" & RefNo & "'"
+                    Command.CommandText = "DELETE FROM " & Islemler.SirketName & "..TSERVISHARPAR WHERE SERHARPARFISID='" & RefNo & "'"
                     Command.ExecuteNonQuery()
                 End If
 
@@ -102,7 +102,7 @@ Namespace Data.PrileZo.Manage
                     If ServisAkt.TSERVISHARPAR.Count > 0 Then
                         For Each Item In ServisAkt.TSERVISHARPAR
                             Command.Parameters.Clear()
-                            Command.CommandText = "INSERT INTO " & SirketName & "..TSERVISHARPAR(
+                            Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..TSERVISHARPAR(
                     SERHARPARFISID, SERHARPARKOD, SERHARPARCINS, SERHARPARBIRIM,
                     SERHARPARMIKTAR, SERHARPARFIYAT, SERHARPARTUTAR,
                     SERHARPARDOVKOD, SERHARPARDOVKUR, SERHARPARKODTIP)
@@ -161,7 +161,7 @@ Namespace Data.PrileZo.Manage
                         Command.CommandText = "DECLARE @ONTAKI Varchar(40),@HANE int,@NO int 
                     SELECT @ONTAKI=ISNULL (EVRONTAKI,''),
                     @NO=ISNULL (EVRNO,0),
-                    @HANE=ISNULL (EVRHANEBOY,0) FROM " & SirketName & "..EVRAKNO WHERE EVRNOMODUL='" & Moduller.Servis & "'
+                    @HANE=ISNULL (EVRHANEBOY,0) FROM " & Islemler.SirketName & "..EVRAKNO WHERE EVRNOMODUL='" & Moduller.Servis & "'
                     SELECT @ONTAKI +
                     ISNULL( REPLICATE('0',(@HANE- LEN(@NO)))+CAST(@NO AS VARCHAR),'') AS EvrakNo,ISNULL(@NO+1,0) as EvrNo"
 
@@ -181,7 +181,7 @@ Namespace Data.PrileZo.Manage
                         End If
                     End If
                     Command.Parameters.Clear()
-                    Command.CommandText = "INSERT INTO " & SirketName & "..TSERVIS(SERFLAG,SERDURUM,SERGARANTIFLAG,SERCARKOD,SERCARUNVAN,SERBILDIREN,
+                    Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..TSERVIS(SERFLAG,SERDURUM,SERGARANTIFLAG,SERCARKOD,SERCARUNVAN,SERBILDIREN,
 SERBILDIRENTEL,SEREPOSTA,SERCARULKE,SERCARIL,SERCARILCE,SERCARADRES,SERCARACIKLAMA,SERTAR,SERNO,SERSTKKOD,SERSTKCINSI,SERSTKSERINO,
 SERTEMSILCI,SERONCELIK,SERTALEP,SERBASTAR,SERBITTAR,SERBASTIME,SERBITTIME,SERKATEGORI,SERARIZA,SEROZKOD1,SEROZKOD2,SEROZKOD3,SEROZKOD4,
 SEROZKOD5,SERILKKULKOD,SERILKTAR,SERSONKULKOD,SERSONTAR) VALUES(" & Prm(Servis.SERFLAG) & "," & Prm(Servis.SERDURUM) & ",
@@ -199,14 +199,14 @@ SEROZKOD5,SERILKKULKOD,SERILKTAR,SERSONKULKOD,SERSONTAR) VALUES(" & Prm(Servis.S
                     ' untouched.
                     If EventNo <> 0 Then
                         Command.Parameters.Clear()
-                        Command.CommandText = "UPDATE " & SirketName & "..EVRAKNO SET EVRNO='" & EventNo & "' WHERE EVRNOMODUL='" & Moduller.Servis & "'"
+                        Command.CommandText = "UPDATE " & Islemler.SirketName & "..EVRAKNO SET EVRNO='" & EventNo & "' WHERE EVRNOMODUL='" & Moduller.Servis & "'"
                         Command.ExecuteNonQuery()
                     End If
                 Else
                     Command.Parameters.Clear()
                     ' SERDURUM and the SERILK* creation fields are not in this SET, so they keep
                     ' their stored values.
-                    Command.CommandText = "UPDATE " & SirketName & "..TSERVIS SET SERCARKOD=" & Prm(Servis.SERCARKOD) & ",
+                    Command.CommandText = "UPDATE " & Islemler.SirketName & "..TSERVIS SET SERCARKOD=" & Prm(Servis.SERCARKOD) & ",
 SERBILDIREN=" & Prm(Servis.SERBILDIREN) & ",SERBILDIRENTEL=" & Prm(Servis.SERBILDIRENTEL) & ",SEREPOSTA=" & Prm(Servis.SEREPOSTA) & ",SERCARULKE=" & Prm(Servis.SERCARULKE) & ",
 SERCARIL=" & Prm(Servis.SERCARIL) & ",SERCARILCE=" & Prm(Servis.SERCARILCE) & ",SERCARADRES=" & Prm(Servis.SERCARADRES) & ",SERFLAG=" & Prm(Servis.SERFLAG) & ",
 SERGARANTIFLAG=" & Prm(Servis.SERGARANTIFLAG) & ",SERCARUNVAN=" & Prm(Servis.SERCARUNVAN) & ",SERCARACIKLAMA=" & Prm(Servis.SERCARACIKLAMA) & ",
@@ -220,7 +220,7 @@ SERSONTAR=" & Prm(Con.DateToSting(Servis.SERSONTAR)) & " WHERE SERID='" & SerId 
                     Command.ExecuteNonQuery()
                     Command.Parameters.Clear()
                     ' Fault rows are replaced, not merged, so TSERVISARIZA must hold the full set.
-                    Command.CommandText = "DELETE FROM " & SirketName & "..TSERVISARIZA WHERE SERFISID='" & SerId & "' "
+                    Command.CommandText = "DELETE FROM " & Islemler.SirketName & "..TSERVISARIZA WHERE SERFISID='" & SerId & "' "
                     Command.ExecuteNonQuery()
                 End If
                 ' TSERVISARIZA must not be Nothing here. An empty list saves a request with no
@@ -229,7 +229,7 @@ SERSONTAR=" & Prm(Con.DateToSting(Servis.SERSONTAR)) & " WHERE SERID='" & SerId 
                     Dim ArizaKod As String = Servis.TSERVISARIZA(j).ARIZAKOD
                     Dim ArizaAcik As String = Servis.TSERVISARIZA(j).ARIZAACIK
                     Command.Parameters.Clear()
-                    Command.CommandText = "INSERT INTO " & SirketName & "..TSERVISARIZA(SERFISID,ARIZAKOD,ARIZAACIK)
+                    Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..TSERVISARIZA(SERFISID,ARIZAKOD,ARIZAACIK)
 VALUES('" & SerId & "'," & Prm(ArizaKod) & "," & Prm(ArizaAcik) & ")"
                     Command.ExecuteNonQuery()
                 Next

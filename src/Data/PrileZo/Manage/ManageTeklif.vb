@@ -8,7 +8,7 @@ Namespace Data.PrileZo.Manage
     ''' Parameters are overwritten by each call.
     ''' </summary>
     Public Class ManageTeklif
-        Inherits ModelTeklif
+        Inherits Models.ModelTeklif
         Private Command As SqlCommand
         Dim MasterName As String
         Dim KulKod As String
