@@ -90,6 +90,12 @@ Namespace Enums
         <System.ComponentModel.Description("Satınalma")>
         SatinAlma = 43
         ''' <summary>
+        ''' The module the potential-customer cards (SATKART) are filed under: the same number as
+        ''' SatinAlma, which ManageCRM treats as the potential customer.
+        ''' </summary>
+        <System.ComponentModel.Description("Satınalma")>
+        PrileZo = SatinAlma
+        ''' <summary>
         ''' The module of an activity, and of its related row, that no other module owns.
         ''' </summary>
         <System.ComponentModel.Description("Genel")>

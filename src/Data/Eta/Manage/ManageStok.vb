@@ -282,7 +282,7 @@ Public Class ManageStok
         Try
             For Each item As TSTKGENEL In _stkgenel
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..TSTKGENEL(GENSTKKOD,GENMODUL,GENKONU,GENINT,GENSTR,GENDBL,GENDATE) " &
-                                      vbCrLf & "VALUES('" & item.GENSTKKOD & "','" & 1 & "','" & 1 & "','" & item.GENINT & "','" & item.GENSTR & "','" & item.GENDBL & "','" & item.GENDATE & "')"
+                                      vbCrLf & "VALUES('" & item.GENSTKKOD & "','" & 1 & "','" & 1 & "','" & item.GENINT & "','" & item.GENSTR & "','" & Con.DecimalToSting(item.GENDBL) & "','" & item.GENDATE & "')"
                 Command.ExecuteNonQuery()
             Next
         Catch ex As Exception

@@ -80,7 +80,7 @@ Namespace Data.PrileZo.Manage
                     ' type has a numbering series. Otherwise a blank number is stored as it
                     ' stands.
                     If Satir.URTISNO = "" AndAlso ParamFis.URTFTEVRAKNO <> 0 Then
-                        Satir.URTISNO = GetEtaEvrakNo(Enums.Moduller.Uretim, ParamFis.URTFTEVRAKNO, Command, Islemler.SirketName)
+                        Satir.URTISNO = Eta.Genel.GetEtaEvrakNo(Enums.Moduller.Uretim, ParamFis.URTFTEVRAKNO, Command, Islemler.SirketName)
                     End If
                     ' A zero id means a new header, which is inserted and its identity read back.
                     ' Any other id is updated in place, leaving the second number, creator,

@@ -83,7 +83,7 @@ Namespace Data.PrileZo.Manage
                                     MdlSartGcFlag As String,
                                     MdlSartFisTipi As String,
                                     MdlSartKaynak As String,
-                                    MdlSartOperasyonKisaKod As String,
+                                    Optional MdlSartOperasyonKisaKod As String = Nothing,
                                     Optional MdlSonTarih As DateTime? = Nothing) As DataTable
 
             Try

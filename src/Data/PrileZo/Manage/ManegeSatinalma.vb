@@ -19,7 +19,7 @@ Namespace Data.PrileZo.Manage
         Dim KulKod As String
         Dim boolCopyTalep As Boolean = False
         Dim Msg As New Editors.Messages
-        Dim Con As New Editors.Convert
+        Dim Con As New Convert
         Dim Aktivite As Satinalma.ISatinAlma
         Sub New(ByVal _Command As SqlCommand, _MasterName As String, _KulKod As String, _Aktivite As Satinalma.ISatinAlma)
             NewMethod(_Command, _MasterName, _KulKod, _Aktivite)
