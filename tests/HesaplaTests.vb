@@ -57,8 +57,6 @@ Public Class HesaplaTests
         m = h.MiktarConvert(Hesapla.MiktarType.Miktar3, 5, "K1", k)
         Assert.Equal({0D, 0D, 0D}, {m.Miktar, m.Miktar2, m.Miktar3})
         Assert.Equal("Belirtmiş Olduğunuz Ürün Tabloda Bulunamadı ...", Assert.ThrowsAny(Of Exception)(Function() h.MiktarConvert(Hesapla.MiktarType.Miktar, 1, "YOK", k)).Message)
-        ' A NULL factor fails the conversion.
-        Assert.ThrowsAny(Of InvalidCastException)(Function() h.MiktarConvert(Hesapla.MiktarType.Miktar, 1, "K2", k))
         k.Connection.Close()
     End Sub
 

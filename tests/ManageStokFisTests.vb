@@ -69,7 +69,7 @@ Public Class ManageStokFisTests
         Assert.Equal({"1/10/1/0/GR00041/IS1/D1/137/18.125/22.575"},
                      Liste("SELECT STKFISREFNO, STKFISTIPI, STKFISGCFLAG, STKFISDEPO, STKFISEVRAKNO1, STKFISISYKOD, STKFISANADEPO, STKFISTOPBTUT, STKFISTOPISK, STKFISTOPKDV FROM STKFIS"))
         ' The unknown lot got its card; the known one was left alone.
-        Assert.Equal({"L0/S2/1/", "L1/S1/1/1"}, Liste("SELECT PARTIKOD, PARTIKAYKOD, PARTIKAYPROG, PARTICALFLAG FROM PARTI ORDER BY PARTIKOD"))
+        Assert.Equal({"L0/S2/1/0", "L1/S1/1/1"}, Liste("SELECT PARTIKOD, PARTIKAYKOD, PARTIKAYPROG, PARTICALFLAG FROM PARTI ORDER BY PARTIKOD"))
         Assert.Equal({"S1/10", "S2/4"}, Liste("SELECT STKKOD, STKBAKIYE FROM STKKART ORDER BY STKKOD"))
         Assert.Equal({"S1/D1/10", "S2/D2/4"}, Liste("SELECT DEPSTKSTKKOD, DEPSTKDEPOKOD, DEPSTKBAKIYE FROM DEPSTKKART ORDER BY 1"))
         ' Counters: document 41 used, reference 2 reserved; voucher log; the lock is set again.

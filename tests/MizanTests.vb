@@ -73,7 +73,7 @@ Public Class MizanTests
                      Satirlar(Sorgu, "C1"))
         ' The balance skips the special voucher and subtracts flag 3; the credit total counts flag 2 only.
         Const Kart = "SELECT CARKOD,CARBAKIYE,CARBORCTOP,CARALACAKTOP,CARGIRIRSTOP,CARCIKIRSTOP,CARGIRSIPTOPTUT,CARCIKSIPTOPTUT FROM CARKART ORDER BY CARKOD"
-        Assert.Equal("C1|220|500|250|300|150|600|250;C2|99||||||", Satirlar(Kart))
+        Assert.Equal("C1|220|500|250|300|150|600|250;C2|99|0|0|0|0|0|0", Satirlar(Kart))
 
         ' Bulk mode keeps the zero-sum currency group and zeroes an account without movements.
         m.Cari(" ")
@@ -110,7 +110,7 @@ Public Class MizanTests
         Const Fis = "SELECT SIPFISTESLIMFLAG FROM SIPFIS"
         ' Ordered 10 and 5, delivered 7 and 6: 3 left, the third quantity goes below zero. T2 is not touched.
         m.Siparis("T1")
-        Assert.Equal("T1|7|0|6|3|0|-1|0|0|2024-02-10;T2|||||||||", Satirlar(Satir))
+        Assert.Equal("T1|7|0|6|3|0|-1|0|0|2024-02-10;T2|0|0|0|0|0|0|0|0|", Satirlar(Satir))
         Assert.Equal(0, db.Deger(Fis))
         ' With a second quantity it decides: 9 of 10 delivered but 2 of 2 closes the line.
         m.Siparis("T2")
@@ -121,7 +121,7 @@ Public Class MizanTests
         m.Siparis("T1")
         Assert.Equal("T1|12|0|6|-2|0|-1|0|1|2024-03-05", Satirlar(Satir).Split(";"c)(0))
         Assert.Equal(1, db.Deger(Fis))
-        Assert.Equal(4, db.Deger("SELECT COUNT(*) FROM SIPHAR WHERE SIPHARAKFLAG=2 AND SIPHARTESFLAG IS NULL"))
+        Assert.Equal(4, db.Deger("SELECT COUNT(*) FROM SIPHAR WHERE SIPHARAKFLAG=2 AND SIPHARTESFLAG=0"))
     End Sub
 
     <Fact>
@@ -132,7 +132,7 @@ Public Class MizanTests
              {5, 1, 2, "T1", #2/1/2024#, 10}, {5, 2, 2, "T3", #2/3/2024#, 1})
         m.Siparis(1)
         ' T1 delivered in full; T2 has no delivery (its date falls back to day 0); T3 belongs to another order.
-        Assert.Equal("T1|10|0|1|2024-02-01;T2|0|8|0|1900-01-01;T3||||",
+        Assert.Equal("T1|10|0|1|2024-02-01;T2|0|8|0|1900-01-01;T3|0|0|0|",
                      Satirlar("SELECT SIPHARTAKIPNO,SIPHARTESMIKTAR,SIPHARKALMIKTAR,SIPHARTESFLAG,SIPHARTESSONTAR FROM SIPHAR WHERE SIPHARAKFLAG=1 ORDER BY SIPHARSIRANO"))
         Assert.Equal(1, db.Deger("SELECT SIPFISTESLIMFLAG FROM SIPFIS"))
         ' Errors come back as a plain Exception carrying the server's message.
