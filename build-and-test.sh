@@ -25,7 +25,7 @@ runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 mkdir -p .out
 export MONO_IOMAP=all
 set +e
-xvfb-run -a mono "$runner" tests/bin/Debug/net48/ElleVelObredex.Tests.dll -noshadow -xml .out/tests.xml "$@"
+xvfb-run -a -n "${OBREDEX_XVFB:-99}" mono "$runner" tests/bin/Debug/net48/ElleVelObredex.Tests.dll -noshadow -xml .out/tests.xml "$@"
 rc=$?
 set -e
 python3 - <<'PY'

@@ -28,6 +28,7 @@ Public Class Veritabani
         Betik(Sirket, "src/Sql/sirket.sql")
         Betik(Master, "stubs/SqlServer/eta/master.sql")
         Betik(Master, "src/Sql/master.sql")
+        Betik(IK, "src/Sql/ik.sql")
         Command = New SqlCommand With {.Connection = New SqlConnection(Sunucu & ";Initial Catalog=" & Sirket)}
         Command.Connection.Open()
         Islemler.Command = Command

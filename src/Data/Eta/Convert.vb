@@ -220,7 +220,7 @@ Public Class Convert
                 CarTbl = DataFill.Datatable(Kmt)
                 Dim mzn As New ElleVel.Obredex.Data.Eta.Mizan(Kmt)
                 For i = 0 To CarTbl.Rows.Count - 1
-                    mzn.Cari(CarTbl(i)(0).ToString)
+                    mzn.Cari(CarTbl(i)(0).ToString, HedefSirket)
                 Next
 
             Catch ex As Exception
@@ -398,7 +398,7 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
         ''' </summary>
         Public Function Cari() As Integer
             Try
-                Dim mzn As New Mizan(Kmt)
+                Dim mzn As New Mizan(Komut)
                 ' The type comes from KASFISTIP through the line's type. ISNULL turns a missing
                 ' mapping into 0, so the assignment to the Integer field below never sees NULL.
                 Komut.CommandText = "select KASHARCARKOD,KASHARCARUNVAN," & vbCrLf &
@@ -498,9 +498,9 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
                                     "CASE WHEN KASFISGCFLAG=1 THEN KASFISDOVBORCTOP ELSE 0 END KASFISDOVBORCTOP,CASE WHEN KASFISGCFLAG=2 THEN  KASFISDOVALACAKTOP ELSE 0 END KASFISDOVALACAKTOP,KASFISHAZKOD,KASFISHAZTAR,KASFISHAZNOT,KASFISKONTKOD," & vbCrLf &
                                     "KASFISKONTTAR,KASFISKONTNOT,KASFISONAYKOD,KASFISONAYTAR,KASFISONAYNOT,KASFISMASMER,@CARREFNO KASFISTOPREFNO,KASFISSEVNO,KASFISISYKOD," & vbCrLf &
                                     "KASFISDOVKOD,KASFISDOVTUR,KASFISDOVKUR,0 KASFISKARTDOVTOP,0 KASFISTRNTAR,0 KASFISTRNREFNO,0 KASFISTRNTIPI FROM " & KaynakSirket & "..KASAFIS WHERE KASFISREFNO=@KASREFNO " & vbCrLf
-                Dim gnl As New ElleVel.Obredex.Data.Eta.Genel(Kmt)
-                gnl.SetSirketLog(Obredex.Enums.Moduller.Cari, Islemler.KulKod, HedefRefNo, "", Obredex.Enums.Eta.SirlogKytTipi.Fis, Obredex.Enums.Eta.SirlogKonu.Fis)
                 Komut.ExecuteNonQuery()
+                Dim gnl As New ElleVel.Obredex.Data.Eta.Genel(Komut)
+                gnl.SetSirketLog(Obredex.Enums.Moduller.Cari, Islemler.KulKod, HedefRefNo, "", Obredex.Enums.Eta.SirlogKytTipi.Fis, Obredex.Enums.Eta.SirlogKonu.Fis)
             Catch ex As Exception
                 Throw
             End Try
@@ -533,7 +533,7 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
 
         Public Function Cari() As Integer
             Try
-                Dim mzn As New Mizan(Kmt)
+                Dim mzn As New Mizan(Komut)
                 ' BANHARKARTIP=1 restricts the query to account lines. ISNULL turns a missing
                 ' voucher-type mapping into 0.
                 Komut.CommandText = "select BANHARKARTIP,BANHARKARKOD,BANHARKARUNVAN," & vbCrLf &

@@ -49,7 +49,7 @@ Public Class ManageFisTip
                     Case Moduller.Uretim
                         TipOku("TURTFISTIP", "URTFTNO", "TURTGENFISTIP", "URTGENFTNO", _FisTipi, .Uretim, .UretimGenel)
                     Case Moduller.Cari
-                        ' Cari and CariGenel have no members yet, so there is nothing to read.
+                        TipOku("CARFISTIP", "CARFTNO", "CARGENFISTIP", "CARGENFTNO", _FisTipi, .Cari, .CariGenel)
                     Case Else
                         Throw New Exception(_Modul.ToString & " Modülü İçin Fiş Tipi Okunamaz ...")
                 End Select

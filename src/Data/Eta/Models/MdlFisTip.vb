@@ -57,15 +57,15 @@ Namespace Data.Eta.Models
             Public MUHGENFTOZELFIS As Integer = 0
         End Class
 
-        ''' <summary>
-        ''' Customer voucher type. Callers take it but read no member, so it has none and is never
-        ''' read from the database.
-        ''' </summary>
+        ''' <summary>CARFISTIP row; the members are those of ModelCariGrup.CARFISTIP.</summary>
         Public Class Cari
+            Inherits ModelCariGrup.CARFISTIP
         End Class
 
-        ''' <summary>General customer voucher type; no member is read, see Cari.</summary>
+        ''' <summary>CARGENFISTIP row (master).</summary>
         Public Class CariGenel
+            Public CARGENFTKAYONC As Integer = 0
+            Public CARGENFTOZELFIS As Integer = 0
         End Class
 
         ''' <summary>KASFISTIP row.</summary>
