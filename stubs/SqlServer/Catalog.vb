@@ -47,7 +47,8 @@ Public Class Catalog
             cmd.Parameters.AddWithValue("@f", Path.Combine(Folder, name & ".db"))
             cmd.ExecuteNonQuery()
         End Using
-        Run(Conn, "PRAGMA " & Translator.Q(name) & ".synchronous=NORMAL")
+        ' SQLite refuses to change the setting inside a transaction (a database first named there keeps its default).
+        If SQLitePCL.raw.sqlite3_get_autocommit(Conn.Handle) <> 0 Then Run(Conn, "PRAGMA " & Translator.Q(name) & ".synchronous=NORMAL")
         Attached(db) = name
         LastUse(db) = Tick
         Return name
