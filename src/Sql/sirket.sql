@@ -708,3 +708,101 @@ CREATE TABLE TDEPTALCIKIS (
     TALCIKISMIKTAR decimal(28,8) DEFAULT 0
 )
 GO
+CREATE TABLE TDEPTALFIS (
+    TALFISID int IDENTITY(1,1) PRIMARY KEY,
+    TALFISTAR datetime,
+    TALFISEVRNO varchar(100),
+    TALFISCARKOD varchar(100),
+    TALFISCARUNVAN varchar(250),
+    TALFISEPOSTA varchar(250),
+    TALFISYETKILI varchar(100),
+    TALFISOZKOD1 varchar(100),
+    TALFISOZKOD2 varchar(100),
+    TALFISOZKOD3 varchar(100),
+    TALFISCARADR1 varchar(250),
+    TALFISCARADR2 varchar(250),
+    TALFISCARADR3 varchar(250),
+    TALFISCARULKE varchar(100),
+    TALFISCARIL varchar(100),
+    TALFISCARILCE varchar(100),
+    TALFISCARTEL varchar(50),
+    TALFISCARTEL2 varchar(50),
+    TALFISCARTEL3 varchar(50),
+    TALFISILKTAR datetime,
+    TALFISSONTAR datetime,
+    TALFISILKKULKOD varchar(20),
+    TALFISSONKULKOD varchar(20),
+    TALFISKAYNAK int,
+    TALFISSEVNO varchar(20),
+    TALFISDEPO varchar(100)
+)
+GO
+CREATE TABLE TFUARFIS (
+    ID int IDENTITY(1,1) PRIMARY KEY,
+    FUARADI varchar(250),
+    GORUSMEYAPAN varchar(100),
+    TARIH datetime,
+    FIRMAADI varchar(250),
+    ULKE varchar(100),
+    ADSOYAD varchar(250),
+    UNVAN varchar(250),
+    MAIL varchar(250),
+    TELEFON varchar(50),
+    ONERIKOD varchar(100),
+    DIL varchar(100),
+    ONCELIK varchar(100),
+    ZIYARETCITIPI varchar(100),
+    AKTIVITETIPI varchar(100),
+    NOTLAR varchar(max),
+    WEB varchar(250)
+)
+GO
+CREATE TABLE TFUARHAR (
+    ID int IDENTITY(1,1) PRIMARY KEY,
+    FISID int,
+    ANABASLIKID int,
+    ALTBASLIKID int,
+    DEGER varchar(max)
+)
+GO
+CREATE TABLE TMAGTEKSERFIS (
+    ID int IDENTITY(1,1) PRIMARY KEY,
+    TARIH datetime,
+    CARIKODU varchar(100),
+    CARIUNVAN varchar(250),
+    YETKILI varchar(100),
+    ACIKLAMA1 varchar(250),
+    ACIKLAMA2 varchar(250),
+    ACIKLAMA3 varchar(250),
+    ENLEM varchar(50),
+    BOYLAM varchar(50),
+    EKLEYEN varchar(20),
+    EKLEMETAR datetime,
+    GUNCELLEYEN varchar(20),
+    GUNCELLEMETAR datetime
+)
+GO
+CREATE TABLE TMAGTEKSERHAR (
+    ID int IDENTITY(1,1) PRIMARY KEY,
+    FISID int,
+    MAKINEKODU varchar(100),
+    MAKINEADI varchar(250),
+    KULLANILANURUN varchar(100),
+    REFRAKTOMETREDEGERBAS decimal(28,8),
+    REFRAKTOMETREDEGERBIT decimal(28,8),
+    IDEALKONSANTRASYONBAS decimal(28,8),
+    IDEALKONSANTRASYONBIT decimal(28,8),
+    IDEALPHBAS decimal(28,8),
+    IDEALPHBIT decimal(28,8),
+    ILETKENLIKDEGERIMAX decimal(28,8),
+    REFRAKTOMETREDEGERI decimal(28,8),
+    IDEALKONSANTRASYONDEGERI decimal(28,8),
+    PHDEGERI decimal(28,8),
+    ILETKENLIKDEGERI decimal(28,8),
+    KAPALIMAKINE int,
+    TEMIZLIK int,
+    ACIKLAMA1 varchar(250),
+    ACIKLAMA2 varchar(250),
+    ACIKLAMA3 varchar(250)
+)
+GO
