@@ -152,7 +152,6 @@ Public Class ManageFatura
     ''' </summary>
     Public Function CreateFatura(sirketname As String, fatura As List(Of FATFIS)) As List(Of IResult)
         Try
-            Dim listtoplam As New List(Of FATFISTOPLAM)
             ' Only the first non-empty company name is kept. Later calls with a different
             ' sirketname leave Islemler.SirketName unchanged. The header SELECT, INSERT and UPDATE
             ' here use the sirketname parameter, while the line, totals and delete statements use
@@ -175,6 +174,7 @@ Public Class ManageFatura
             Dim CarHesTipNo As Integer = 0
             Dim Cevap As New List(Of IResult)
             For Each fat As FATFIS In fatura
+                Dim listtoplam As New List(Of FATFISTOPLAM)
                 ' Type number 0 is rejected, because the type selects every parameter set used
                 ' below.
                 If fat.FATFISTIPI = 0 Then
@@ -847,7 +847,7 @@ FATFISEKVERGIINDTOP,FATFISEKVERGIILVTOP,FATFISEKVERGITOP,FATFISDISTIP,FATFISDISK
                 End If
                 If BanFiisFlag Then
                     Dim Ccrr As New ManageBanka(Command, MasterName, KulKod)
-                    BanRefNo = Ccrr.FaturaToBanka(fat).RefNo
+                    BanRefNo = Ccrr.FaturatoBanka(fat).RefNo
                 End If
                 ' This writes the final linked ref numbers back onto the header inserted earlier.
                 ' It must stay after the stock, customer, cash and bank steps, because each of
@@ -861,8 +861,8 @@ FATFISKASREFNO='" & KasRefNo & "' WHERE FATFISREFNO='" & fat.FATFISREFNO & "'"
                 ' been saved.
                 GEN.SetSirketLog(Moduller.Fatura, KulKod, RefNo, "", SirlogKytTipi.Fis, SirlogKonu.Fis)
                 Cevap.Add(New IResult With {.RefNo = RefNo, .BanRefNo = BanRefNo, .CarRefNo = CarRefNo, .KasRefNo = KasRefNo, .MuhRefNo = MuhRefNo, .StkRefNo = StokRefNo, .EvrakNo = EvrakNo})
-                Return Cevap
             Next
+            Return Cevap
         Catch ex As Exception
             ' The original message and stack trace are kept only as text. The original exception
             ' type and the inner exception are not passed on.
