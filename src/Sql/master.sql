@@ -56,3 +56,74 @@ CREATE TABLE TSABITLERMOBIL (
     SABITUYGULAMA int
 )
 GO
+CREATE TABLE TKULDETAY (
+    KULKOD varchar(20),
+    KULADI varchar(100),
+    KULSIFRE varchar(100),
+    KULSEVNO int,
+    KULDEPARTMAN varchar(100),
+    KULFLAG int,
+    KULLISAN varchar(100),
+    KULOZELKOD1 varchar(100),
+    KULOZELKOD2 varchar(100),
+    KULOZELKOD3 varchar(100),
+    KULOZELKOD4 varchar(100),
+    KULOZELKOD5 varchar(100),
+    KULACIKLAMA1 varchar(250),
+    KULACIKLAMA2 varchar(250),
+    KULACIKLAMA3 varchar(250),
+    KULACIKLAMA4 varchar(250),
+    KULACIKLAMA5 varchar(250),
+    KULGRUPKOD varchar(20),
+    KULGECTAR datetime,
+    KULFOTO varbinary(max),
+    KULMAILADI varchar(100),
+    KULMAIL varchar(100),
+    KULMAILSIFRE varchar(100),
+    KULMAILPORT varchar(10),
+    KULMAILHOST varchar(100),
+    KULMAILSSL int,
+    KULMAILIMZA varchar(max),
+    KULBANNER varbinary(max),
+    KULYONETICIFLAG int,
+    KULYETKIKOD int,
+    KULYETKIKODMOBIL int,
+    KULKISITKOD varchar(20),
+    KULTEMA varchar(100),
+    KULADMINFLAG int,
+    KULGOREV varchar(100)
+)
+GO
+CREATE TABLE TKULDEPARTMAN (
+    DEPADI varchar(100)
+)
+GO
+CREATE TABLE TSIRKETMAIL (
+    SIRKETKOD varchar(20),
+    SIRKETUNVAN varchar(250),
+    SIRKETADRADRES varchar(250),
+    SIRKETEPOSTA varchar(100),
+    SIRKETTELEFON varchar(50),
+    SIRKETADRULKE varchar(100),
+    SIRKETADRIL varchar(100),
+    SIRKETADRILCE varchar(100),
+    SIRKETEPOSTAUNVAN varchar(100),
+    SIRKETEPOSTASIFRE varchar(100),
+    SIRKETEPOSTAPORT int,
+    SIRKETEPOSTAHOST varchar(100),
+    SIRKETEPOSTASSL int,
+    SIRKETEPOSTAKONU varchar(250),
+    SIRKETEPOSTAICERIK varchar(max),
+    SIRKETFAXNO varchar(50),
+    SIRKETVERDAIRE varchar(100),
+    SIRKETVERHESNO varchar(50),
+    SIRKETWEBADRES varchar(100)
+)
+GO
+CREATE TABLE TTANBILDIRIM (
+    KULKOD varchar(20),
+    SIRKETNAME varchar(100),
+    MODUL int,
+    KONU int
+)
+GO

@@ -806,3 +806,87 @@ CREATE TABLE TMAGTEKSERHAR (
     ACIKLAMA3 varchar(250)
 )
 GO
+CREATE TABLE TEKAKTACIK (
+    TEKACIKID int IDENTITY(1,1),
+    TEKACIKKULKOD varchar(20),
+    TEKACIKACIKLAMA varchar(max),
+    TEKACIKILKTAR datetime,
+    TEKACIKSONTAR datetime,
+    TEKACIKKOD varchar(100),
+    TEKACIKREFNO int,
+    TEKACIKSIRANO int,
+    TEKACIKMODUL int
+)
+GO
+CREATE TABLE TTANAKTTIP (
+    ID int IDENTITY(1,1),
+    ACIKLAMA varchar(100),
+    MODUL int,
+    RESIM varbinary(max),
+    AKTIF int
+)
+GO
+CREATE TABLE TBILDIRIM (
+    ID int IDENTITY(1,1),
+    MODUL int,
+    KONU int,
+    TIPI int,
+    ACIKLAMA varchar(max),
+    ICERIK varchar(max),
+    KYTKOD varchar(100),
+    KYTREFNO int,
+    KYTSIRANO int,
+    OLUSTURAN varchar(20),
+    OLUSTURMATARIHI datetime,
+    MODULACIKLAMA varchar(100),
+    KONUACIKLAMA varchar(250)
+)
+GO
+CREATE TABLE TOPERATOR (
+    OPRKOD varchar(20),
+    OPRADISOYADI varchar(100),
+    OPRDURUM int
+)
+GO
+CREATE TABLE TMAKINE (
+    MAKKOD varchar(100),
+    MAKADI varchar(100),
+    MAKMT decimal(28,8),
+    MAKKW decimal(28,8),
+    MAKTIPI int,
+    MAKISCILIKMALIYET decimal(28,8),
+    MAKGENELURTMALIYET decimal(28,8)
+)
+GO
+CREATE TABLE MAKTIP (
+    MAKTIPID int
+)
+GO
+CREATE TABLE TEFIRMA (
+    MUTFIRKOD varchar(20),
+    MUTFIRUNVAN varchar(250),
+    MUTFIRADRADRES varchar(250),
+    MUTFIREPOSTA varchar(100),
+    MUTFIRTELEFON varchar(50),
+    MUTFIRADRULKE varchar(100),
+    MUTFIRADRIL varchar(100),
+    MUTFIRADRILCE varchar(100),
+    MUTFIREPOSTAUNVAN varchar(100),
+    MUTFIREPOSTASIFRE varchar(100),
+    MUTFIREPOSTAPORT int,
+    MUTFIREPOSTAHOST varchar(100),
+    MUTFIREPOSTASSL int,
+    MUTFIREPOSTAKONU varchar(250),
+    MUTFIREPOSTAICERIK varchar(max),
+    MUTFIRFAXNO varchar(50),
+    MUTFIRVERDAIRE varchar(100),
+    MUTFIRVERHESNO varchar(50),
+    MUTFIRWEBADRES varchar(100)
+)
+GO
+CREATE TABLE TMACTEKFIS (
+    TEKFISID int IDENTITY(1,1),
+    TEKFISCARKOD varchar(100),
+    TEKFISCARUNVAN varchar(100)
+)
+GO

@@ -21,6 +21,36 @@ CREATE TABLE ACIKLAMALAR (
     ACIKDETAY varchar(250)
 )
 GO
+CREATE TABLE ADRESLER (
+    ADRMODUL int DEFAULT 0,
+    ADRKONU int DEFAULT 0,
+    ADRTIP int DEFAULT 0,
+    ADRKOD1 varchar(100),
+    ADRKOD2 varchar(100),
+    ADRREFNO int DEFAULT 0,
+    ADRITEMNO int DEFAULT 0,
+    ADRYETKILI varchar(100),
+    ADRADRES1 varchar(100),
+    ADRADRES2 varchar(100),
+    ADRADRES3 varchar(100),
+    ADRPOSTAKOD varchar(100),
+    ADRULKE varchar(100),
+    ADRIL varchar(100),
+    ADRILCE varchar(100),
+    ADRTEL1 varchar(100),
+    ADRTEL2 varchar(100),
+    ADRTEL3 varchar(100),
+    ADRFAX1 varchar(100),
+    ADRFAX2 varchar(100),
+    ADRFAX3 varchar(100),
+    ADREMAIL1 varchar(100),
+    ADREMAIL2 varchar(100),
+    ADREMAIL3 varchar(100),
+    ADRURL1 varchar(100),
+    ADRURL2 varchar(100),
+    ADRURL3 varchar(100)
+)
+GO
 CREATE TABLE BANFISTIP (
     BANFTCARFTNO int DEFAULT 0,
     BANFTNO int DEFAULT 0
@@ -1505,11 +1535,19 @@ CREATE TABLE SABITLER (
 GO
 CREATE TABLE SATKART (
     SATKOD varchar(100),
+    SATUNVAN varchar(100),
     SATOZELKARTNO varchar(100)
 )
 GO
 CREATE TABLE SATPLSKART (
-    SATPLSKOD varchar(100)
+    SATPLSKOD varchar(100),
+    SATPLSUNVAN varchar(100)
+)
+GO
+CREATE TABLE SATTEKFIS (
+    SATTEKFISID int IDENTITY(1,1),
+    SATTEKFISCARKOD varchar(100),
+    SATTEKFISCARUNVAN varchar(100)
 )
 GO
 CREATE TABLE SIPFIS (
