@@ -24,13 +24,24 @@ packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //'
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 mkdir -p .out
 export MONO_IOMAP=all
-set +e
-xvfb-run -a -n "${OBREDEX_XVFB:-99}" mono "$runner" tests/bin/Debug/net48/ElleVelObredex.Tests.dll -noshadow -xml .out/tests.xml "$@"
-rc=$?
-set -e
+rm -f .out/tests.xml
+# The runner writes its results just before it exits; should Mono hang at shutdown after that, the
+# run is ended and the results decide.
+setsid xvfb-run -a -n "${OBREDEX_XVFB:-99}" mono "$runner" tests/bin/Debug/net48/ElleVelObredex.Tests.dll -noshadow -xml .out/tests.xml "$@" &
+runner_pid=$!
+while kill -0 "$runner_pid" 2>/dev/null; do
+  if [ -s .out/tests.xml ]; then
+    for _ in $(seq 30); do kill -0 "$runner_pid" 2>/dev/null || break; sleep 1; done
+    kill -- -"$runner_pid" 2>/dev/null || true
+    break
+  fi
+  sleep 1
+done
+wait "$runner_pid" 2>/dev/null || true
 python3 - <<'PY'
-import xml.etree.ElementTree as ET
+import sys, xml.etree.ElementTree as ET
 a = ET.parse('.out/tests.xml').getroot().find('assembly')
-print(f"{a.get('passed')} passed, {int(a.get('failed')) + int(a.get('errors', '0'))} failed")
+failed = int(a.get('failed')) + int(a.get('errors', '0'))
+print(f"{a.get('passed')} passed, {failed} failed")
+sys.exit(1 if failed or int(a.get('total')) == 0 else 0)
 PY
-exit $rc

@@ -26,6 +26,8 @@ Public Class Veritabani
         Next
         Betik(Sirket, "stubs/SqlServer/eta/sirket.sql")
         Betik(Sirket, "src/Sql/sirket.sql")
+        Betik(Sirket, "src/Sql/STOKMALIYETGETIR.sql")
+        Betik(Sirket, "src/Sql/TRECETEIZLE.sql")
         Betik(Master, "stubs/SqlServer/eta/master.sql")
         Betik(Master, "src/Sql/master.sql")
         Betik(IK, "src/Sql/ik.sql")

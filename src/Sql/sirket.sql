@@ -890,3 +890,139 @@ CREATE TABLE TMACTEKFIS (
     TEKFISCARUNVAN varchar(100)
 )
 GO
+CREATE TABLE TURTEMRFIS (
+    URTEMRID int IDENTITY(1,1),
+    URTEMRTAR datetime
+)
+GO
+CREATE TABLE TURTEMRDEP (
+    URTEMRDEPEMRID int,
+    URTEMRDEPDEPKOD varchar(100)
+)
+GO
+CREATE TABLE TURTRECKART (
+    URTRECID int IDENTITY(1,1),
+    URTRECKOD varchar(100),
+    URTRECACIKLAMA varchar(250),
+    URTRECACIKLAMA2 varchar(250),
+    URTRECACIKLAMA3 varchar(250),
+    URTRECTIPI int,
+    URTRECCALFLAG int,
+    URTRECDEPOKOD varchar(100),
+    URTRECMAMKOD varchar(100),
+    URTRECMAMCINS varchar(250),
+    URTRECMAMBRM varchar(100),
+    URTRECMAMMIKTAR decimal(28,8),
+    URTRECOZKOD1 varchar(100),
+    URTRECOZKOD2 varchar(100),
+    URTRECOZKOD3 varchar(100),
+    URTRECOZKOD4 varchar(100),
+    URTRECOZKOD5 varchar(100),
+    URTRECREVKOD varchar(100),
+    URTRECREVTAR datetime,
+    URTRECILKKULKOD varchar(20),
+    URTRECILKTAR datetime,
+    URTRECSONKULKOD varchar(20),
+    URTRECSONTAR datetime
+)
+GO
+CREATE TABLE TURTRECDETAY (
+    URTRECDETID int IDENTITY(1,1),
+    URTRECKOD varchar(100),
+    URTRECKEY varchar(40),
+    URTRECPARENT varchar(40),
+    URTRECSATIRTIP int,
+    URTRECSTKKOD varchar(100),
+    URTRECSTKCINS varchar(250),
+    URTRECSTKBRM varchar(100),
+    URTRECSTKGRUP varchar(100),
+    URTRECMIKTAR decimal(28,8),
+    URTRECMIKTAR2 decimal(28,8),
+    URTRECMIKTAR3 decimal(28,8),
+    URTRECEN decimal(28,8),
+    URTRECBOY decimal(28,8),
+    URTRECKALINLIK decimal(28,8),
+    URTRECKALITE varchar(100),
+    URTRECACIKLAMA varchar(250),
+    URTRECISTASYON varchar(200),
+    URTRECOPR varchar(400),
+    URTRECOPRSURE varchar(200),
+    URTRECSETUPSURE varchar(200),
+    URTRECFASONMALIYET varchar(200),
+    URTRECOPRMALIYET varchar(200)
+)
+GO
+CREATE TABLE TMAKINEMESAI (
+    MAKMESMAKKOD varchar(100),
+    MAKMESBASSAAT varchar(20),
+    MAKMESBITSAAT varchar(20)
+)
+GO
+CREATE TABLE TMAKINEMOLA (
+    MAKMOLAMAKKOD varchar(100),
+    MAKMOLABASSAAT varchar(20),
+    MAKMOLABITSAAT varchar(20)
+)
+GO
+CREATE TABLE SATTALEP (
+    TALID int IDENTITY(1,1),
+    TALNO varchar(100),
+    TALTAR datetime,
+    TALTALEPTAR datetime,
+    TALTALEPEDEN varchar(100),
+    TALBIRIMAMIRI varchar(100),
+    TALKODTIP int,
+    TALSTKKOD varchar(100),
+    TALSTKCINS varchar(250),
+    TALSTKBRM varchar(100),
+    TALMIKTAR decimal(28,8),
+    TALSTKBRM2 varchar(100),
+    TALMIKTAR2 decimal(28,8),
+    TALFIYAT decimal(28,8),
+    TALDOVTUR varchar(100),
+    TALDEPO varchar(100),
+    TALCARKOD varchar(100),
+    TALCARUNVAN varchar(250),
+    TALACIKLAMA varchar(250),
+    TALKAYNAK int,
+    TALKAYNAKID int,
+    TALMLZMATERYAL varchar(100),
+    TALMLZSEKLI int,
+    TALMLZOZKUTLE decimal(28,8),
+    TALEBT0 decimal(28,8),
+    TALEBT1 decimal(28,8),
+    TALEBT2 decimal(28,8),
+    TALEBT3 decimal(28,8),
+    TALTOPBRMAGR decimal(28,8),
+    TALTOPAGR decimal(28,8),
+    TALONCARKOD varchar(100),
+    TALONCARUNVAN varchar(250),
+    TALONCARTIP int,
+    TALACIKLAMA1 varchar(250),
+    TALACIKLAMA2 varchar(250),
+    TALACIKLAMA3 varchar(250),
+    TALOZKOD1 varchar(100),
+    TALSATONTAR datetime,
+    TALSIRKET varchar(100),
+    TALMLZMARKA varchar(100),
+    TALMLZKALITE varchar(100),
+    TALMLZMEKANIK varchar(100),
+    TALTAKIPNO varchar(100),
+    TALDEPARTMAN varchar(100),
+    TALESKIID int
+)
+GO
+CREATE TABLE SATAKT (
+    SATAKTID int IDENTITY(1,1),
+    SATAKTTAR datetime,
+    SATAKTTIPI int,
+    SATAKTREFNO int,
+    SATAKTKOD varchar(100),
+    SATAKTDURUM int,
+    SATAKTKULKOD varchar(20),
+    SATAKTACIKLAMA varchar(250),
+    SATAKTNEDEN varchar(250),
+    SATAKTTEKID int,
+    TALTAKIPNO varchar(100)
+)
+GO
