@@ -401,7 +401,7 @@ Namespace Data.Eta.Manage
                     da.Fill(dtKasTop)
 
 
-                    KasaList.Add(New IResult With {.RefNo = KasaRefNo, .EvrakNo = EvrakNo1, .KarRefNo = KasaKarRefNo, .MuhRefNo = MuhRefNo, .CarRefNo = CarRefNo})
+                    KasaList.Add(New IResult With {.RefNo = KasaRefNo, .EvrakNo = fs.KASFISEVRAKNO1, .KarRefNo = KasaKarRefNo, .MuhRefNo = MuhRefNo, .CarRefNo = CarRefNo})
 
                     '-------------Kayıt Eklendikten Sonra 
                     If Guncelleme = False Then GenelManage.SetEtaRefNo(Moduller.Kasa, If(KarsiHarekeEtsin = 1, KasaKarRefNo, KasaRefNo))
