@@ -81,9 +81,7 @@ Namespace Data.PrileZo.Manage
         '____Sipariş Oluşturuluyor
         If IsEmri.Count > 0 Then
 
-          SiparisList = New List(Of Eta.Models.ModelSiparisGrup.SIPFIS)
           Mizan = New Eta.Mizan(Command)
-          SiparisHareket = New List(Of Eta.Models.ModelSiparisGrup.SIPHAR)
 
 
           SiparisManage = New Eta.Manage.ManageSiparis(Command, MasterName, KulKod, Islemler.SirketName)
@@ -95,6 +93,8 @@ Namespace Data.PrileZo.Manage
 
 
           For Each _IsEmri As TKALISFISISIL In IsEmri
+            SiparisList = New List(Of Eta.Models.ModelSiparisGrup.SIPFIS)
+            SiparisHareket = New List(Of Eta.Models.ModelSiparisGrup.SIPHAR)
 
             ' The order-module settings for the work order's fiche type supply the flags and the
             ' document series used for the number and for the sales order.
@@ -182,8 +182,7 @@ Namespace Data.PrileZo.Manage
             Command.Parameters.Clear()
 
 
-            For _i As Integer = 0 To IsEmri.Count - 1
-              Dim isEmriKayit As TKALISFISISIL = IsEmri(_i)
+              Dim isEmriKayit As TKALISFISISIL = _IsEmri
               IsEmriRefNo = isEmriKayit.URTISID
               SiparisRefNo = isEmriKayit.URTISSIPFISREFNO
               For m As Integer = 0 To isEmriKayit.ISLHAREKET.Count - 1
@@ -289,7 +288,6 @@ Namespace Data.PrileZo.Manage
                 Next
               Next
 
-            Next
 
             ' The sales order header carries the work order's current order reference, its codes
             ' and its warehouse, and is dated now. Source 17 matches the lines.
@@ -301,7 +299,7 @@ Namespace Data.PrileZo.Manage
                             .SIPHAREKET = SiparisHareket})
 
 
-            ' The whole SiparisList is passed, and only the first result's RefNo is used below.
+            ' SiparisList holds only this work order's sales order, so the first result is its RefNo.
             SiparisManageResult = SiparisManage.CreateSiparis(SiparisList)
 
             ' Only new orders move the production counter. It is set one past IsEmriRefNo so the
