@@ -22,11 +22,6 @@ Public Class EtaConvertTests
         Return db.Oku(sql, degerler).AsEnumerable().Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) If(TypeOf v Is Decimal, CDbl(v).ToString(), If(TypeOf v Is Date, CDate(v).ToString("yyyy-MM-dd"), v.ToString()))))).ToArray()
     End Function
 
-    ''' <summary>Inserts one row: the columns as listed, the values as parameters.</summary>
-    Private Sub Ekle(tablo As String, alanlar As String, ParamArray degerler As Object())
-        db.Yaz("INSERT INTO " & tablo & "(" & alanlar & ") VALUES (" & String.Join(", ", degerler.Select(Function(v, i) "@" & i)) & ")", degerler)
-    End Sub
-
     Private Function Bakiye(sirket As String, kod As String) As String
         Return Satirlar("SELECT CARBORCTOP, CARALACAKTOP, CARBAKIYE FROM " & sirket & "..CARKART WHERE CARKOD=@0", kod).Single()
     End Function
@@ -34,17 +29,17 @@ Public Class EtaConvertTests
     <Fact>
     Public Sub Fatura_StokVeCariFisleriniHedefSirketeYazar()
         Dim hedef = HedefSirket()
-        Ekle("FATFIS", "FATFISREFNO, FATFISTAR, FATFISGCFLAG, FATFISKAYONC, FATFISOZELFIS, FATFISKAYNAK, FATFISCARKOD, FATFISCARUNVAN, FATFISEVRAKNO1, FATFISANADEPO, " &
+        db.Ekle("FATFIS", "FATFISREFNO, FATFISTAR, FATFISGCFLAG, FATFISKAYONC, FATFISOZELFIS, FATFISKAYNAK, FATFISCARKOD, FATFISCARUNVAN, FATFISEVRAKNO1, FATFISANADEPO, " &
              "FATFISBRUTTOPLAM, FATFISKDVMATRAHI, FATFISKDVTUTARI, FATFISMALTOP, FATFISGENTOPLAM, FATFISGENDOVTOP, FATFISVADETAR, FATFISMUHREFNO",
              7, #5/10/2024#, 2, 1, 0, 3, "C1", "Bir", "F-7", "D1", 200, 200, 36, 200, 236, 0, #6/10/2024#, 0)
         Dim har = "FATHARREFNO, FATHARTAR, FATHARGCFLAG, FATHARDEPOKOD, FATHARCARKOD, FATHARKODTIP, FATHARSIRANO, FATHARSTKKOD, FATHARMIKTAR, FATHARTUTAR"
-        Ekle("FATHAR", har, 7, #5/10/2024#, 2, "D1", "C1", 1, 2, "S2", 3, 60)
-        Ekle("FATHAR", har, 7, #5/10/2024#, 2, "D1", "C1", 2, 3, "H1", 1, 25)
-        Ekle("FATHAR", har, 7, #5/10/2024#, 2, "D1", "C1", 1, 1, "S1", 5, 140)
+        db.Ekle("FATHAR", har, 7, #5/10/2024#, 2, "D1", "C1", 1, 2, "S2", 3, 60)
+        db.Ekle("FATHAR", har, 7, #5/10/2024#, 2, "D1", "C1", 2, 3, "H1", 1, 25)
+        db.Ekle("FATHAR", har, 7, #5/10/2024#, 2, "D1", "C1", 1, 1, "S1", 5, 140)
         ' Card payment (type 6 is stored as 8) and cash payment rows of the invoice.
-        Ekle("FATFISTOPLAM", "FFTREFNO, FFTKONU, FFTTAMSAYI2, FFTTUTAR", 7, 2001, 6, 50)
-        Ekle("FATFISTOPLAM", "FFTREFNO, FFTKONU, FFTTAMSAYI2, FFTTUTAR", 7, 2002, 2, 30)
-        Ekle(hedef & "..CARKART", "CARKOD, CARUNVAN", "C1", "Bir")
+        db.Ekle("FATFISTOPLAM", "FFTREFNO, FFTKONU, FFTTAMSAYI2, FFTTUTAR", 7, 2001, 6, 50)
+        db.Ekle("FATFISTOPLAM", "FFTREFNO, FFTKONU, FFTTAMSAYI2, FFTTUTAR", 7, 2002, 2, 30)
+        db.Ekle(hedef & "..CARKART", "CARKOD, CARUNVAN", "C1", "Bir")
 
         Dim c As New EtaConvert.Fatura(db.Command, db.Sirket, 7, hedef, 0, 12, Moduller.Fatura)
         c.StokHareket()
@@ -69,12 +64,12 @@ Public Class EtaConvertTests
     <Fact>
     Public Sub Irsaliye_StokFisiniHedefSirketeYazar()
         Dim hedef = HedefSirket()
-        Ekle("IRSFIS", "IRSFISREFNO, IRSFISTAR, IRSFISGCFLAG, IRSFISKAYONC, IRSFISCARKOD, IRSFISEVRAKNO1, IRSFISANADEPO, IRSFISBRUTTOPLAM, IRSFISGENINDTOP, IRSFISKDVMATRAHI, IRSFISKDVTUTARI, IRSFISMALTOP",
+        db.Ekle("IRSFIS", "IRSFISREFNO, IRSFISTAR, IRSFISGCFLAG, IRSFISKAYONC, IRSFISCARKOD, IRSFISEVRAKNO1, IRSFISANADEPO, IRSFISBRUTTOPLAM, IRSFISGENINDTOP, IRSFISKDVMATRAHI, IRSFISKDVTUTARI, IRSFISMALTOP",
              3, #3/1/2024#, 1, 1, "T1", "I-3", "D2", 90, 10, 80, 16, 80)
         Dim har = "IRSHARREFNO, IRSHARTAR, IRSHARGCFLAG, IRSHARDEPOKOD, IRSHARKODTIP, IRSHARSIRANO, IRSHARSTKKOD, IRSHARMIKTAR, IRSHARTUTAR"
-        Ekle("IRSHAR", har, 3, #3/1/2024#, 1, "D2", 1, 2, "S2", 4, 40)
-        Ekle("IRSHAR", har, 3, #3/1/2024#, 1, "D2", 1, 1, "S1", 2, 50)
-        Ekle("IRSHAR", har, 3, #3/1/2024#, 1, "D2", 3, 3, "ACK", 0, 0)
+        db.Ekle("IRSHAR", har, 3, #3/1/2024#, 1, "D2", 1, 2, "S2", 4, 40)
+        db.Ekle("IRSHAR", har, 3, #3/1/2024#, 1, "D2", 1, 1, "S1", 2, 50)
+        db.Ekle("IRSHAR", har, 3, #3/1/2024#, 1, "D2", 3, 3, "ACK", 0, 0)
         Dim c As New EtaConvert.Irsaliye(db.Command, db.Sirket, 3, hedef, 0, 14, Moduller.Irsaliye)
         c.StokHareket()
         Assert.Equal(1, c.StokFis())
@@ -87,13 +82,13 @@ Public Class EtaConvertTests
 
     <Fact>
     Public Sub Kasa_CariFisiniYazarVeKasaFisineBaglar()
-        Ekle("KASFISTIP", "KASFTNO, KASFTCARFTNO", 4, 6)
-        Ekle("CARKART", "CARKOD, CARUNVAN", "C1", "Bir")
-        Ekle("KASAFIS", "KASFISREFNO, KASFISTAR, KASFISTIPI, KASFISGCFLAG, KASFISKAYNAK, KASFISKAYONC, KASFISOZELFIS, KASFISEVRAKNO1, KASFISBORCTOP, KASFISALACAKTOP", 9, #7/2/2024#, 4, 1, 38, 1, 0, "K-9", 120, 0)
+        db.Ekle("KASFISTIP", "KASFTNO, KASFTCARFTNO", 4, 6)
+        db.Ekle("CARKART", "CARKOD, CARUNVAN", "C1", "Bir")
+        db.Ekle("KASAFIS", "KASFISREFNO, KASFISTAR, KASFISTIPI, KASFISGCFLAG, KASFISKAYNAK, KASFISKAYONC, KASFISOZELFIS, KASFISEVRAKNO1, KASFISBORCTOP, KASFISALACAKTOP", 9, #7/2/2024#, 4, 1, 38, 1, 0, "K-9", 120, 0)
         Dim har = "KASHARREFNO, KASHARTAR, KASHARTIPI, KASHARKAYONC, KASHAROZELFIS, KASHARISTIPNO, KASHAREVRAKNO, KASHARCARKOD, KASHARCARUNVAN, KASHARGCFLAG, KASHARTUTAR"
-        Ekle("KASAHAR", har, 9, #7/2/2024#, 4, 1, 0, 3, "K-9", "C1", "Bir", 1, 100)
-        Ekle("KASAHAR", har, 9, #7/2/2024#, 4, 1, 0, 3, "K-9", "", "", 1, 20)
-        Ekle("KASAHAR", har, 9, #7/2/2024#, 4, 1, 0, 3, "K-9", "C2", "İki", 2, 5)
+        db.Ekle("KASAHAR", har, 9, #7/2/2024#, 4, 1, 0, 3, "K-9", "C1", "Bir", 1, 100)
+        db.Ekle("KASAHAR", har, 9, #7/2/2024#, 4, 1, 0, 3, "K-9", "", "", 1, 20)
+        db.Ekle("KASAHAR", har, 9, #7/2/2024#, 4, 1, 0, 3, "K-9", "C2", "İki", 2, 5)
         Assert.Equal(9, New EtaConvert.Kasa(db.Command, db.Sirket, 9, db.Sirket, 0, True, True).Cari())
         ' The header takes the first line's account; each line with an account gives a line in the other direction.
         Assert.Equal({"1 6 38 C1 Bir K-9 K-9 120 0 1"}, Satirlar("SELECT CARFISREFNO, CARFISTIPI, CARFISKAYNAK, CARFISCARKOD, CARFISCARUNVAN, CARFISEVRAKNO1, CARFISEVRAKNO2, CARFISBORCTOP, CARFISALACAKTOP, CARFISTOPREFNO FROM CARFIS"))
@@ -109,12 +104,12 @@ Public Class EtaConvertTests
 
     <Fact>
     Public Sub Banka_CariFisiniYazarVeBankaFisineBaglar()
-        Ekle("BANFISTIP", "BANFTNO, BANFTCARFTNO", 3, 5)
-        Ekle("CARKART", "CARKOD, CARUNVAN", "C1", "Bir")
-        Ekle("BANKAFIS", "BANFISREFNO, BANFISTAR, BANFISTIPI, BANFISGCFLAG, BANFISKAYONC, BANFISOZELFIS, BANFISEVRAKNO1, BANFISBORCTOP, BANFISALACAKTOP", 4, #8/3/2024#, 3, 1, 2, 0, "B-4", 300, 50)
+        db.Ekle("BANFISTIP", "BANFTNO, BANFTCARFTNO", 3, 5)
+        db.Ekle("CARKART", "CARKOD, CARUNVAN", "C1", "Bir")
+        db.Ekle("BANKAFIS", "BANFISREFNO, BANFISTAR, BANFISTIPI, BANFISGCFLAG, BANFISKAYONC, BANFISOZELFIS, BANFISEVRAKNO1, BANFISBORCTOP, BANFISALACAKTOP", 4, #8/3/2024#, 3, 1, 2, 0, "B-4", 300, 50)
         Dim har = "BANHARREFNO, BANHARTAR, BANHARTIPI, BANHARKAYONC, BANHAROZELFIS, BANHARISTIPNO, BANHAREVRAKNO, BANHARKARTIP, BANHARKARKOD, BANHARKARUNVAN, BANHARGCFLAG, BANHARTUTAR, BANHARDOVTUTAR"
-        Ekle("BANKAHAR", har, 4, #8/5/2024#, 3, 2, 0, 5, "B-4", 2, "K1", "Kasa", 2, 50, 0)
-        Ekle("BANKAHAR", har, 4, #8/5/2024#, 3, 2, 0, 5, "B-4", 1, "C1", "Bir", 1, 300, 30)
+        db.Ekle("BANKAHAR", har, 4, #8/5/2024#, 3, 2, 0, 5, "B-4", 2, "K1", "Kasa", 2, 50, 0)
+        db.Ekle("BANKAHAR", har, 4, #8/5/2024#, 3, 2, 0, 5, "B-4", 1, "C1", "Bir", 1, 300, 30)
         Assert.Equal(4, New EtaConvert.Banka(db.Command, db.Sirket, 4, db.Sirket, 0, True, True).Cari())
         ' Flag 1 on the bank voucher leaves the debit total out; the single account line is reversed and paid in full.
         Assert.Equal({"1 5 2 39 C1 Bir B-4 B-4 0 50 1"}, Satirlar("SELECT CARFISREFNO, CARFISTIPI, CARFISKAYONC, CARFISKAYNAK, CARFISCARKOD, CARFISCARUNVAN, CARFISEVRAKNO1, CARFISEVRAKNO2, CARFISBORCTOP, CARFISALACAKTOP, CARFISTOPREFNO FROM CARFIS"))

@@ -17,14 +17,6 @@ Public Class ManageBankaTests
         Return New ManageBanka(db.Command, db.Master, "AYSE")
     End Function
 
-    ''' <summary>Inserts rows: the values fill the columns row after row.</summary>
-    Private Sub Ekle(tablo As String, kolonlar As String, ParamArray d As Object())
-        Dim n = kolonlar.Split(","c).Length
-        For i = 0 To d.Length - 1 Step n
-            db.Yaz($"INSERT INTO {tablo}({kolonlar}) VALUES ({String.Join(",", Enumerable.Range(0, n).Select(Function(k) "@" & k))})", d.Skip(i).Take(n).ToArray())
-        Next
-    End Sub
-
     ''' <summary>Rows as space-separated values; decimals without trailing zeros, dates as day.month.</summary>
     Private Function Satirlar(sql As String, ParamArray p As Object()) As String()
         Return db.Oku(sql, p).AsEnumerable().Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) If(TypeOf v Is Decimal, CDbl(v).ToString(), If(TypeOf v Is Date, CDate(v).ToString("d.M"), v.ToString()))))).ToArray()
@@ -39,12 +31,12 @@ Public Class ManageBankaTests
     ''' lines to cash type 1. Both series 2, order 4. Accounts H1, H2, account C1, cash box K1.
     ''' </summary>
     Private Sub Hazirla()
-        Ekle("BANFISTIP", "BANFTNO, BANFTEVRAKNO, BANFTCARFTNO, BANFTKASFTNO", 1, 2, 0, 0, 3, 2, 5, 1)
-        Ekle(db.Master & "..BANGENFISTIP", "BANGENFTNO, BANGENFTKOD, BANGENFTKAYONC, BANGENFTKARSI, BANGENFTCAR, BANGENFTKAS", 1, "VIR", 4, 1, 0, 0, 3, "BNK", 4, 0, 1, 1)
-        Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 39, 2, "B", 1, 4)
-        Ekle("BANKHESAP", "BANHESKOD, BANHESADI", "H1", "Bir", "H2", "İki")
-        Ekle("CARKART", "CARKOD, CARUNVAN", "C1", "Cari")
-        Ekle("KASAKART", "KASKOD, KASADI", "K1", "Kasa")
+        db.Ekle("BANFISTIP", "BANFTNO, BANFTEVRAKNO, BANFTCARFTNO, BANFTKASFTNO", 1, 2, 0, 0, 3, 2, 5, 1)
+        db.Ekle(db.Master & "..BANGENFISTIP", "BANGENFTNO, BANGENFTKOD, BANGENFTKAYONC, BANGENFTKARSI, BANGENFTCAR, BANGENFTKAS", 1, "VIR", 4, 1, 0, 0, 3, "BNK", 4, 0, 1, 1)
+        db.Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 39, 2, "B", 1, 4)
+        db.Ekle("BANKHESAP", "BANHESKOD, BANHESADI", "H1", "Bir", "H2", "İki")
+        db.Ekle("CARKART", "CARKOD, CARUNVAN", "C1", "Cari")
+        db.Ekle("KASAKART", "KASKOD, KASADI", "K1", "Kasa")
     End Sub
 
     Private Shared Function Har(istip As Integer, kartip As Integer, kod As String, gc As Integer, tutar As Decimal) As BANKAHAR
@@ -74,8 +66,8 @@ Public Class ManageBankaTests
         Assert.Equal("Lütfen Kayıt Giriniz ...", Assert.Throws(Of Exception)(Sub() m.CreateBankaHesap(New List(Of BANKHESAP))).Message)
 
         ' An account with movements is kept, with a message; without, it goes with its balance rows; unchecked, it goes anyway.
-        Ekle("BANKAHAR", "BANHARHESKOD, BANHARTUTAR", "H1", 10)
-        Ekle("BANKHESMIZDEGER", "BANHESKOD", "H2")
+        db.Ekle("BANKAHAR", "BANHARHESKOD, BANHARTUTAR", "H1", 10)
+        db.Ekle("BANKHESMIZDEGER", "BANHESKOD", "H2")
         Dim metinler As New List(Of String)
         Cevapla(MesajKutusu(DialogResult.OK, metinler))
         m.DeleteBankaHesap("H1", True)
@@ -138,7 +130,7 @@ Public Class ManageBankaTests
     <Fact>
     Public Sub DeleteBankaFis_BagliFislerVeBakiye()
         Hazirla()
-        Ekle("MUHFIS", "MUHFISREFNO", 7, 8)
+        db.Ekle("MUHFIS", "MUHFISREFNO", 7, 8)
         Dim a = Fis(3, 1, Har(4, 1, "C1", 1, 200), Har(3, 2, "K1", 1, 80))
         a.BANFISMUHREFNO = 7
         Kaydet(a, Fis(3, 2, Har(4, 1, "C1", 2, 50)))
@@ -161,11 +153,11 @@ Public Class ManageBankaTests
 
     <Fact>
     Public Sub FaturatoBanka_FaturaBankaOdemelerindenBankaFisi()
-        Ekle("FATFISTIP", "FATFTNO, FATFTBANFTNO, FATFTACIKLAMA", 4, 3, "SATIŞ")
-        Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 39, 3, "BF", 1, 3)
-        Ekle("BANKHESAP", "BANHESKOD, BANHESADI", "H1", "Bir")
+        db.Ekle("FATFISTIP", "FATFTNO, FATFTBANFTNO, FATFTACIKLAMA", 4, 3, "SATIŞ")
+        db.Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 39, 3, "BF", 1, 3)
+        db.Ekle("BANKHESAP", "BANHESKOD, BANHESADI", "H1", "Bir")
         ' Bank rows (type 6) of invoice 9, one on an unknown account; a cash row and another invoice's row are left out.
-        Ekle("FATFISTOPLAM", "FFTREFNO, FFTTAMSAYI2, FFTKARTKOD, FFTTUTAR, FFTBASLIK, FFTEVRAKNO1, FFTDOVKOD, FFTDOVTUTAR, FFTVADETAR",
+        db.Ekle("FATFISTOPLAM", "FFTREFNO, FFTTAMSAYI2, FFTKARTKOD, FFTTUTAR, FFTBASLIK, FFTEVRAKNO1, FFTDOVKOD, FFTDOVTUTAR, FFTVADETAR",
              9, 6, "H1", 400, "HAVALE", "H-1", "USD", 40, #1/1/1900#, 9, 6, "YOK", 100, "", "", "", 0, #6/30/2024#,
              9, 2, "K1", 50, "", "", "", 0, #6/30/2024#, 8, 6, "H1", 70, "", "", "", 0, #6/30/2024#)
         Dim m = Yeni()

@@ -18,22 +18,14 @@ Public Class ManageKasaTests
     ''' paired numbers and no ledger; cards K1, K2 on ledger accounts 100 01, 100 02; K3 without one.
     ''' </summary>
     Private Sub Hazirla()
-        Ekle("KASFISTIP", "KASFTNO, KASFTEVRAKNO, KASFTMUHFTNO", 1, 2, 7, 2, 2, 0)
-        Ekle(db.Master & "..KASGENFISTIP", "KASGENFTNO, KASGENFTTIP, KASGENFTKAYONC, KASGENFTKARSI, KASGENFTMUH", 1, 1, 3, 0, 1, 2, 2, 3, 1, 0)
-        Ekle("MUHFISTIP", "MUHFTNO, MUHFTEVRAKNO", 7, 3)
-        Ekle(db.Master & "..MUHGENFISTIP", "MUHGENFTNO, MUHGENFTTIP, MUHGENFTKAYONC", 7, 1, 2)
-        Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 38, 2, "K", 5, 4, 4, 3, "M", 1, 4)
-        Ekle("KASAKART", "KASKOD, KASADI, KASMUHKODU", "K1", "Bir", "100 01", "K2", "İki", "100 02", "K3", "Üç", Nothing)
-        Ekle("MUHHESAP", "MUHKOD", "100 01", "100 02")
+        db.Ekle("KASFISTIP", "KASFTNO, KASFTEVRAKNO, KASFTMUHFTNO", 1, 2, 7, 2, 2, 0)
+        db.Ekle(db.Master & "..KASGENFISTIP", "KASGENFTNO, KASGENFTTIP, KASGENFTKAYONC, KASGENFTKARSI, KASGENFTMUH", 1, 1, 3, 0, 1, 2, 2, 3, 1, 0)
+        db.Ekle("MUHFISTIP", "MUHFTNO, MUHFTEVRAKNO", 7, 3)
+        db.Ekle(db.Master & "..MUHGENFISTIP", "MUHGENFTNO, MUHGENFTTIP, MUHGENFTKAYONC", 7, 1, 2)
+        db.Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 38, 2, "K", 5, 4, 4, 3, "M", 1, 4)
+        db.Ekle("KASAKART", "KASKOD, KASADI, KASMUHKODU", "K1", "Bir", "100 01", "K2", "İki", "100 02", "K3", "Üç", Nothing)
+        db.Ekle("MUHHESAP", "MUHKOD", "100 01", "100 02")
         Islemler.Config.Add(New Lisans.Config With {.MdlMuhasebe = True})
-    End Sub
-
-    ''' <summary>Inserts rows: the values fill the columns row after row.</summary>
-    Private Sub Ekle(tablo As String, kolonlar As String, ParamArray d As Object())
-        Dim n = kolonlar.Split(","c).Length
-        For i = 0 To d.Length - 1 Step n
-            db.Yaz($"INSERT INTO {tablo}({kolonlar}) VALUES ({String.Join(",", Enumerable.Range(0, n).Select(Function(k) "@" & k))})", d.Skip(i).Take(n).ToArray())
-        Next
     End Sub
 
     Private Shared Function Satir(kod As String, gc As Integer, tutar As Decimal, Optional muh As String = "") As ModelKasaGrup.KASAHAR
@@ -138,8 +130,8 @@ Public Class ManageKasaTests
 
         ' A card with movements is kept, with a message; without movements the card, its balances and its log go.
         Kaydet(Fis(1, Satir("", 1, 5)))
-        Ekle("KASMIZDEGER", "KASKOD, KASBORC", "K2", 1)
-        Ekle("SIRKETLOG", "SIRLOGMODUL, SIRLOGKYTTIPI, SIRLOGKONU, SIRLOGKYTKODU, SIRLOGKYTREFNO", 38, 1, 1, "K2", 0)
+        db.Ekle("KASMIZDEGER", "KASKOD, KASBORC", "K2", 1)
+        db.Ekle("SIRKETLOG", "SIRLOGMODUL, SIRLOGKYTTIPI, SIRLOGKONU, SIRLOGKYTKODU, SIRLOGKYTREFNO", 38, 1, 1, "K2", 0)
         Dim metinler As New List(Of String)
         Cevapla(MesajKutusu(DialogResult.OK, metinler))
         m.DeleteKasa("K1", True)
@@ -157,9 +149,9 @@ Public Class ManageKasaTests
     <Fact>
     Public Sub FaturaToKasa_FaturaNakitOdemelerindenKasaFisi()
         Hazirla()
-        Ekle("FATFISTIP", "FATFTNO, FATFTKASFTNO, FATFTACIKLAMA", 4, 1, "SATIŞ")
+        db.Ekle("FATFISTIP", "FATFTNO, FATFTKASFTNO, FATFTACIKLAMA", 4, 1, "SATIŞ")
         ' Cash rows (type 2) of invoice 9; a bank row and another invoice's row are left out.
-        Ekle("FATFISTOPLAM", "FFTREFNO, FFTTAMSAYI2, FFTKARTKOD, FFTTUTAR, FFTBASLIK, FFTEVRAKNO1, FFTDOVKOD, FFTDOVTUTAR, FFTVADETAR",
+        db.Ekle("FATFISTOPLAM", "FFTREFNO, FFTTAMSAYI2, FFTKARTKOD, FFTTUTAR, FFTBASLIK, FFTEVRAKNO1, FFTDOVKOD, FFTDOVTUTAR, FFTVADETAR",
              9, 2, "K1", 300, "NAKİT", "N-1", "USD", 10, #1/1/1900#, 9, 2, "K2", 200, "", "", "", 0, #6/30/2024#,
              9, 6, "H1", 999, "", "", "", 0, #6/30/2024#, 8, 2, "K1", 70, "", "", "", 0, #6/30/2024#)
         Dim fatura As New ModelFaturaGrup.FATFIS With {.FATFISREFNO = 9, .FATFISTIPI = 4, .FATFISTAR = #5/10/2024#, .FATFISGCFLAG = 1, .FATFISGENTOPLAM = 500, .FATFISGENDOVTOP = 10,
@@ -190,10 +182,10 @@ Public Class ManageKasaTests
     <Fact>
     Public Sub BankaToKasa_KasaKartiBasinaBagliFis()
         Hazirla()
-        Ekle("BANFISTIP", "BANFTNO, BANFTKASFTNO, BANFTCARFTNO", 3, 1, 5)
-        Ekle(db.Master & "..BANGENFISTIP", "BANGENFTNO, BANGENFTKOD", 3, "BNK")
+        db.Ekle("BANFISTIP", "BANFTNO, BANFTKASFTNO, BANFTCARFTNO", 3, 1, 5)
+        db.Ekle(db.Master & "..BANGENFISTIP", "BANGENFTNO, BANGENFTKOD", 3, "BNK")
         ' The document number is taken from the cash series named by the bank type's account voucher type.
-        Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 38, 5, "KB", 1, 3)
+        db.Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 38, 5, "KB", 1, 3)
         db.Yaz("UPDATE KASAKART SET KASBORCTOP=@0, KASBAKIYE=@0", 999)
         Dim banka As New ModelBankaGrup.BANKAFIS With {.BANFISTAR = #4/2/2024#, .BANFISTIPI = 3, .BANFISGCFLAG = 2, .BANFISEVRAKNO1 = "B-1", .BANFISEVRAKNO3 = "E3",
             .BANKAHAREKET = New List(Of ModelBankaGrup.BANKAHAR) From {

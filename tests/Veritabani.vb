@@ -72,6 +72,14 @@ Public Class Veritabani
         End Using
     End Sub
 
+    ''' <summary>Inserts rows into a table of the company database: the values fill the columns row after row.</summary>
+    Public Sub Ekle(tablo As String, kolonlar As String, ParamArray degerler As Object())
+        Dim n = kolonlar.Split(","c).Length
+        For i = 0 To degerler.Length - 1 Step n
+            Yaz($"INSERT INTO {tablo}({kolonlar}) VALUES ({String.Join(",", Enumerable.Range(0, n).Select(Function(k) "@" & k))})", degerler.Skip(i).Take(n).ToArray())
+        Next
+    End Sub
+
     Public Function Oku(sql As String, ParamArray degerler As Object()) As DataTable
         Using k As New SqlCommand(sql, Command.Connection)
             For i = 0 To degerler.Length - 1
