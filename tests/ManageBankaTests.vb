@@ -64,6 +64,9 @@ Public Class ManageBankaTests
         Assert.Equal({"H1", "H2"}, Satirlar("SELECT SIRLOGKYTKODU FROM SIRKETLOG WHERE SIRLOGMODUL=39 AND SIRLOGKYTTIPI=1 ORDER BY 1"))
         Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=39").Rows.Count)
         Assert.Equal("Lütfen Kayıt Giriniz ...", Assert.Throws(Of Exception)(Sub() m.CreateBankaHesap(New List(Of BANKHESAP))).Message)
+        ' A code that exists is replaced.
+        m.CreateBankaHesap(New List(Of BANKHESAP) From {New BANKHESAP With {.BANHESKOD = "H2", .BANHESADI = "Yeni"}})
+        Assert.Equal({"H2 Yeni"}, Satirlar("SELECT BANHESKOD, BANHESADI FROM BANKHESAP WHERE BANHESKOD='H2'"))
 
         ' An account with movements is kept, with a message; without, it goes with its balance rows; unchecked, it goes anyway.
         db.Ekle("BANKAHAR", "BANHARHESKOD, BANHARTUTAR", "H1", 10)
@@ -110,6 +113,7 @@ Public Class ManageBankaTests
         Assert.Equal({"1 1 C1 200"}, Satirlar("SELECT CARFISREFNO, CARFISTOPREFNO, CARHARCARKOD, CARHARTUTAR FROM CARFIS JOIN CARHAR ON CARHARREFNO=CARFISREFNO"))
         Assert.Equal({"1 1 K1 2 80"}, Satirlar("SELECT KASFISREFNO, KASFISTOPREFNO, KASHARKASKOD, KASHARGCFLAG, KASHARTUTAR FROM KASAFIS JOIN KASAHAR ON KASHARREFNO=KASFISREFNO"))
         Assert.Equal("280 500 -220", Bakiye("H1"))
+        Assert.Equal("500 0 500", Bakiye("H2"))
         Assert.Equal({"3", "4"}, Satirlar("SELECT EVRNO FROM EVRAKNO WHERE EVRNOMODUL=39 UNION ALL SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL=39"))
         Assert.Equal({"1", "2", "3"}, Satirlar("SELECT SIRLOGKYTREFNO FROM SIRKETLOG WHERE SIRLOGMODUL=39 ORDER BY 1"))
         Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=39").Rows.Count)
@@ -125,6 +129,28 @@ Public Class ManageBankaTests
         Assert.Empty(Satirlar("SELECT KASFISREFNO FROM KASAFIS UNION ALL SELECT KASHARREFNO FROM KASAHAR"))
         Assert.Equal("150 500 -350", Bakiye("H1"))
         Assert.Equal({"3", "4"}, Satirlar("SELECT EVRNO FROM EVRAKNO WHERE EVRNOMODUL=39 UNION ALL SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL=39"))
+    End Sub
+
+    <Fact>
+    Public Sub InsertBankaFis_MuhasebeFisi()
+        Hazirla()
+        ' Bank type 5 posts to ledger type 7; account H1 is on ledger account 102 01.
+        db.Ekle("BANFISTIP", "BANFTNO, BANFTEVRAKNO, BANFTMUHFTNO", 5, 2, 7)
+        db.Ekle(db.Master & "..BANGENFISTIP", "BANGENFTNO, BANGENFTMUH", 5, 1)
+        db.Ekle("MUHFISTIP", "MUHFTNO", 7)
+        db.Ekle(db.Master & "..MUHGENFISTIP", "MUHGENFTNO", 7)
+        db.Yaz("UPDATE BANKHESAP SET BANHESMUHKODU=@0 WHERE BANHESKOD='H1'", "102 01")
+        Dim karsi = Har(4, 1, "C1", 1, 200)
+        karsi.BANHARKARMUHKOD = "120 01"
+        Dim f = Fis(5, 1, karsi, Har(3, 2, "K1", 2, 50))
+        Assert.Equal(1, Yeni().InsertBankaFis(New List(Of BANKAFIS) From {f}).Single().MuhRefNo)
+        ' A line with a counter ledger code gives the pair: the account's code in its direction, the counter code opposite.
+        Assert.Equal({"1 7 200 200 39"}, Satirlar("SELECT MUHFISREFNO, MUHFISCINSI, MUHFISBORCTOP, MUHFISALACAKTOP, MUHFISKAYNAK FROM MUHFIS"))
+        Assert.Equal({"1 102 01 1 200", "1 120 01 2 200"}, Satirlar("SELECT MUHHARSIRANO, MUHHARMUHKOD, MUHHARBATIPI, MUHHARTUTAR FROM MUHHAR ORDER BY 2"))
+        Assert.Equal({"1", "1", "1"}, Satirlar("SELECT BANFISMUHREFNO FROM BANKAFIS UNION ALL SELECT BANHARMUHREFNO FROM BANKAHAR"))
+        ' Deleting the bank voucher removes its ledger voucher.
+        Yeni().DeleteBankaFis(1)
+        Assert.Empty(Satirlar("SELECT MUHFISREFNO FROM MUHFIS UNION ALL SELECT MUHHARREFNO FROM MUHHAR"))
     End Sub
 
     <Fact>
@@ -149,6 +175,12 @@ Public Class ManageBankaTests
         Assert.Empty(Satirlar("SELECT * FROM KASAFIS"))
         Assert.Equal({"8"}, Satirlar("SELECT MUHFISREFNO FROM MUHFIS"))
         Assert.Equal("0 0 0", Bakiye("H1"))
+        ' A transfer goes with its mirrored voucher, and the counter account is refreshed.
+        Kaydet(Fis(1, 2, Har(1, 0, "", 2, 500)))
+        Assert.Equal("500 0 500", Bakiye("H2"))
+        m.DeleteBankaFis(3)
+        Assert.Equal({"2"}, Satirlar("SELECT BANFISREFNO FROM BANKAFIS UNION SELECT BANHARREFNO FROM BANKAHAR"))
+        Assert.Equal("0 0 0", Bakiye("H2"))
     End Sub
 
     <Fact>
@@ -174,6 +206,8 @@ Public Class ManageBankaTests
             Satirlar("SELECT BANHARREFNO, BANHARSIRANO, BANHARHESKOD, BANHARGCFLAG, BANHARTUTAR, BANHARISTIPNO, BANHARISTIPKOD, BANHARKARTIP, BANHARKARKOD, BANHAREVRAKNO, BANHARACIKLAMA, BANHARDOVKOD, BANHARDOVTUTAR, BANHARVADETAR FROM BANKAHAR ORDER BY BANHARSIRANO"))
         ' The counter is moved through the instance overload, which adds one more.
         Assert.Equal(3, CInt(db.Deger("SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL=39")))
+        ' The accounts written are refreshed.
+        Assert.Equal("400 0 400", Bakiye("H1"))
         ' Without bank rows nothing is written.
         fatura.FATFISREFNO = 7
         Assert.Equal(0, CType(m.FaturatoBanka(fatura), ManageBanka.IResult).RefNo)

@@ -92,14 +92,23 @@ Public Class ManageKasaTests
         Dim b = Fis(1, Satir("", 1, 20, "320 01"))
         b.KASFISKAYNAK = Moduller.Fatura
         Assert.Equal({"1 2 0", "3 0 0"}, Kaydet(a, b).Select(Function(x) $"{x.RefNo} {x.KarRefNo} {x.MuhRefNo}"))
-        Assert.Equal({"1 2 2 38", "3 0 1 3"}, Satirlar("SELECT KASFISREFNO, KASFISKARREFNO, KASFISTIPI, KASFISKAYNAK FROM KASAFIS ORDER BY 1"))
-        Assert.Equal({"1 K1 K2", "3 K1 "}, Satirlar("SELECT KASHARREFNO, KASHARKASKOD, KASHARKASKARSIKOD FROM KASAHAR ORDER BY 1"))
+        ' The paired voucher mirrors the first: boxes swapped, totals crossed, directions flipped, linked both ways.
+        Assert.Equal({"1 2 2 38 K1 K2 50 0", "2 1 2 38 K2 K1 0 50", "3 0 1 3 K1  20 0"}, Satirlar("SELECT KASFISREFNO, KASFISKARREFNO, KASFISTIPI, KASFISKAYNAK, KASFISKASKOD, KASFISKASKARSIKOD, KASFISBORCTOP, KASFISALACAKTOP FROM KASAFIS ORDER BY 1"))
+        Assert.Equal({"1 K1 K2 1 50", "2 K2 K1 2 50", "3 K1  1 20"}, Satirlar("SELECT KASHARREFNO, KASHARKASKOD, KASHARKASKARSIKOD, KASHARGCFLAG, KASHARTUTAR FROM KASAHAR ORDER BY 1"))
+        Assert.Equal("0 50 -50", Bakiye("K2"))
         Assert.Equal(0, db.Oku("SELECT * FROM MUHFIS").Rows.Count)
         Assert.Equal(4, CInt(db.Deger("SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL=38")))
+        ' Saving it again rewrites both under their numbers; the old and the new counter box are refreshed.
+        a.KASFISKASKARSIKOD = "K3"
+        a.KASAHARLIST = New List(Of ModelKasaGrup.KASAHAR) From {Satir("", 1, 20)}
+        Assert.Equal("1 2", Kaydet(a).Select(Function(x) $"{x.RefNo} {x.KarRefNo}").Single())
+        Assert.Equal({"1 K1 1 20", "2 K3 2 20"}, Satirlar("SELECT KASHARREFNO, KASHARKASKOD, KASHARGCFLAG, KASHARTUTAR FROM KASAHAR WHERE KASHARREFNO<3 ORDER BY 1"))
+        Assert.Equal("0 0 0", Bakiye("K2"))
+        Assert.Equal("0 20 -20", Bakiye("K3"))
 
         ' A card without a ledger account stops the save silently: Nothing, nothing written.
         Assert.Null(Kaydet(Fis(1, Satir("K3", 1, 5, "320 01"))))
-        Assert.Equal(2, db.Oku("SELECT * FROM KASAFIS").Rows.Count)
+        Assert.Equal(3, db.Oku("SELECT * FROM KASAFIS").Rows.Count)
 
         ' A failure (here an unreachable master database) is shown, not thrown, and gives Nothing.
         Islemler.ApplicationServerPath = GeciciKlasor()
@@ -107,7 +116,57 @@ Public Class ManageKasaTests
         Cevapla(MesajKutusu(DialogResult.OK, metinler))
         Assert.Null(New ManageKasa(db.Command, "YOKMASTER", "AYSE").InsertKasaFis(New List(Of ModelKasaGrup.KASAFIS) From {Fis(1, Satir("", 1, 5))}))
         Assert.Single(metinler)
-        Assert.Equal(2, db.Oku("SELECT * FROM KASAFIS").Rows.Count)
+        Assert.Equal(3, db.Oku("SELECT * FROM KASAFIS").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub InsertKasa_KartYazarDegistirirVeBakiye()
+        Hazirla()
+        db.Ekle("KASAHAR", "KASHARKASKOD, KASHARTAR, KASHARGCFLAG, KASHARTUTAR", "K1", #3/1/2024#, 1, 70)
+        Dim m As New ManageKasa(db.Command, db.Master, "AYSE")
+        m.InsertKasa(New List(Of ModelKasaGrup.KASAKART) From {
+            New ModelKasaGrup.KASAKART With {.KASKOD = "K1", .KASADI = "Merkez", .KASMUHKODU = "100 09", .KASBAKIYE = 5, .KASSONTAHTAR = #2/1/2024#},
+            New ModelKasaGrup.KASAKART With {.KASKOD = "K4", .KASADI = "Dört", .KASDOVKOD = "USD"}})
+        ' The card with the same code is replaced; the balance given is replaced by the refresh from the movements.
+        Assert.Equal({"K1 Merkez 100 09  1.2 70 0 70", "K4 Dört  USD 1.1 0 0 0"},
+            Satirlar("SELECT KASKOD, KASADI, KASMUHKODU, KASDOVKOD, KASSONTAHTAR, KASBORCTOP, KASALACAKTOP, KASBAKIYE FROM KASAKART WHERE KASKOD IN ('K1', 'K4') ORDER BY 1"))
+        Assert.Equal(4, db.Oku("SELECT * FROM KASAKART").Rows.Count)
+        Assert.Equal({"K1 AYSE", "K4 AYSE"}, Satirlar("SELECT SIRLOGKYTKODU, SIRLOGILKKULKOD FROM SIRKETLOG WHERE SIRLOGMODUL=38 AND SIRLOGKYTTIPI=1 ORDER BY 1"))
+        Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=38").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub InsertKasaFis_CariFisiVeAyniKasaninMuhasebeKodu()
+        Hazirla()
+        ' Cash type 3 posts to ledger type 7 and to account type 5.
+        db.Ekle("KASFISTIP", "KASFTNO, KASFTEVRAKNO, KASFTMUHFTNO, KASFTCARFTNO", 3, 2, 7, 5)
+        db.Ekle(db.Master & "..KASGENFISTIP", "KASGENFTNO, KASGENFTTIP, KASGENFTKAYONC, KASGENFTMUH, KASGENFTCAR", 3, 1, 3, 1, 1)
+        db.Ekle("CARFISTIP", "CARFTNO", 5)
+        db.Ekle(db.Master & "..CARGENFISTIP", "CARGENFTNO, CARGENFTKAYONC", 5, 6)
+        db.Ekle("CARKART", "CARKOD, CARUNVAN", "C1", "Bir", "C2", "İki")
+        Islemler.Config(0).MdlCari = True
+        Dim Carli = Function(gc As Integer, tutar As Decimal, car As String) As ModelKasaGrup.KASAHAR
+                        Dim h = Satir("", gc, tutar, "320 01")
+                        h.KASHARCARKOD = car : h.KASHARCARUNVAN = car
+                        Return h
+                    End Function
+        Dim f = Fis(3, Carli(1, 100, "C1"), Carli(2, 30, "C2"), Carli(1, 5, ""))
+        Dim r = Kaydet(f).Single()
+        Assert.Equal({"1", "1", "1"}, {CStr(r.RefNo), CStr(r.MuhRefNo), CStr(r.CarRefNo)})
+        ' Every line of the box takes the box's ledger account, not only the one that looked it up.
+        Assert.Equal({"1 100 01 1 100", "1 320 01 2 100", "2 100 01 2 30", "2 320 01 1 30", "3 100 01 1 5", "3 320 01 2 5"},
+            Satirlar("SELECT MUHHARSIRANO, MUHHARMUHKOD, MUHHARBATIPI, MUHHARTUTAR FROM MUHHAR ORDER BY MUHHARSIRANO, MUHHARMUHKOD"))
+        ' Lines with an account give an account voucher in the opposite direction, linked by its own number; the cash voucher stores it.
+        Assert.Equal({"1 5 38 C1 K0005 30 100 1"}, Satirlar("SELECT CARFISREFNO, CARFISTIPI, CARFISKAYNAK, CARFISCARKOD, CARFISEVRAKNO1, CARFISBORCTOP, CARFISALACAKTOP, CARFISTOPREFNO FROM CARFIS"))
+        Assert.Equal({"1 C1 2 100 6", "2 C2 1 30 6"}, Satirlar("SELECT CARHARSIRANO, CARHARCARKOD, CARHARGCFLAG, CARHARTUTAR, CARHARKAYONC FROM CARHAR ORDER BY 1"))
+        Assert.Equal({"1"}, Satirlar("SELECT KASFISTOPCARREFNO FROM KASAFIS"))
+        Assert.Equal("0 100 -100", Satirlar("SELECT CARBORCTOP, CARALACAKTOP, CARBAKIYE FROM CARKART WHERE CARKOD='C1'").Single())
+
+        ' A re-save replaces the account voucher under its number.
+        f.KASAHARLIST = New List(Of ModelKasaGrup.KASAHAR) From {Carli(1, 40, "C2")}
+        Assert.Equal(1, Kaydet(f).Single().CarRefNo)
+        Assert.Equal({"1 C2 2 40"}, Satirlar("SELECT CARHARREFNO, CARHARCARKOD, CARHARGCFLAG, CARHARTUTAR FROM CARHAR"))
+        Assert.Equal("0 0 0", Satirlar("SELECT CARBORCTOP, CARALACAKTOP, CARBAKIYE FROM CARKART WHERE CARKOD='C1'").Single())
     End Sub
 
     <Fact>
@@ -166,6 +225,9 @@ Public Class ManageKasaTests
             Satirlar("SELECT KASHARREFNO, KASHARSIRANO, KASHARKASKOD, KASHARGCFLAG, KASHARTUTAR, KASHARISTIPNO, KASHARISTIPKOD, KASHARCARKOD, KASHAREVRAKNO, KASHARACIKLAMA, KASHARDOVKOD, KASHARDOVTUTAR, KASHARNETTUTAR, KASHARVADETAR FROM KASAHAR ORDER BY KASHARSIRANO"))
         ' The counter is moved through the instance overload, which adds one more.
         Assert.Equal(3, CInt(db.Deger("SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL=38")))
+        ' The boxes written are refreshed.
+        Assert.Equal("0 300 -300", Bakiye("K1"))
+        Assert.Equal("0 200 -200", Bakiye("K2"))
 
         ' The invoice's own cash voucher number is reused and the counter left alone; a document number is still used up.
         fatura.FATFISKASREFNO = 40
@@ -184,8 +246,8 @@ Public Class ManageKasaTests
         Hazirla()
         db.Ekle("BANFISTIP", "BANFTNO, BANFTKASFTNO, BANFTCARFTNO", 3, 1, 5)
         db.Ekle(db.Master & "..BANGENFISTIP", "BANGENFTNO, BANGENFTKOD", 3, "BNK")
-        ' The document number is taken from the cash series named by the bank type's account voucher type.
-        db.Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 38, 5, "KB", 1, 3)
+        ' The document number is taken from the cash series named by the bank type's cash voucher type.
+        db.Ekle("EVRAKNO", "EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRNO, EVRHANEBOY", 38, 1, "KB", 1, 3)
         db.Yaz("UPDATE KASAKART SET KASBORCTOP=@0, KASBAKIYE=@0", 999)
         Dim banka As New ModelBankaGrup.BANKAFIS With {.BANFISTAR = #4/2/2024#, .BANFISTIPI = 3, .BANFISGCFLAG = 2, .BANFISEVRAKNO1 = "B-1", .BANFISEVRAKNO3 = "E3",
             .BANKAHAREKET = New List(Of ModelBankaGrup.BANKAHAR) From {
@@ -204,6 +266,10 @@ Public Class ManageKasaTests
         Assert.Equal({"1 1 K1 2 300 30 3 BNK,NAKIT EVRAK İLE 3.4 1", "1 2 K1 1 120 0 0 BNK, EVRAK İLE 5.4 1", "3 1 K2 1 50 0 3 BNK, EVRAK İLE 4.4 1"},
             Satirlar("SELECT KASHARREFNO, KASHARSIRANO, KASHARKASKOD, KASHARGCFLAG, KASHARTUTAR, KASHARDOVTUTAR, KASHARISTIPNO, KASHARACIKLAMA, KASHARTAR, KASHARTOPREFNO FROM KASAHAR ORDER BY 1, 2"))
         Assert.Equal(5, CInt(db.Deger("SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL=38")))
+        ' The boxes written are refreshed; the others keep their balance.
+        Assert.Equal("120 300 -180", Bakiye("K1"))
+        Assert.Equal("50 0 50", Bakiye("K2"))
+        Assert.Equal("999 0 999", Bakiye("K3"))
 
         ' The link number removes them together and refreshes the cards.
         m.DeleteKasaTopRefFis(77, True)

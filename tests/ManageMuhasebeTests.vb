@@ -69,6 +69,9 @@ Public Class ManageMuhasebeTests
         ' The counter is set through the instance overload, which adds one more.
         Assert.Equal(3, CInt(db.Deger("SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL=4")))
         Assert.Equal({"1"}, Kodlar("SELECT SIRLOGKYTREFNO FROM SIRKETLOG WHERE SIRLOGMODUL=4 AND SIRLOGKYTTIPI=3"))
+        ' Each account the lines touch gets its balance, with its parent levels.
+        Dim mizan = Function() db.Oku("SELECT MUHKOD, MUHRAKTIP, MUHBORC, MUHALACAK FROM MUHMIZDEGER ORDER BY 1, 2").AsEnumerable().Select(Function(r) $"{r(0)}:{r(1)}:{CInt(r(2))}:{CInt(r(3))}").ToArray()
+        Assert.Equal({"120:1:100:0", "120 01:1:100:0", "391:1:0:60", "391 01:1:0:60", "600:1:0:40", "600 01:1:0:40", "900:1:0:0"}, mizan())
 
         ' A given reference and document number rewrite the voucher in full.
         fis.MUHFISREFNO = 1 : fis.MUHFISNO = "EL-7"
@@ -79,9 +82,12 @@ Public Class ManageMuhasebeTests
         Assert.Equal(2, db.Oku("SELECT * FROM MUHHAR").Rows.Count)
         Assert.Equal(6, CInt(db.Deger("SELECT EVRNO FROM EVRAKNO")))
         Assert.Equal(30D, CDec(db.Deger("SELECT MUHFISALACAKTOP FROM MUHFIS")))
+        ' The accounts of the old lines are refreshed too.
+        Assert.Equal({"120:1:30:0", "120 01:1:30:0", "600:1:0:30", "600 01:1:0:30"}, mizan())
 
         m.DeleteMuhasebeFis(1)
         Assert.Equal(0, db.Oku("SELECT * FROM MUHFIS").Rows.Count + db.Oku("SELECT * FROM MUHHAR").Rows.Count)
+        Assert.Empty(mizan())
     End Sub
 
     <Fact>

@@ -71,6 +71,7 @@ Namespace Data.Eta.Manage
                     Command.Parameters.Clear()
 
                     If HesapKartExist Then
+                        DeleteBankaHesap(BanHesKod, False)
                     End If
                     InsertBankaHesap(BH)
                     G.SetSirketLog(Moduller.Banka, KulKod, 0, BanHesKod, SirlogKytTipi.Kart, SirlogKonu.Kart)
@@ -367,6 +368,8 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                     Dim HarToplamDovAlacak As Decimal = 0
 
                     Dim BanFisKarHar As New List(Of BANKAHAR)
+                    Dim MuhM As New ManageMuhasebe(Command, MasterName, KulKod)
+                    Dim MuhHarList As New List(Of ModelMuhasebeGrup.MUHHAR)
 
                     For Each BHar As BANKAHAR In BFis.BANKAHAREKET
 
@@ -403,6 +406,24 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                             End If
 
                             BanFisKarHar.Add(BHar)
+
+                            ' As for cash: a line with a counter ledger code gives two ledger lines
+                            ' of its amount, the account's ledger code in the line's direction and
+                            ' the counter code in the opposite one.
+                            If MuhFtAktarim = True And BHar.BANHARKARMUHKOD <> "" Then
+                                Command.CommandText = "SELECT ISNULL((SELECT TOP 1 BANHESMUHKODU FROM " & Islemler.SirketName & "..BANKHESAP WITH(NOLOCK) WHERE BANHESKOD=@BanHesKod),'')"
+                                Command.Parameters.Clear()
+                                Command.Parameters.AddWithValue("@BanHesKod", BHar.BANHARHESKOD)
+                                Dim HesMuhKod As String = Command.ExecuteScalar().ToString()
+                                Command.Parameters.Clear()
+                                Dim BelgeTur As String = MuhM.BelgeTur(BHar.BANHARISTIPNO, BFis.BANFISTIPI, Moduller.Banka)
+                                For Each Yon As Integer In {BHar.BANHARGCFLAG, If(BHar.BANHARGCFLAG = 1, 2, 1)}
+                                    MuhHarList.Add(New ModelMuhasebeGrup.MUHHAR With {.MUHHARBATIPI = Yon, .MUHHARMUHKOD = If(Yon = BHar.BANHARGCFLAG, HesMuhKod, BHar.BANHARKARMUHKOD),
+                                        .MUHHARCINSI = FisTip.BANFTMUHFTNO, .MUHHARSIRANO = BHar.BANHARSIRANO, .MUHHARMASMER = BHar.BANHARMASMER, .MUHHAREVRAKNO = BHar.BANHAREVRAKNO,
+                                        .MUHHAREVRAKTAR = BFis.BANFISTAR, .MUHHARNO = BanFisEvrakNo, .MUHHARACIKLAMA = BHar.BANHARACIKLAMA, .MUHHAROZELKOD = BHar.BANHAROZKOD,
+                                        .MUHHARTUTAR = If(BHar.BANHARBORC > 0, BHar.BANHARBORC, BHar.BANHARALACAK), .MUHHARBELTUR = BelgeTur})
+                                Next
+                            End If
                         End If
                     Next
                     InsertBankaHareket(BanFisKarHar)
@@ -541,9 +562,27 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                         BanFisTopKasRefNo = KSR.BankaToKasa(BFis).RefNo
                     End If
 
+                    ' The ledger voucher is written under the number given, or a new one, and
+                    ' its number is stored on the bank voucher and its lines below.
+                    If MuhHarList.Count <> 0 Then
+                        BanFisMuhRefNo = MuhM.InsertMuhasebeFis(New List(Of ModelMuhasebeGrup.MUHFIS) From {New ModelMuhasebeGrup.MUHFIS With {
+                            .MUHFISREFNO = BanFisMuhRefNo, .MUHFISCINSI = FisTip.BANFTMUHFTNO, .MUHFISKAYNAK = Moduller.Banka, .MUHFISTAR = BFis.BANFISTAR,
+                            .MUHFISBELTUR = MuhM.BelgeTur(0, BFis.BANFISTIPI, Moduller.Banka), .MUHFISMASMER = BFis.BANFISMASMER, .MUHFISSEVNO = BFis.BANFISSEVNO,
+                            .MUHFISOZELKOD1 = BFis.BANFISOZKOD1, .MUHFISOZELKOD2 = BFis.BANFISOZKOD2, .MUHFISOZELKOD3 = BFis.BANFISOZKOD3,
+                            .MUHFISSAAT = Now.ToString("HH:mm"), .MUHHARLIST = MuhHarList}})(0).RefNo
+                    End If
+
                     Command.CommandText = "SELECT BANHARHESKOD FROM " & Islemler.SirketName & "..BANKAHAR WITH(NOLOCK) WHERE BANHARREFNO='" & BanFisRefNo & "' GROUP BY BANHARHESKOD"
                     DaHesap.SelectCommand = Command
                     DaHesap.Fill(DtHesap)
+                    ' A transfer's mirrored voucher moves the counter account, so its accounts are
+                    ' refreshed too.
+                    If BANFISKARTBANKA = 1 Then
+                        Command.CommandText = "SELECT BANHARHESKOD FROM " & Islemler.SirketName & "..BANKAHAR WITH(NOLOCK) WHERE BANHARREFNO=@KarRefNo GROUP BY BANHARHESKOD"
+                        Command.Parameters.AddWithValue("@KarRefNo", KarBanFisRefNo)
+                        DaHesap.Fill(DtHesap)
+                        Command.Parameters.Clear()
+                    End If
 
                     Command.CommandText = "update " & Islemler.SirketName & "..BANKAFIS SET BANFISTOPCARREFNO='" & BanFisTopCarRefNo & "',BANFISTOPKASREFNO='" & BanFisTopKasRefNo & "',BANFISMUHREFNO='" & BanFisMuhRefNo & "' WHERE BANFISREFNO='" & BanFisRefNo & "'"
                     Command.ExecuteNonQuery()
@@ -611,6 +650,14 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
 
 
                 DeleteBankaHar(BanFisRefNo)
+                ' A transfer's mirrored voucher goes with it, and its accounts are refreshed.
+                If KarRefNo <> 0 Then
+                    Command.CommandText = "DELETE FROM " & Islemler.SirketName & "..BANKAFIS WHERE BANFISREFNO=@KarRefNo"
+                    Command.Parameters.AddWithValue("@KarRefNo", KarRefNo)
+                    Command.ExecuteNonQuery()
+                    Command.Parameters.Clear()
+                    DeleteBankaHar(KarRefNo)
+                End If
             Catch e As Exception
                 Throw e
             End Try
@@ -719,6 +766,10 @@ VALUES(
 '" & FFTDOVKOD & "','" & FFTDOVTUR & "','" & con.DecimalToSting(FFTDOVTUTAR) & "','" & con.DateToSting(Fatura.FATFISTAR) & "',
 '" & con.DateToSting(FFTVADETAR) & "')"
                         Command.ExecuteNonQuery()
+                    Next
+                    Dim M As New Mizan(Command)
+                    For Each Kod As String In DrTable.AsEnumerable().Select(Function(r) r("BANHESKOD").ToString).Distinct()
+                        M.Banka(Kod)
                     Next
                     Return New IResult With {.RefNo = EtaRefNo,
                                               .CarRefNo = 0,

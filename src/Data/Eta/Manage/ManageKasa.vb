@@ -51,8 +51,36 @@ Namespace Data.Eta.Manage
                 Command.Parameters.AddWithValue("@P" & i, If(Values(i) Is Nothing, "", CStr(Values(i))))
             Next
         End Sub
+        ''' <summary>
+        ''' Saves each card as a replace: the row with the same code is removed, the card is written,
+        ''' logged and its balance refreshed from its movements.
+        ''' </summary>
         Public Sub InsertKasa(ByVal _Kasa As List(Of KASAKART))
             Try
+                Dim GenelManage As New Genel(Command)
+                Dim MizManage As New Mizan(Command)
+                Genel.GetLockTable(Moduller.Kasa, Command)
+                For Each Kart As KASAKART In _Kasa
+                    DeleteKasa(Kart.KASKOD, False)
+                    Command.CommandText = "INSERT INTO " + Islemler.SirketName + "..KASAKART(KASKOD,KASADI,KASADI2,KASADI3,KASYETKILI,KASYETKILI2,KASYETKILI3," & vbNewLine &
+                        "KASOZKOD1,KASOZKOD2,KASOZKOD3,KASOZKOD4,KASOZKOD5,KASDOVKOD,KASDOVTUR,KASACIK1,KASACIK2,KASACIK3,KASACIK4,KASACIK5,KASMUHKODU," & vbNewLine &
+                        "KASENAZTUT,KASENFAZLATUT,KASCALFLAG,KASTERSBAK,KASTARKONT,KASSONTAHTAR,KASSONTEDTAR,KASONAYTAR,KASBORCTOP,KASALACAKTOP,KASBAKIYE," & vbNewLine &
+                        "KASSEVNO,KASOZELBORCTOP,KASOZELALACAKTOP,KASOZELBAKIYE) " & vbNewLine &
+                        "VALUES(@P0,@P1,@P2,@P3,@P4,@P5,@P6,@P7,@P8,@P9,@P10,@P11,@P12,@P13,@P14,@P15,@P16,@P17,@P18,@P19," & vbNewLine &
+                        "@P20,@P21,@P22,@P23,@P24,@P25,@P26,@P27,@P28,@P29,@P30,@P31,@P32,@P33,@P34)"
+                    SetValueParameters(Kart.KASKOD, Kart.KASADI, Kart.KASADI2, Kart.KASADI3, Kart.KASYETKILI, Kart.KASYETKILI2, Kart.KASYETKILI3,
+                        Kart.KASOZKOD1, Kart.KASOZKOD2, Kart.KASOZKOD3, Kart.KASOZKOD4, Kart.KASOZKOD5, Kart.KASDOVKOD, Kart.KASDOVTUR,
+                        Kart.KASACIK1, Kart.KASACIK2, Kart.KASACIK3, Kart.KASACIK4, Kart.KASACIK5, Kart.KASMUHKODU,
+                        Con.DecimalToSting(Kart.KASENAZTUT), Con.DecimalToSting(Kart.KASENFAZLATUT), Kart.KASCALFLAG, Kart.KASTERSBAK, Kart.KASTARKONT,
+                        Con.DateToSting(Kart.KASSONTAHTAR), Con.DateToSting(Kart.KASSONTEDTAR), Con.DateToSting(Kart.KASONAYTAR),
+                        Con.DecimalToSting(Kart.KASBORCTOP), Con.DecimalToSting(Kart.KASALACAKTOP), Con.DecimalToSting(Kart.KASBAKIYE), Kart.KASSEVNO,
+                        Con.DecimalToSting(Kart.KASOZELBORCTOP), Con.DecimalToSting(Kart.KASOZELALACAKTOP), Con.DecimalToSting(Kart.KASOZELBAKIYE))
+                    Command.ExecuteNonQuery()
+                    Command.Parameters.Clear()
+                    GenelManage.SetSirketLog(Moduller.Kasa, KulKod, 0, Kart.KASKOD, SirlogKytTipi.Kart, SirlogKonu.Kart)
+                    MizManage.Kasa(Kart.KASKOD)
+                Next
+                Genel.SetLockTable(Moduller.Kasa, Command)
             Catch x As Exception
 
             End Try
@@ -169,9 +197,10 @@ Namespace Data.Eta.Manage
                         da.Fill(dtKasTop)
 
                         ' KartHareketKontrol is False, so nothing is refreshed per deletion. All
-                        ' balances are refreshed once after the loop.
+                        ' balances are refreshed once after the loop; the paired voucher's boxes,
+                        ' which the old lines do not name, are refreshed as it is removed.
                         DeleteKasaFis(KasaRefNo, False)
-                        If KarsiHarekeEtsin = 1 Then DeleteKasaFis(KasaKarRefNo, False)
+                        If KarsiHarekeEtsin = 1 Then DeleteKasaFis(KasaKarRefNo, True)
                     End If
 
                     Dim Sira As Integer = 1,
@@ -186,7 +215,7 @@ Namespace Data.Eta.Manage
                     ' total of 110 and a credit total of 40. An empty list leaves all totals at 0.
                     If fs.KASAHARLIST.Count = 0 Then
                     Else
-                        Dim DegisenIk As Integer = 0, OncekiKasKod As String = ""
+                        Dim DegisenIk As Integer = 0, OncekiKasKod As String = "", OncekiMuhKod As String = ""
                         For Each Har As KASAHAR In fs.KASAHARLIST
                             If Har.KASHARGCFLAG = 1 Then
                                 BorcTop += Har.KASHARTUTAR
@@ -226,8 +255,8 @@ Namespace Data.Eta.Manage
 
                                     ' The ledger code is looked up only when the cash code differs
                                     ' from the last one looked up and the line has none of its
-                                    ' own. A later line with the same cash code is not looked up
-                                    ' again.
+                                    ' own. A later line with the same cash code takes the code
+                                    ' found for it.
                                     If Har.KASHARKASKOD <> OncekiKasKod And Har.KASHARKASMUHKOD = "" Then
                                         OncekiKasKod = Har.KASHARKASKOD
                                         ' ISNULL makes the query return '' when the card is
@@ -239,11 +268,13 @@ Namespace Data.Eta.Manage
                                         Command.Parameters.Clear()
                                         Command.Parameters.AddWithValue("@KASKOD", If(OncekiKasKod, ""))
                                         Har.KASHARKASMUHKOD = Command.ExecuteScalar().ToString()
+                                        OncekiMuhKod = Har.KASHARKASMUHKOD
                                         Command.Parameters.Clear()
 
                                         ' Exit Function here returns Nothing to the caller.
                                         If Not ControlsManage.Muhasebe(Har.KASHARKASMUHKOD) Then Exit Function
                                     End If
+                                    If Har.KASHARKASMUHKOD = "" Then Har.KASHARKASMUHKOD = OncekiMuhKod
 
                                     Dim BelgeTur As String = ""
                                     BelgeTur = MuhOtoMas.BelgeTur(Har.KASHARISTIPNO, ParamKasaGen.KASGENFTNO, Moduller.Kasa)
@@ -298,6 +329,18 @@ Namespace Data.Eta.Manage
 
                                 End If
                                 If KasaCariEkle = 1 And ParamKasaCarFtNo <> 0 And Islemler.Config(0).MdlCari = True Then
+                                    ' A line with an account code gives one account line in the
+                                    ' opposite direction. The account number is reserved as the
+                                    ' ledger number is; on update, the stored number is reused.
+                                    If Har.KASHARCARKOD <> "" Then
+                                        If CarRefNo = 0 Then CarRefNo = Genel.GetEtaRefNo(Moduller.Cari, Command)
+                                        CarHarList.Add(New ModelCariGrup.CARHAR With {
+                                                .CARHARCARKOD = Har.KASHARCARKOD, .CARHARCARUNVAN = Har.KASHARCARUNVAN, .CARHARGCFLAG = If(Har.KASHARGCFLAG = 1, 2, 1),
+                                                .CARHARTUTAR = Har.KASHARTUTAR, .CARHARDOVKOD = Har.KASHARDOVKOD, .CARHARDOVTUR = Har.KASHARDOVTUR, .CARHARDOVTUTAR = Har.KASHARDOVTUTAR,
+                                                .CARHARISTIPNO = Har.KASHARISTIPNO, .CARHARISTIPKOD = Har.KASHARISTIPKOD, .CARHAREVRAKNO = Har.KASHAREVRAKNO,
+                                                .CARHARACIKLAMA = Har.KASHARACIKLAMA, .CARHARVADETAR = Har.KASHARVADETAR, .CARHAROZKOD = Har.KASHAROZKOD,
+                                                .CARHARMASMER = Har.KASHARMASMER, .CARHARMUHKOD = Har.KASHARMUHKOD})
+                                    End If
                                 End If
 
                             End If
@@ -351,7 +394,17 @@ Namespace Data.Eta.Manage
                     fs.KASFISDOVALACAKTOP = DovAlacakTop
 
                     If KasaMuhEkle = 1 And ParamKasaMuhFtNo <> 0 Then MuhGeneList.Add(New ModelMuhasebeGrup.MUHFIS With {.MUHHARLIST = MuhHarList})
-                    If KasaCariEkle = 1 And ParamKasaCarFtNo <> 0 Then CarGeneList.Add(New ModelCariGrup.CARFIS With {.CARHARLIST = CarHarList})
+                    ' The account voucher takes its own number as its link number, which the
+                    ' cash header stores, so a re-save removes it through DeleteCariTopRefFis.
+                    If KasaCariEkle = 1 And ParamKasaCarFtNo <> 0 And CarHarList.Count <> 0 Then
+                        CarGeneList.Add(New ModelCariGrup.CARFIS With {.CARFISTAR = fs.KASFISTAR, .CARFISREFNO = CarRefNo, .CARFISTIPI = ParamKasaCarFtNo,
+                            .CARFISKAYNAK = fs.KASFISKAYNAK, .CARFISCARKOD = CarHarList(0).CARHARCARKOD, .CARFISCARUNVAN = CarHarList(0).CARHARCARUNVAN,
+                            .CARFISOZKOD1 = fs.KASFISOZKOD1, .CARFISOZKOD2 = fs.KASFISOZKOD2, .CARFISOZKOD3 = fs.KASFISOZKOD3, .CARFISEVRAKNO1 = fs.KASFISEVRAKNO1,
+                            .CARFISDOVKOD = fs.KASFISDOVKOD, .CARFISDOVTUR = fs.KASFISDOVTUR, .CARFISMASMER = fs.KASFISMASMER, .CARFISSEVNO = fs.KASFISSEVNO,
+                            .CARFISTOPREFNO = CarRefNo, .CARHARLIST = CarHarList})
+                        CarRefNo = CarOtoMas.InsertCariFis(CarGeneList)(0).RefNo
+                    End If
+                    fs.KASFISTOPCARREFNO = CarRefNo
 
 
                     Command.CommandText = "INSERT INTO " + Islemler.SirketName + "..KASAFIS(KASFISTAR,KASFISREFNO,KASFISTIPI,KASFISKAYONC,KASFISOZELFIS," & vbNewLine &
@@ -393,7 +446,38 @@ Namespace Data.Eta.Manage
                     ' The number must be set on fs before the lines are inserted, because every
                     ' line takes its voucher number from fs.
                     fs.KASFISREFNO = KasaRefNo
+                    fs.KASFISKARREFNO = KasaKarRefNo
                     InsertKasaHareket(fs)
+
+                    ' The paired voucher mirrors this one under KasaKarRefNo, as InsertBankaFis
+                    ' mirrors a transfer: box and counter box swapped, totals crossed, directions
+                    ' flipped, each linked to the other. Its boxes join the balance refresh.
+                    If KarsiHarekeEtsin = 1 Then
+                        Dim FisOrtak As String = "KASFISTAR,KASFISTIPI,KASFISKAYONC,KASFISOZELFIS,KASFISKAYNAK,KASFISMUHREFNO,KASFISOZKOD1,KASFISOZKOD2,KASFISOZKOD3," &
+                            "KASFISACIKLAMA1,KASFISACIKLAMA2,KASFISACIKLAMA3,KASFISEVRAKNO1,KASFISEVRAKNO2,KASFISEVRAKNO3,KASFISDOVTAR,KASFISHAZKOD,KASFISHAZTAR,KASFISHAZNOT," &
+                            "KASFISKONTKOD,KASFISKONTTAR,KASFISKONTNOT,KASFISONAYKOD,KASFISONAYTAR,KASFISONAYNOT,KASFISMASMER,KASFISTOPCARREFNO,KASFISTOPREFNO,KASFISSEVNO," &
+                            "KASFISISYKOD,KASFISDOVKOD,KASFISDOVTUR,KASFISDOVKUR,KASFISKARTDOVTOP,KASFISTRNTAR,KASFISTRNREFNO,KASFISTRNTIPI"
+                        Dim HarOrtak As String = "KASHARTAR,KASHARTIPI,KASHARKAYONC,KASHAROZELFIS,KASHARKAYNAK,KASHARMUHREFNO,KASHARSIRANO,KASHARISTIPNO,KASHARISTIPKOD," &
+                            "KASHARCARKOD,KASHARCARUNVAN,KASHARMUHKOD,KASHARMUHADI,KASHAREVRAKNO,KASHARACIKLAMA,KASHARTUTAR,KASHARDOVKOD,KASHARDOVTUR,KASHARDOVTUTAR," &
+                            "KASHARDOVKOD2,KASHARDOVTUR2,KASHARDOVTUTAR2,KASHAROZKOD,KASHARACIKLAMA1,KASHARACIKLAMA2,KASHARACIKLAMA3,KASHARMASMER,KASHARMAKKDVYUZ," &
+                            "KASHARMAKKDVTUTAR,KASHARMAKKDVMUHKOD,KASHARMAKSTPYUZ,KASHARMAKSTPTUTAR,KASHARMAKSTPMUHKOD,KASHARMAKFONYUZ,KASHARMAKFONTUTAR,KASHARMAKFONMUHKOD," &
+                            "KASHARTOPCARREFNO,KASHARTOPREFNO,KASHARNETTUTAR,KASHAREKCHAR1,KASHAREKCHAR2,KASHAREKINT1,KASHAREKINT2,KASHAREKDATE1,KASHAREKDATE2,KASHAREKTUT1," &
+                            "KASHAREKTUT2,KASHAREKMIK1,KASHAREKMIK2,KASHAREKDOVTUT1,KASHAREKDOVTUT2,KASHAREKORAN1,KASHAREKORAN2,KASHARDOVKUR,KASHARDOVKUR2,KASHARVADETAR," &
+                            "KASHARODEREFNO,KASHARODESIRANO,KASHARDISTIP,KASHARDISKOD"
+                        Command.CommandText = "INSERT INTO " + Islemler.SirketName + "..KASAFIS(KASFISREFNO,KASFISKARREFNO,KASFISGCFLAG,KASFISKASKOD,KASFISKASADI,KASFISKASKARSIKOD," &
+                            "KASFISKASKARSIADI,KASFISBORCTOP,KASFISALACAKTOP,KASFISDOVBORCTOP,KASFISDOVALACAKTOP," & FisOrtak & ")" & vbNewLine &
+                            "SELECT @P0,KASFISREFNO,CASE WHEN KASFISGCFLAG=1 THEN 2 ELSE 1 END,KASFISKASKARSIKOD,KASFISKASKARSIADI,KASFISKASKOD,KASFISKASADI," &
+                            "KASFISALACAKTOP,KASFISBORCTOP,KASFISDOVALACAKTOP,KASFISDOVBORCTOP," & FisOrtak & " FROM " + Islemler.SirketName + "..KASAFIS WHERE KASFISREFNO=@P1" & vbNewLine &
+                            "INSERT INTO " + Islemler.SirketName + "..KASAHAR(KASHARREFNO,KASHARKARREFNO,KASHARGCFLAG,KASHARKASKOD,KASHARKASADI,KASHARKASKARSIKOD,KASHARKASKARSIADI," & HarOrtak & ")" & vbNewLine &
+                            "SELECT @P0,KASHARREFNO,CASE WHEN KASHARGCFLAG=1 THEN 2 ELSE 1 END,KASHARKASKARSIKOD,KASHARKASKARSIADI,KASHARKASKOD,KASHARKASADI," & HarOrtak &
+                            " FROM " + Islemler.SirketName + "..KASAHAR WHERE KASHARREFNO=@P1"
+                        SetValueParameters(KasaKarRefNo, KasaRefNo)
+                        Command.ExecuteNonQuery()
+                        Command.CommandText = "select KASHARKASKOD from " + Islemler.SirketName + "..KASAHAR WITH(NOLOCK) WHERE KASHARREFNO=@P0 GROUP BY KASHARKASKOD"
+                        da.SelectCommand = Command
+                        da.Fill(dtKasTop)
+                        Command.Parameters.Clear()
+                    End If
 
                     ' Adds the cash codes of the new lines so the final refresh covers them too.
                     Command.CommandText = "select KASHARKASKOD from " + Islemler.SirketName + "..KASAHAR WITH(NOLOCK) WHERE KASHARREFNO='" & KasaRefNo & "' GROUP BY KASHARKASKOD"
@@ -744,6 +828,11 @@ Namespace Data.Eta.Manage
 
                     Next
 
+                    Dim MizManage As New Mizan(Command)
+                    For Each Kod As String In Toplam.AsEnumerable().Select(Function(r) r("KASKOD").ToString).Distinct()
+                        MizManage.Kasa(Kod)
+                    Next
+
                     ' Nothing is posted to the ledger or account modules, so those numbers are 0.
                     Return New IResult With {.RefNo = KasaRefNo, .KarRefNo = 0, .MuhRefNo = 0, .CarRefNo = 0, .EvrakNo = EvrakNo}
 
@@ -765,7 +854,7 @@ Namespace Data.Eta.Manage
 
                 ' KasaRefNo is a String holding a number. At the counter update, VB turns the
                 ' string into a number before adding, so "700" + 1 gives 701, not "7001".
-                Dim KasaRefNo As String = 0, Fis As New Genel(Command), EvrakNo As String = ""
+                Dim KasaRefNo As String = 0, Fis As New Genel(Command), EvrakNo As String = "", MizManage As New Mizan(Command)
 
                 Dim ParamFisMan As New ManageFisTip(Command, Banka.BANFISTIPI, Moduller.Banka, MasterName)
 
@@ -774,7 +863,7 @@ Namespace Data.Eta.Manage
 
                 ' One document number is fetched and shared by every voucher produced from this
                 ' bank voucher.
-                EvrakNo = Fis.GetEtaEvrakNo(Moduller.Kasa, ParamFat.BANFTCARFTNO)
+                EvrakNo = Fis.GetEtaEvrakNo(Moduller.Kasa, ParamFat.BANFTKASFTNO)
 
                 For Each FB As IGrouping(Of String, ModelBankaGrup.BANKAHAR) In ToplamBankaHareket
                     ' This collects every line with this card code, including lines that did not
@@ -894,6 +983,7 @@ Namespace Data.Eta.Manage
                     ' The counter is moved past this voucher before the next group reserves its
                     ' number at the top of the loop.
                     Fis.SetEtaRefNo(Moduller.Kasa, KasaRefNo + 1)
+                    MizManage.Kasa(FB.Key)
                 Next
 
                 ' RefNo is the first voucher's number, which is also the shared top number. If no

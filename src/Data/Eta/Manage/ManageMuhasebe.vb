@@ -386,6 +386,11 @@ VALUES(@MUHKOD,@MUHADI1,@MUHADI2,@MUHADI3,@MUHMASMER,
                     ' Parameters from the last line would clash with the header insert.
                     If Command.Parameters.Count <> 0 Then Command.Parameters.Clear()
 
+                    ' Each account the lines name is refreshed once, with its parent levels.
+                    For Each MuhKod As String In MuhFis.MUHHARLIST.Select(Function(x) x.MUHHARMUHKOD).Distinct()
+                        Mizan.Muhasebe(MuhKod)
+                    Next
+
                     Command.CommandText = "
 INSERT INTO " & Islemler.SirketName & "..MUHFIS(
 /*1*/ MUHFISTAR,MUHFISNO,MUHFISCINSI,
@@ -590,6 +595,7 @@ SELECT ISNULL(@BELGETUR,'') AS BELGETUR"
 
                 For i As Integer = 0 To DT.Rows.Count - 1
                     Dim _MuhKod As String = DT(i)(0).ToString.Trim
+                    Mizan.Muhasebe(_MuhKod)
                 Next
             Catch ex As Exception
                 Throw
