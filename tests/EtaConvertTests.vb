@@ -90,8 +90,8 @@ Public Class EtaConvertTests
         db.Ekle("KASAHAR", har, 9, #7/2/2024#, 4, 1, 0, 3, "K-9", "", "", 1, 20)
         db.Ekle("KASAHAR", har, 9, #7/2/2024#, 4, 1, 0, 3, "K-9", "C2", "İki", 2, 5)
         Assert.Equal(9, New EtaConvert.Kasa(db.Command, db.Sirket, 9, db.Sirket, 0, True, True).Cari())
-        ' The header takes the first line's account; each line with an account gives a line in the other direction.
-        Assert.Equal({"1 6 38 C1 Bir K-9 K-9 120 0 1"}, Satirlar("SELECT CARFISREFNO, CARFISTIPI, CARFISKAYNAK, CARFISCARKOD, CARFISCARUNVAN, CARFISEVRAKNO1, CARFISEVRAKNO2, CARFISBORCTOP, CARFISALACAKTOP, CARFISTOPREFNO FROM CARFIS"))
+        ' The header takes the first line's account; each line with an account gives a line in the other direction, and the header totals are theirs.
+        Assert.Equal({"1 6 38 C1 Bir K-9 K-9 5 100 1"}, Satirlar("SELECT CARFISREFNO, CARFISTIPI, CARFISKAYNAK, CARFISCARKOD, CARFISCARUNVAN, CARFISEVRAKNO1, CARFISEVRAKNO2, CARFISBORCTOP, CARFISALACAKTOP, CARFISTOPREFNO FROM CARFIS"))
         Assert.Equal({"1 6 38 C1 2 100 100 0 1 1", "1 6 38 C2 1 5 5 0 1 1"},
                      Satirlar("SELECT CARHARREFNO, CARHARTIPI, CARHARKAYNAK, CARHARCARKOD, CARHARGCFLAG, CARHARTUTAR, CARHARODENEN, CARHARKALAN, CARHARODENDI, CARHARTOPREFNO FROM CARHAR ORDER BY CARHARCARKOD"))
         Assert.Equal({"1", "1", "1", "1"}, Satirlar("SELECT KASFISTOPCARREFNO FROM KASAFIS UNION ALL SELECT KASHARTOPCARREFNO FROM KASAHAR"))
@@ -111,8 +111,8 @@ Public Class EtaConvertTests
         db.Ekle("BANKAHAR", har, 4, #8/5/2024#, 3, 2, 0, 5, "B-4", 2, "K1", "Kasa", 2, 50, 0)
         db.Ekle("BANKAHAR", har, 4, #8/5/2024#, 3, 2, 0, 5, "B-4", 1, "C1", "Bir", 1, 300, 30)
         Assert.Equal(4, New EtaConvert.Banka(db.Command, db.Sirket, 4, db.Sirket, 0, True, True).Cari())
-        ' Flag 1 on the bank voucher leaves the debit total out; the single account line is reversed and paid in full.
-        Assert.Equal({"1 5 2 39 C1 Bir B-4 B-4 0 50 1"}, Satirlar("SELECT CARFISREFNO, CARFISTIPI, CARFISKAYONC, CARFISKAYNAK, CARFISCARKOD, CARFISCARUNVAN, CARFISEVRAKNO1, CARFISEVRAKNO2, CARFISBORCTOP, CARFISALACAKTOP, CARFISTOPREFNO FROM CARFIS"))
+        ' The single account line is reversed and paid in full; the header totals are its own, currency too.
+        Assert.Equal({"1 5 2 39 C1 Bir B-4 B-4 0 300 0 30 1"}, Satirlar("SELECT CARFISREFNO, CARFISTIPI, CARFISKAYONC, CARFISKAYNAK, CARFISCARKOD, CARFISCARUNVAN, CARFISEVRAKNO1, CARFISEVRAKNO2, CARFISBORCTOP, CARFISALACAKTOP, CARFISDOVBORCTOP, CARFISDOVALACAKTOP, CARFISTOPREFNO FROM CARFIS"))
         Assert.Equal({"1 1 5 39 C1 2 300 30 300 0 1 1 2024-08-05"},
                      Satirlar("SELECT CARHARREFNO, CARHARSIRANO, CARHARTIPI, CARHARKAYNAK, CARHARCARKOD, CARHARGCFLAG, CARHARTUTAR, CARHARDOVTUTAR, CARHARODENEN, CARHARKALAN, CARHARODENDI, CARHARTOPREFNO, CARHARTAR FROM CARHAR"))
         Assert.Equal({"1", "1", "1"}, Satirlar("SELECT BANFISTOPCARREFNO FROM BANKAFIS UNION ALL SELECT BANHARTOPCARREFNO FROM BANKAHAR"))

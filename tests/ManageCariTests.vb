@@ -140,8 +140,8 @@ Public Class ManageCariTests
         Dim f = db.Oku("SELECT * FROM CARFIS").Rows
         Assert.Equal(1, f.Count)
         Assert.Equal({"1", "5", "4", "39", "C1", "B-1", "B-1", "E3", "Ödeme", "1"}, {"CARFISREFNO", "CARFISTIPI", "CARFISKAYONC", "CARFISKAYNAK", "CARFISCARKOD", "CARFISEVRAKNO1", "CARFISEVRAKNO2", "CARFISEVRAKNO3", "CARFISACIKLAMA1", "CARFISTOPREFNO"}.Select(Function(c) CStr(f(0)(c))))
-        ' As in Convert.Banka.Cari, a bank voucher with flag 2 keeps the bank debit total (15) and drops its credit total (260).
-        Assert.Equal({15D, 0D}, {CDec(f(0)("CARFISBORCTOP")), CDec(f(0)("CARFISALACAKTOP"))})
+        ' The header totals are the line's: the bank credit of 200 (20 in currency) is the account's debit.
+        Assert.Equal({200D, 0D, 20D, 0D}, {"CARFISBORCTOP", "CARFISALACAKTOP", "CARFISDOVBORCTOP", "CARFISDOVALACAKTOP"}.Select(Function(c) CDec(f(0)(c))))
         Dim h = db.Oku("SELECT * FROM CARHAR").Rows
         Assert.Equal(1, h.Count)
         Assert.Equal({"1", "5", "39", "C1", "Bir", "1", "4", "HAVALE", "D-9", "Hav", "1", "1", "1", "2024-04-05"}, {"CARHARREFNO", "CARHARTIPI", "CARHARKAYNAK", "CARHARCARKOD", "CARHARCARUNVAN", "CARHARSIRANO",

@@ -74,17 +74,18 @@ Public Class ManageFaturaTests
             New FATFISTOPLAM With {.FFTKONU = 2001, .FFTBASLIK = "Nakit", .FFTTAMSAYI2 = 2, .FFTKARTKOD = "K1", .FFTTUTAR = 100},
             New FATFISTOPLAM With {.FFTKONU = 2002, .FFTBASLIK = "Havale", .FFTTAMSAYI2 = 6, .FFTKARTKOD = "B1", .FFTTUTAR = 126, .FFTVADETAR = #7/1/2024#}}, New FATFIS With {.FATFISREFNO = 1})
 
-        Assert.Equal({"1:F0041:1:1:1:1:1", "2:X-9:0:2:2:0:0"}, Kaydet(f1, f2))
+        ' The second invoice's line makes no ledger pair, so it keeps no ledger number.
+        Assert.Equal({"1:F0041:1:1:1:1:1", "2:X-9:0:2:0:0:0"}, Kaydet(f1, f2))
         ' Header totals come from the lines: base 280, VAT 46, total 326; type, flag, order and source from the type.
-        Assert.Equal({"1:F0041:8:2:1:3:280:46:326:1:1:1:1:1", "2:X-9:8:2:1:3:50:10:60:0:2:2:0:0"},
+        Assert.Equal({"1:F0041:8:2:1:3:280:46:326:1:1:1:1:1", "2:X-9:8:2:1:3:50:10:60:0:2:0:0:0"},
                      Satirlar("SELECT FATFISREFNO, FATFISEVRAKNO1, FATFISTIPI, FATFISGCFLAG, FATFISKAYONC, FATFISKAYNAK, FATFISKDVMATRAHI, FATFISKDVTUTARI, FATFISGENTOPLAM, FATFISSTKREFNO, FATFISCARREFNO, FATFISMUHREFNO, FATFISKASREFNO, FATFISBANREFNO FROM FATFIS ORDER BY 1"))
         Assert.Equal({"1:1:A:D1:8:2:C1", "1:2:B:D2:8:2:C1", "2:1:H1:D1:8:2:C1"}, Satirlar("SELECT FATHARREFNO, FATHARSIRANO, FATHARSTKKOD, FATHARDEPOKOD, FATHARTIPI, FATHARGCFLAG, FATHARCARKOD FROM FATHAR ORDER BY 1, 2"))
-        ' Discount slot 1; general discount 14 / (300 - 20) = 5 % (added twice); VAT per rate; currency after the line discount (20 - 10 %).
-        Assert.Equal({"1:1:20:20:0:0:", "1:31:14:280:5:0:", "1:31:14:280:5:0:", "1:101:36:180:0:20:", "1:102:10:100:0:10:", "1:201:18:0:0:0:EUR", "2:101:10:50:0:20:"},
+        ' Discount slot 1; general discount 14 / (300 - 20) = 5 %; VAT per rate; currency after the line discount (20 - 10 %).
+        Assert.Equal({"1:1:20:20:0:0:", "1:31:14:280:5:0:", "1:101:36:180:0:20:", "1:102:10:100:0:10:", "1:201:18:0:0:0:EUR", "2:101:10:50:0:20:"},
                      Satirlar("SELECT FFTREFNO, FFTKONU, FFTTUTAR, FFTMATRAH, FFTORAN, FFTKDVORAN, FFTDOVKOD FROM FATFISTOPLAM WHERE FFTKONU < 80 OR FFTKONU BETWEEN 100 AND 300 ORDER BY 1, 2"))
-        Assert.Equal({"1:24", "2:19"}, Satirlar("SELECT FFTREFNO, COUNT(*) FROM FATFISTOPLAM WHERE FFTEVRAKNO1 IN (@0, @1) AND FFTTIPI = 8 AND FFTGCFLAG = 2 GROUP BY FFTREFNO", "F0041", "X-9"))
-        ' Stock: the first invoice's stock lines, under the invoice's type number (8, not the stock type 51) and source 3.
-        Assert.Equal({"1:8:2:3:F0041:C1:D1"}, Satirlar("SELECT STKFISREFNO, STKFISTIPI, STKFISGCFLAG, STKFISKAYNAK, STKFISEVRAKNO1, STKFISCARKOD, STKFISANADEPO FROM STKFIS"))
+        Assert.Equal({"1:23", "2:19"}, Satirlar("SELECT FFTREFNO, COUNT(*) FROM FATFISTOPLAM WHERE FFTEVRAKNO1 IN (@0, @1) AND FFTTIPI = 8 AND FFTGCFLAG = 2 GROUP BY FFTREFNO", "F0041", "X-9"))
+        ' Stock: the first invoice's stock lines, under the invoice type's stock type (51) and source 3.
+        Assert.Equal({"1:51:2:3:F0041:C1:D1"}, Satirlar("SELECT STKFISREFNO, STKFISTIPI, STKFISGCFLAG, STKFISKAYNAK, STKFISEVRAKNO1, STKFISCARKOD, STKFISANADEPO FROM STKFIS"))
         Assert.Equal({"1:A:D1:5", "2:B:D2:2"}, Satirlar("SELECT STKHARSIRANO, STKHARSTKKOD, STKHARANADEPO, STKHARMIKTAR FROM STKHAR WHERE STKHARREFNO = 1 ORDER BY 1"))
         ' Account: one line per invoice, direction reversed, amount = goods total, VAT from the lines.
         Assert.Equal({"1:5:3:F0041:300:0", "2:5:3:X-9:50:0"}, Satirlar("SELECT CARFISREFNO, CARFISTIPI, CARFISKAYNAK, CARFISEVRAKNO1, CARFISBORCTOP, CARFISALACAKTOP FROM CARFIS ORDER BY 1"))
@@ -104,10 +105,10 @@ Public Class ManageFaturaTests
         f1.FATHAREKET.Remove(b)
         a.FATHARMIKTAR = 7
         Assert.Equal({"1:F0041:3:3:1:0:0"}, Kaydet(f1))
-        Assert.Equal({"1:3:3:1:0:0:180:36", "2:0:2:2:0:0:50:10"}, Satirlar("SELECT FATFISREFNO, FATFISSTKREFNO, FATFISCARREFNO, FATFISMUHREFNO, FATFISKASREFNO, FATFISBANREFNO, FATFISKDVMATRAHI, FATFISKDVTUTARI FROM FATFIS ORDER BY 1"))
+        Assert.Equal({"1:3:3:1:0:0:180:36", "2:0:2:0:0:0:50:10"}, Satirlar("SELECT FATFISREFNO, FATFISSTKREFNO, FATFISCARREFNO, FATFISMUHREFNO, FATFISKASREFNO, FATFISBANREFNO, FATFISKDVMATRAHI, FATFISKDVTUTARI FROM FATFIS ORDER BY 1"))
         Assert.Equal({"3:A:7"}, Satirlar("SELECT STKHARREFNO, STKHARSTKKOD, STKHARMIKTAR FROM STKHAR"))
         Assert.Equal({"2", "3"}, Satirlar("SELECT CARFISREFNO FROM CARFIS ORDER BY 1"))
-        Assert.Equal("2:2:42:1:1:2:2:1:2:1:1:0:0", Sayilar())
+        Assert.Equal("2:2:41:1:1:2:2:1:2:1:1:0:0", Sayilar())
         ' The invoice keeps its document number; the rewritten ledger voucher takes a new one.
         Assert.Equal({"2:7", "3:42", "4:7", "38:2", "39:2"}, Satirlar("SELECT EVRNOMODUL, EVRNO FROM EVRAKNO ORDER BY 1"))
     End Sub
@@ -124,11 +125,15 @@ Public Class ManageFaturaTests
         m.StokBaglantisiKurma = False
         Assert.Equal({"1:0:1", "2:0:2"}, m.CreateFatura(db.Sirket, New List(Of FATFIS) From {f, Fis()}).Select(Function(x) $"{x.RefNo}:{x.StkRefNo}:{x.CarRefNo}"))
         Assert.Equal(0, CInt(db.Deger("SELECT COUNT(*) FROM STKFIS")))
-        ' Address and carrier rows are read back by their codes; the delivery date (code 95) lands in AdrFatPosta as yyyyMMdd.
+        ' Address and carrier rows are read back by their codes: the delivery date (code 95) and the sending method (6754) too.
         Dim r = m.SelectFatFisToplam(1)
-        Assert.Equal({"3", "Ankara", "Veli", "T1", "a@b.c", "20240620", "", "01.01.1900"}, {CStr(r.AdrTipNo), r.AdrFatIl, r.AdrYetkili, r.AdrTasKod, r.Eposta, r.AdrFatPosta, r.AdrFatIlce, r.AdrTarih.ToString("dd.MM.yyyy")})
+        Assert.Equal({"3", "Ankara", "Veli", "T1", "a@b.c", "06100", "", "20.06.2024", "2"}, {CStr(r.AdrTipNo), r.AdrFatIl, r.AdrYetkili, r.AdrTasKod, r.Eposta, r.AdrFatPosta, r.AdrFatIlce, r.AdrTarih.ToString("dd.MM.yyyy"), r.EGonderimSekli})
         ' The sending method is stored as a number (0 when not numeric).
         Assert.Equal({"2", "0"}, Satirlar("SELECT FFTTAMSAYI1 FROM FATFISTOPLAM WHERE FFTKONU = @0 ORDER BY FFTREFNO", 6754))
+
+        ' Cancelling marks that invoice only.
+        m.IptalFatFis(1)
+        Assert.Equal({"1:1", "2:0"}, Satirlar("SELECT FATFISREFNO, FATFISIPTALFLAG FROM FATFIS ORDER BY 1"))
 
         ' The deletes touch only the invoice's own rows; the linked account vouchers stay.
         m.DeleteFatHar(1)

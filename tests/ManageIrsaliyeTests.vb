@@ -55,7 +55,7 @@ Public Class ManageIrsaliyeTests
                      Satirlar("SELECT IFTKONU, IFTTUTAR, IFTMATRAH, IFTORAN, IFTKDVORAN, IFTDOVKOD FROM IRSFISTOPLAM WHERE IFTKONU<32 OR IFTKONU BETWEEN 100 AND 300 ORDER BY 1"))
         Assert.Equal(34, CInt(db.Deger("SELECT COUNT(*) FROM IRSFISTOPLAM WHERE IFTREFNO=@0 AND IFTGCFLAG=@1 AND IFTEVRAKNO1=@2", 1, 2, "I012")))
         ' Packaging rows of line 1, keyed by its line number and stock code.
-        Assert.Equal({"1:İrsaliye(1):0:Kasa", "2:İrsaliye(2):2:"}, Satirlar("SELECT IHTKONU, IHTBASLIK, IHTSAYI1, IHTACIKLAMA1 FROM TIRSHARTOPLAM WHERE IHTREFNO=@0 AND IHTTIPI=@0 AND IHTKARTKOD=@1 AND IHTDOVTUTAR=@2 ORDER BY 1", 1, "A", 20))
+        Assert.Equal({"1:İrsaliye(1):0:Kasa:0", "2:İrsaliye(2):2::0"}, Satirlar("SELECT IHTKONU, IHTBASLIK, IHTSAYI1, IHTACIKLAMA1, IHTIADEFLAG FROM TIRSHARTOPLAM WHERE IHTREFNO=@0 AND IHTTIPI=@0 AND IHTKARTKOD=@1 AND IHTDOVTUTAR=@2 ORDER BY 1", 1, "A", 20))
         Assert.Equal(2, CInt(db.Deger("SELECT COUNT(*) FROM TIRSHARTOPLAM")))
         ' The stock voucher takes the stock lines only, under the stock voucher type.
         Assert.Equal({"1:51:2:6:I012:C1:D1:200:165"}, Satirlar("SELECT STKFISREFNO, STKFISTIPI, STKFISGCFLAG, STKFISKAYNAK, STKFISEVRAKNO1, STKFISCARKOD, STKFISANADEPO, STKFISTOPKTUT, STKFISTOPNTUT FROM STKFIS"))
@@ -86,11 +86,22 @@ Public Class ManageIrsaliyeTests
     End Sub
 
     <Fact>
+    Public Sub CreateIrsaliye_IadeFisininAmbalajSatirlari()
+        ' Type 302 is a return note.
+        db.Yaz("INSERT INTO IRSFISTIP(IRSFTNO, IRSFTEVRAKNO) VALUES (@0, @1)", 302, 3)
+        db.Yaz("INSERT INTO " & db.Master & "..IRSGENFISTIP(IRSGENFTNO, IRSGENFTTIP, IRSGENFTIADE) VALUES (@0, @1, @2)", 302, 1, 1)
+        Dim f = Fis(New ModelIrsaliyeGrup.IRSHAR With {.IRSHARSTKKOD = "A", .IRSHARMIKTAR = 1, .IRSHARAMBALAJ = "Kasa", .IRSHARAMBALAJMIK = 1})
+        f.IRSFISTIPI = 302
+        Kaydet(f)
+        Assert.Equal({"1:1", "2:1"}, Satirlar("SELECT IHTKONU, IHTIADEFLAG FROM TIRSHARTOPLAM ORDER BY 1"))
+    End Sub
+
+    <Fact>
     Public Sub SelectIrsFisToplam_MetinlerStoksuzVeTipsizFis()
         Dim f = Fis()
         With f
             .IRSFISKAYNAK = 9 : .IRSFISTASUNVAN = "Aras" : .IRSFISVERKIMTIP = 2 : .IRSFISFATADRNO = 3 : .IRSFISARACPLAKA = "34 ABC 12"
-            .IRSFISFATADRIL = "Ankara" : .IRSFISADRSEVKYETKILI = "Veli" : .IRSFISEPOSTA = "a@b.c" : .IRSFISGONDERIMSEKLI = "2"
+            .IRSFISFATADRIL = "Ankara" : .IRSFISADRSEVKYETKILI = "Veli" : .IRSFISEPOSTA = "a@b.c" : .IRSFISGONDERIMSEKLI = "2" : .IRSFISADRTARIH = #6/20/2024#
         End With
         ' No stock line: no stock voucher.
         Assert.Equal("1:0:I012", Kaydet(f))
@@ -98,7 +109,8 @@ Public Class ManageIrsaliyeTests
         Assert.Equal(0, CInt(db.Deger("SELECT COUNT(*) FROM STKFIS")))
         Dim m As New ManageIrsaliye(db.Command, db.Master, "AYSE", 4)
         Dim r = m.SelectIrsFisToplam(1)
-        Assert.Equal({"Aras", "2", "3", "34 ABC 12", "Ankara", "Veli", "a@b.c", ""}, {r.TasUnvan, r.KimlikTip, CStr(r.AdrTipNo), r.AracPlaka, r.AdrFatIl, r.AdrYetkili, r.Eposta, r.SurucuAdi})
+        Assert.Equal({"Aras", "2", "3", "34 ABC 12", "Ankara", "Veli", "a@b.c", "", "20.06.2024", "2", ""},
+                     {r.TasUnvan, r.KimlikTip, CStr(r.AdrTipNo), r.AracPlaka, r.AdrFatIl, r.AdrYetkili, r.Eposta, r.SurucuAdi, r.AdrTarih.ToString("dd.MM.yyyy"), r.EGonderimSekli, r.AdrFatPosta})
         ' The sending method is stored as a number.
         Assert.Equal(2, CInt(db.Deger("SELECT IFTTAMSAYI1 FROM IRSFISTOPLAM WHERE IFTKONU=@0", 6754)))
         Dim bos = m.SelectIrsFisToplam(2)

@@ -28,18 +28,19 @@ Public Class MizanTests
     Public Sub Stok_AyDepoVeDovizeGoreMizanKartVeDepoBakiyesi()
         Ekle("STKKART", "STKKOD,STKOZKOD1,STKBAKIYE,STKBAKIYE2", {"S1", "OZ", 99, 99}, {"S2", "", 99, 99})
         Ekle("DEPSTKKART", "DEPSTKSTKKOD,DEPSTKDEPOKOD,DEPSTKBAKIYE", {"S1", "D9", 99})
-        Const K = "STKHARSTKKOD,STKHARTAR,STKHARGCFLAG,STKHARANADEPO,STKHARMIKTAR,STKHARTUTAR,STKHARDOVKOD,STKHARDOVTUTAR,STKHAROZELFIS"
-        Ekle("STKHAR", K, {"S1", #12/10/2023#, 1, "D1", 10, 100, "USD", 5, 0}, {"S1", #12/20/2023#, 2, "D1", 4, 40, "USD", 2, 0},
-             {"S1", #1/5/2024#, 1, "D2", 7, 70, "EUR", 3, 0}, {"S1", #1/6/2024#, 2, "D1", 1, 10, "USD", 1, 0},
-             {"S1", #1/7/2024#, 1, "D1", 100, 1000, "USD", 50, 1}, {"S2", #1/8/2024#, 1, "D1", 5, 50, "", 0, 0})
+        Const K = "STKHARSTKKOD,STKHARTAR,STKHARGCFLAG,STKHARANADEPO,STKHARMIKTAR,STKHARTUTAR,STKHARDOVKOD,STKHARDOVTUTAR,STKHAROZELFIS,STKHARMIKTAR2"
+        Ekle("STKHAR", K, {"S1", #12/10/2023#, 1, "D1", 10, 100, "USD", 5, 0, 3}, {"S1", #12/20/2023#, 2, "D1", 4, 40, "USD", 2, 0, 0},
+             {"S1", #1/5/2024#, 1, "D2", 7, 70, "EUR", 3, 0, 0}, {"S1", #1/6/2024#, 2, "D1", 1, 10, "USD", 1, 0, 0},
+             {"S1", #1/7/2024#, 1, "D1", 100, 1000, "USD", 50, 1, 0}, {"S2", #1/8/2024#, 1, "D1", 5, 50, "", 0, 0, 0})
         m.Stok("S1")
-        ' Per type (1 quantity, 6 amount, 8 count, 9 currency amount), year, month and depot; the special voucher is left out.
+        ' Per type (1 quantity, 2 second quantity, 6 amount, 8 count, 9 currency amount), year, month and depot; the special voucher is left out.
         Const Sorgu = "SELECT STKRAKTIP,STKYIL,STKAY,STKDEPO,STKDOVKOD,STKBORC,STKALACAK FROM STKMIZDEGER WHERE STKKOD=@0 ORDER BY STKRAKTIP,STKYIL,STKAY,STKDEPO"
-        Assert.Equal("1|2023|12|D1||10|4;1|2024|1|D1||0|1;1|2024|1|D2||7|0;" &
+        Assert.Equal("1|2023|12|D1||10|4;1|2024|1|D1||0|1;1|2024|1|D2||7|0;2|2023|12|D1||3|0;" &
                      "6|2023|12|D1||100|40;6|2024|1|D1||0|10;6|2024|1|D2||70|0;" &
                      "8|2023|12|D1||1|1;8|2024|1|D1||0|1;8|2024|1|D2||1|0;" &
                      "9|2023|12|D1|USD|5|2;9|2024|1|D1|USD|0|1;9|2024|1|D2|EUR|3|0", Satirlar(Sorgu, "S1"))
-        Assert.Equal("S1|12|0;S2|99|99", Satirlar("SELECT STKKOD,STKBAKIYE,STKBAKIYE2 FROM STKKART ORDER BY STKKOD"))
+        ' The card holds each unit's balance.
+        Assert.Equal("S1|12|3;S2|99|99", Satirlar("SELECT STKKOD,STKBAKIYE,STKBAKIYE2 FROM STKKART ORDER BY STKKOD"))
         Const Depo = "SELECT DEPSTKSTKKOD,DEPSTKDEPOKOD,DEPSTKOZKOD1,DEPSTKBAKIYE FROM DEPSTKKART ORDER BY DEPSTKSTKKOD,DEPSTKDEPOKOD"
         Assert.Equal("S1|D1|OZ|5;S1|D2|OZ|7", Satirlar(Depo))
         Assert.Equal("", Satirlar(Sorgu, "S2"))
@@ -47,8 +48,8 @@ Public Class MizanTests
         ' An empty code rebuilds every item.
         m.Stok("")
         Assert.Equal("1|2024|1|D1||5|0;6|2024|1|D1||50|0;8|2024|1|D1||1|0", Satirlar(Sorgu, "S2"))
-        Assert.Equal(15, db.Deger("SELECT COUNT(*) FROM STKMIZDEGER"))
-        Assert.Equal("S1|12|0;S2|5|0", Satirlar("SELECT STKKOD,STKBAKIYE,STKBAKIYE2 FROM STKKART ORDER BY STKKOD"))
+        Assert.Equal(16, db.Deger("SELECT COUNT(*) FROM STKMIZDEGER"))
+        Assert.Equal("S1|12|3;S2|5|0", Satirlar("SELECT STKKOD,STKBAKIYE,STKBAKIYE2 FROM STKKART ORDER BY STKKOD"))
         Assert.Equal("S1|D1|OZ|5;S1|D2|OZ|7;S2|D1||5", Satirlar(Depo))
 
         Dim hata = Assert.Throws(Of Exception)(Sub() m.Stok(" ", db.Sirket, False))
@@ -63,7 +64,7 @@ Public Class MizanTests
              {"C1", #1/3/2024#, 2, 50, "EUR", 2, 2, 0}, {"C1", #1/4/2024#, 1, 1000, "", 0, 2, 1}, {"C1", #1/5/2024#, 3, 30, "", 0, 2, 0})
         ' Open deliveries only (not invoiced, not cancelled); reserved orders, ordered minus cancelled.
         Ekle("IRSFIS", "IRSFISCARKOD,IRSFISGCFLAG,IRSFISFATFLAG,IRSFISIPTALFLAG,IRSFISGENTOPLAM",
-             {"C1", 1, 0, 0, 300}, {"C1", 1, 1, 0, 400}, {"C1", 2, 0, 0, 150}, {"C1", 2, 0, 1, 99})
+             {"C1", 1, 0, 0, 300}, {"C1", 1, 1, 0, 400}, {"C1", 2, 0, 0, 150}, {"C1", 2, 0, 1, 99}, {"C2", 2, 0, 0, 40})
         Ekle("SIPFIS", "SIPFISCARKOD,SIPFISGCFLAG,SIPFISAKFLAG,SIPFISREZERVFLAG,SIPFISGENTOPLAM",
              {"C1", 1, 1, 1, 1000}, {"C1", 1, 2, 1, 400}, {"C1", 1, 1, 0, 77}, {"C1", 2, 1, 1, 250})
         m.Cari("C1")
@@ -75,11 +76,11 @@ Public Class MizanTests
         Const Kart = "SELECT CARKOD,CARBAKIYE,CARBORCTOP,CARALACAKTOP,CARGIRIRSTOP,CARCIKIRSTOP,CARGIRSIPTOPTUT,CARCIKSIPTOPTUT FROM CARKART ORDER BY CARKOD"
         Assert.Equal("C1|220|500|250|300|150|600|250;C2|99|0|0|0|0|0|0", Satirlar(Kart))
 
-        ' Bulk mode keeps the zero-sum currency group and zeroes an account without movements.
+        ' Bulk mode keeps the zero-sum currency group, zeroes an account without movements and gives each account its own deliveries and orders.
         m.Cari(" ")
         Assert.Equal("2|2023|12|1|USD|20|8;2|2024|1|2||0|0;2|2024|1|2|EUR|0|2",
                      Satirlar(Sorgu.Replace("WHERE", "WHERE CARRAKTIP=2 AND"), "C1"))
-        Assert.Equal("C1|220|500|250;C2|0|0|0", Satirlar("SELECT CARKOD,CARBAKIYE,CARBORCTOP,CARALACAKTOP FROM CARKART ORDER BY CARKOD"))
+        Assert.Equal("C1|220|500|250|300|150|600|250;C2|0|0|0|0|40|0|0", Satirlar(Kart))
 
         Dim hata = Assert.Throws(Of Exception)(Sub() m.Cari("", db.Sirket, False))
         Assert.Equal("Cari Kod Boş Olamaz ...", hata.Message)
@@ -154,6 +155,24 @@ Public Class MizanTests
         ' A box without movements ends at zero.
         m.Kasa("K3", db.Sirket)
         Assert.Equal("K1|800|400|400;K2|99|99|99;K3|0|0|0", Satirlar("SELECT KASKOD,KASBORCTOP,KASALACAKTOP,KASBAKIYE FROM KASAKART ORDER BY KASKOD"))
+    End Sub
+
+    <Fact>
+    Public Sub KasaVeBanka_BaskaSirketinKartlari()
+        Dim diger = "DIGER" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Veritabani.Calistir("master", "CREATE DATABASE " & diger)
+        Veritabani.Betik(diger, "stubs/SqlServer/eta/sirket.sql")
+        Ekle(diger & "..KASAKART", "KASKOD", {"K1"})
+        Ekle(diger & "..KASAHAR", "KASHARKASKOD,KASHARTAR,KASHARGCFLAG,KASHARTUTAR,KASHARISTIPNO", {"K1", #1/5/2024#, 1, 70, 1})
+        Ekle(diger & "..BANKHESAP", "BANHESKOD", {"B1"})
+        Ekle(diger & "..BANKAHAR", "BANHARHESKOD,BANHARTAR,BANHARGCFLAG,BANHARTUTAR,BANHARISTIPNO", {"B1", #1/5/2024#, 2, 40, 1})
+        ' The balances of another company's cards are written there, not in the connection's company.
+        m.Kasa("K1", diger)
+        Islemler.SirketName = diger
+        m.Banka("B1")
+        Assert.Equal("K1|70|0|70;2", Satirlar("SELECT KASKOD,KASBORCTOP,KASALACAKTOP,KASBAKIYE FROM " & diger & "..KASAKART") & ";" & Satirlar("SELECT COUNT(*) FROM " & diger & "..KASMIZDEGER"))
+        Assert.Equal("B1|0|40|-40;2", Satirlar("SELECT BANHESKOD,BANHESBORCTOP,BANHESALACAKTOP,BANHESBAKIYE FROM " & diger & "..BANKHESAP") & ";" & Satirlar("SELECT COUNT(*) FROM " & diger & "..BANKHESMIZDEGER"))
+        Assert.Equal("0|0", Satirlar("SELECT (SELECT COUNT(*) FROM " & db.Sirket & "..KASMIZDEGER),(SELECT COUNT(*) FROM " & db.Sirket & "..BANKHESMIZDEGER)"))
     End Sub
 
     <Fact>

@@ -334,15 +334,11 @@ Namespace Data.Eta.Manage
                 Dim CariRefNo As Integer = Fis.GetEtaRefNo(Moduller.Cari)
                 Dim CarKod As String = cs.BANHARKARKOD.Trim, CarUnvan As String = cs.BANHARKARUNVAN.Trim
 
-                ' The bank totals are those InsertBankaFis stores for the voucher (lines with a
-                ' work type, flag 1 debit and flag 2 credit). As in Convert.Banka.Cari the debit
-                ' side is left out when the bank voucher's flag is 1 and the credit side when it
-                ' is 2.
-                Dim Satirlar = Banka.BANKAHAREKET.Where(Function(x) x.BANHARISTIPNO > 0).ToList
-                Dim BorcTop As Decimal = Satirlar.Where(Function(x) x.BANHARGCFLAG = 1).Sum(Function(x) x.BANHARBORC),
-                    AlacakTop As Decimal = Satirlar.Where(Function(x) x.BANHARGCFLAG = 2).Sum(Function(x) x.BANHARALACAK),
-                    DovBorcTop As Decimal = Satirlar.Where(Function(x) x.BANHARGCFLAG = 1).Sum(Function(x) x.BANHARDOVBORC),
-                    DovAlacakTop As Decimal = Satirlar.Where(Function(x) x.BANHARGCFLAG = 2).Sum(Function(x) x.BANHARDOVALACAK)
+                ' The amount is the debit amount when positive and the credit amount otherwise, as
+                ' the bank line stores it, and it counts as paid in full. As in Convert.Banka.Cari
+                ' the header totals are the line's: a bank debit is an account credit.
+                Dim Tutar As Decimal = If(cs.BANHARBORC > 0, cs.BANHARBORC, cs.BANHARALACAK),
+                    DovTutar As Decimal = If(cs.BANHARDOVBORC > 0, cs.BANHARDOVBORC, cs.BANHARDOVALACAK)
 
                 'Ana Fis Aktatılıyor ----------------------------------
                 Command.CommandText = "INSERT INTO " + Islemler.SirketName + "..CARFIS(" & vbNewLine &
@@ -364,18 +360,13 @@ Namespace Data.Eta.Manage
                 SetValueParameters(Con.DateToSting(Banka.BANFISTAR), CariRefNo, ParamBan.BANFTCARFTNO, ParamBanGen.BANGENFTKAYONC, ParamBanGen.BANGENFTOZELFIS,
                                       CarKod, CarUnvan, Banka.BANFISOZKOD1, Banka.BANFISOZKOD2, Banka.BANFISOZKOD3,
                                       Banka.BANFISACIKLAMA1, Banka.BANFISACIKLAMA2, Banka.BANFISACIKLAMA3, Banka.BANFISEVRAKNO1, Banka.BANFISEVRAKNO1, Banka.BANFISEVRAKNO3, Con.DateToSting(Banka.BANFISDOVTAR),
-                                      Con.DecimalToSting(If(Banka.BANFISGCFLAG = 1, 0, BorcTop)), Con.DecimalToSting(If(Banka.BANFISGCFLAG = 2, 0, AlacakTop)),
-                                      Con.DecimalToSting(If(Banka.BANFISGCFLAG = 1, 0, DovBorcTop)), Con.DecimalToSting(If(Banka.BANFISGCFLAG = 2, 0, DovAlacakTop)),
+                                      Con.DecimalToSting(If(cs.BANHARGCFLAG = 1, 0, Tutar)), Con.DecimalToSting(If(cs.BANHARGCFLAG = 1, Tutar, 0)),
+                                      Con.DecimalToSting(If(cs.BANHARGCFLAG = 1, 0, DovTutar)), Con.DecimalToSting(If(cs.BANHARGCFLAG = 1, DovTutar, 0)),
                                       Banka.BANFISHAZKOD, Con.DateToSting(Banka.BANFISHAZTAR), Banka.BANFISHAZNOT, Banka.BANFISKONTKOD,
                                       Con.DateToSting(Banka.BANFISKONTTAR), Banka.BANFISKONTNOT, Banka.BANFISONAYKOD, Con.DateToSting(Banka.BANFISONAYTAR), Banka.BANFISONAYNOT, Banka.BANFISMASMER, CariRefNo, Banka.BANFISSEVNO, Banka.BANFISISYKOD,
                                       Banka.BANFISDOVKOD, Banka.BANFISDOVTUR, Con.DecimalToSting(Banka.BANFISDOVKUR))
                 Command.ExecuteNonQuery()
                 Command.Parameters.Clear()
-
-                ' The amount is the debit amount when positive and the credit amount otherwise, as
-                ' the bank line stores it, and it counts as paid in full.
-                Dim Tutar As Decimal = If(cs.BANHARBORC > 0, cs.BANHARBORC, cs.BANHARALACAK),
-                    DovTutar As Decimal = If(cs.BANHARDOVBORC > 0, cs.BANHARDOVBORC, cs.BANHARDOVALACAK)
 
                 Command.CommandText = "INSERT INTO " + Islemler.SirketName + "..CARHAR(" & vbNewLine &
                                       "CARHARTAR,CARHARREFNO,CARHARTIPI,CARHARKAYONC,CARHAROZELFIS,CARHARKAYNAK,CARHARKARREFNO,CARHARMUHREFNO,CARHARCARKOD,CARHARCARUNVAN," & vbNewLine &

@@ -436,7 +436,8 @@ Public Class ManageFatura
                 Next
                 ' All pairs of the invoice go into one ledger voucher, and it is only written when
                 ' at least one pair exists. MUHFISNO is left empty. The ref number returned by
-                ' InsertMuhasebeFis replaces the one reserved above.
+                ' InsertMuhasebeFis replaces the one reserved above; without a pair the invoice
+                ' keeps no ledger number.
                 If MuhFiisFlag = True Then
                     If Muhharlist.Count <> 0 Then
                         Muhfislist.Add(New MUHFIS With {.MUHFISBELTUR = MuhasebeFis.BelgeTur(1, FATGENEL.FATGENFTNO, Moduller.Cari),
@@ -467,6 +468,8 @@ Public Class ManageFatura
                                                         .MUHFISSAAT = Now.ToString("HH:mm"),
                                                         .MUHFISOZELFLAG = MuhGenel.MUHGENFTOZELFIS})
                         MuhRefNo = MuhasebeFis.InsertMuhasebeFis(Muhfislist)(0).RefNo
+                    Else
+                        MuhRefNo = 0
                     End If
                 End If
                 ' The stock record is only created when at least one line has FATHARKODTIP 1. With
@@ -623,17 +626,6 @@ FATFISEKVERGIINDTOP,FATFISEKVERGIILVTOP,FATFISEKVERGITOP,FATFISDISTIP,FATFISDISK
 '" & fat.FATFISTRNTIPI & "','" & fat.FATFISEFATFLAG & "','" & Con.DecimalToSting(fat.FATFISEKVERGIINDTOP) & "','" & Con.DecimalToSting(fat.FATFISEKVERGIILVTOP) & "',
 '" & Con.DecimalToSting(fat.FATFISEKVERGITOP) & "','" & fat.FATFISDISTIP & "','" & SqlStr(fat.FATFISDISKOD) & "','" & SqlStr(fat.FATFISKASKOD) & "','" & SqlStr(fat.FATFISKSYKOD) & "')"
                 Command.ExecuteNonQuery()
-                If fat.FATFISGENINDTOP > 0 Then
-                    Dim TplmIsk As New FATFISTOPLAM
-                    TplmIsk.FFTKONU = "31"
-                    TplmIsk.FFTBASLIK = "Genel İndirim 1"
-                    TplmIsk.FFTTUTAR = fat.FATFISGENINDTOP.ToString("n2")
-                    TplmIsk.FFTMATRAH = fat.FATFISMALTOP - fat.FATFISKALINDYTOP
-                    If TplmIsk.FFTMATRAH <> 0 Then
-                        TplmIsk.FFTORAN = ((fat.FATFISGENINDTOP / TplmIsk.FFTMATRAH) * 100).ToString("n2")
-                    End If
-                    listtoplam.Add(TplmIsk)
-                End If
                 ' Delivery address rows use codes 80 to 91, carrier rows 92 to 96, and e-delivery
                 ' rows 6754 and 6755. SelectFatFisToplam reads these rows back by the same codes.
                 ' Only values that are not Nothing are stored, so an empty string still produces a
@@ -728,7 +720,7 @@ FATFISEKVERGIINDTOP,FATFISEKVERGIILVTOP,FATFISEKVERGITOP,FATFISDISTIP,FATFISDISK
                 If StokBaglantisiKurma Then
                     If StokFiisFlag Then
                         If StokTekrarBaglanti = True Then
-                            Dim Ical As New Convert.Fatura(Command, Islemler.SirketName, fat.FATFISREFNO, Islemler.SirketName, 0, fat.FATFISTIPI, Moduller.Fatura)
+                            Dim Ical As New Convert.Fatura(Command, Islemler.SirketName, fat.FATFISREFNO, Islemler.SirketName, 0, FatParam.FATFTSTKFTNO, Moduller.Fatura)
                             StokRefNo = Ical.StokFis()
                             Ical.StokHareket()
                         End If
@@ -976,7 +968,11 @@ FATHAREKDOVTUT2,FATHAREKORAN1,FATHAREKORAN2,FATHARDOVKUR,FATHAREFATFLAG,FATHAROT
     End Sub
     Public Sub IptalFatFis(RefNo As Integer)
         Try
-            Command.CommandText = "UPDATE " & SqlDb(Islemler.SirketName) & "..FATFIS"
+            Command.CommandText = "UPDATE " & SqlDb(Islemler.SirketName) & "..FATFIS SET FATFISIPTALFLAG=1 WHERE FATFISREFNO=@RefNo"
+            Command.Parameters.Clear()
+            Command.Parameters.AddWithValue("@RefNo", RefNo)
+            Command.ExecuteNonQuery()
+            Command.Parameters.Clear()
         Catch ex As Exception
             Throw New Exception(ex.Message & vbCrLf & ex.StackTrace)
         End Try
@@ -1054,11 +1050,11 @@ FATHAREKDOVTUT2,FATHAREKORAN1,FATHAREKORAN2,FATHARDOVKUR,FATHAREFATFLAG,FATHAROT
                     Case 94
                         sonuc.AdrVerHesNo = Aciklama.ToString
                     Case 95
-                        sonuc.AdrFatPosta = If(CType(GenelToplamlar(i)("FFTVADETAR"), Date).ToString("yyyyMMdd") = "01.01.1900", "", CType(GenelToplamlar(i)("FFTVADETAR"), Date).ToString("yyyyMMdd").Trim)
+                        sonuc.AdrTarih = CType(GenelToplamlar(i)("FFTVADETAR"), Date)
                     Case 96
                         sonuc.AdrTakipno = Aciklama.ToString
                     Case 6754
-                        sonuc.EGonderimSekli = Aciklama.ToString
+                        sonuc.EGonderimSekli = Tamsayi.ToString
                     Case 6755
                         sonuc.Eposta = Aciklama.ToString
                     Case 6417

@@ -623,7 +623,7 @@ IHTEVRAKNO3,IHTKONU,IHTBASLIK,IHTTUTAR,IHTONCELIK,IHTFORMUL,IHTMATRAH,IHTORAN,
 IHTKDVORAN,IHTDOVKOD,IHTDOVTUR,IHTDOVTUTAR,IHTVADETAR,IHTTAMSAYI1,IHTTAMSAYI2,IHTTAMSAYI3,
 IHTKOSUL,IHTACIKLAMA1,IHTSAYI1,IHTVADESAYI,IHTKARTKOD,IHTEFATFLAG) VALUES(" & Prm(Con.DateToSting(Hareket.IRSHARTAR)) & "," & Prm(Hareket.IRSHARREFNO) & "," &
 Prm(Hareket.IRSHARSIRANO) & "," & Prm(Hareket.IRSHARGCFLAG) & "," & Prm(Hareket.IRSHARKAYONC) & "," & Prm(liTop.IHTAKFLAG) & "," & Prm(Hareket.IRSHARKAYNAK) & "," &
-Prm(Hareket.IRSHARIPTALFLAG) & "," & Prm(liTop.IHTKDVDAHILFLAG) & "," & Prm(Hareket.IRSHARCARKOD) & "," & Prm(liTop.IHTEVRAKNO1) & "," &
+Prm(Hareket.IRSHARIADE) & "," & Prm(liTop.IHTKDVDAHILFLAG) & "," & Prm(Hareket.IRSHARCARKOD) & "," & Prm(liTop.IHTEVRAKNO1) & "," &
 Prm(liTop.IHTEVRAKNO2) & "," & Prm(liTop.IHTEVRAKNO3) & "," & Prm(liTop.IHTKONU) & "," & Prm(liTop.IHTBASLIK) & "," &
 Prm(Con.DecimalToSting(liTop.IHTTUTAR)) & "," & Prm(liTop.IHTONCELIK) & "," & Prm(liTop.IHTFORMUL) & "," &
 Prm(Con.DecimalToSting(liTop.IHTMATRAH)) & "," & Prm(Con.DecimalToSting(liTop.IHTORAN)) & "," &
@@ -737,11 +737,11 @@ Prm(liTop.IHTVADESAYI) & "," & Prm(Hareket.IRSHARSTKKOD) & "," & Prm(Hareket.IRS
                         Case IrsFisTopKonu.AdrVerHesNo
                             Result.AdrVerHesNo = value.ToString()
                         Case IrsFisTopKonu.AdrTarih
-                            Result.AdrFatPosta = If(CType(DataTable(i)("IFTVADETAR"), Date).ToString("yyyyMMdd") = "01.01.1900", "", CType(DataTable(i)("IFTVADETAR"), Date).ToString("yyyyMMdd").Trim())
+                            Result.AdrTarih = CType(DataTable(i)("IFTVADETAR"), Date)
                         Case IrsFisTopKonu.AdrTakipno
                             Result.AdrTakipno = value.ToString()
                         Case IrsFisTopKonu.EGonderimSekli
-                            Result.EGonderimSekli = value.ToString()
+                            Result.EGonderimSekli = tamsayi1.ToString()
                         Case IrsFisTopKonu.Eposta
                             Result.Eposta = value.ToString()
                         Case IrsFisTopKonu.TasUnvan
