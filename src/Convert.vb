@@ -43,7 +43,7 @@ Public Class Convert
     Public Function BooleanToInteger(ByVal _Bool As String) As Integer
         Try
             If _Bool = "" Then
-                _Bool = 1
+                _Bool = True
             Else
                 _Bool = CBool(_Bool)
             End If

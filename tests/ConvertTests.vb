@@ -53,6 +53,7 @@ Public Class ConvertTests
         Assert.Equal(1, co.BooleanToInteger("True"))
         Assert.Equal(0, co.BooleanToInteger("false"))
         Assert.Equal(1, co.BooleanToInteger("5"))
+        Assert.Equal(1, co.BooleanToInteger(""))
         Assert.True(co.IntegerToBoolean("1"))
         Assert.False(co.IntegerToBoolean("0"))
         Assert.False(co.IntegerToBoolean(""))

@@ -65,6 +65,8 @@ Public Class FileSystemTests
         Assert.True(FileSystem.IsImageFormat("a.PNG"))
         Assert.True(FileSystem.IsImageFormat("/yok/b.jpeg"))
         Assert.True(FileSystem.IsImageFormat("c.tiff"))
+        Assert.True(FileSystem.IsImageFormat("e.gif"))
+        Assert.True(FileSystem.IsImageFormat2(".gif"))
         Assert.False(FileSystem.IsImageFormat("d.pdf"))
         Assert.False(FileSystem.IsImageFormat("png"))
     End Sub

@@ -43,6 +43,10 @@ Public Class HaneBoyTests
         HaneBoy.CalcEdit(ce2, "N1")
         Assert.Equal(2, ce2.Properties.Precision)
         Assert.Equal("0,0", ce2.Text)
+        ' An editor that already holds a value shows it in the new format.
+        Dim ce3 As New CalcEdit With {.Value = 5D}
+        HaneBoy.CalcEdit(ce3, "n2")
+        Assert.Equal("5,00", ce3.Text)
     End Sub
 
 End Class

@@ -44,10 +44,12 @@ Public Class ManageServisTeklifTests
         Assert.Equal({"124:1:AYSE"}, Satirlar("SELECT SIRLOGMODUL, SIRLOGKYTREFNO, SIRLOGILKKULKOD FROM SIRKETLOG"))
 
         ' An update keeps the status, replaces the faults and draws no number.
-        s.SERID = 1 : s.SERDURUM = 3 : s.SERCARKOD = "C2"
+        s.SERID = 1 : s.SERDURUM = 3 : s.SERCARKOD = "C2" : s.SERTAR = #5/20/2024 14:30# : s.SERSONTAR = #5/21/2024 09:15#
         s.TSERVISARIZA = Servis("", "A3").TSERVISARIZA
         Assert.Equal("1:SR000042", String.Join(":", m.CreateServis(s).Select(Function(x) $"{x.RefNo}:{x.EvrakNo}")))
         Assert.Equal({"1:SR000042:1:C2"}, Satirlar("SELECT SERID, SERNO, SERDURUM, SERCARKOD FROM TSERVIS"))
+        ' The dates keep their time, as on the first save.
+        Assert.Equal({"20.05.2024 14:30", "21.05.2024 09:15"}, db.Oku("SELECT SERTAR, SERSONTAR FROM TSERVIS").Rows(0).ItemArray.Select(Function(v) CDate(v).ToString("dd.MM.yyyy HH:mm")))
         Assert.Equal({"1:A3"}, Satirlar("SELECT SERFISID, ARIZAKOD FROM TSERVISARIZA"))
         Assert.Equal({"43:1"}, Satirlar("SELECT EVRNO, (SELECT COUNT(*) FROM LOCKTABLE) FROM EVRAKNO"))
     End Sub

@@ -134,9 +134,10 @@ Public Class ManageUretimIsEmriTests
     Public Sub IsEmriKapama_SerbestTuketimSonrakiOperasyonVeStoksuzKapama()
         Stok("H1", "D1", "X9", 5) : Stok("H1", "D1", "", 10) : Stok("H1", "D1", "TF01", 3)
         ' Lot consumption off: the work order's lot first, then the others in key order.
-        Kapat(Kapama("EA1", "KESIM", "D2", 4, partiKapali:=True))
         ' Turning (a later operation) takes the product's lot transferred into its route depot D2, and receives into D3.
-        Kapat(Kapama("EA2", "TORNA", "D3", 3))
+        ' Closed in one call, each work order's result holds its own movements.
+        Dim sonuc = Kapat(Kapama("EA1", "KESIM", "D2", 4, partiKapali:=True), Kapama("EA2", "TORNA", "D3", 3))
+        Assert.Equal({"KESIM", "TORNA"}, sonuc.Select(Function(x) String.Join(",", x.Hareketler.Select(Function(h) h.Operasyon))))
         Assert.Equal({"1/2/2/H1/D1/TF01/3", "1/2/2/H1/D1//7", "2/1/2/M1/D2/TF01/4", "3/2/3/M1/D2/TF01/3", "4/1/3/M1/D3/TF01/3"}, StokHareketleri())
         Assert.Equal("Kaynak depodaki kullanılabilir stok yetersiz. Eksik miktar: 1,0000", Hata(Sub() Kapat(Kapama("EA2", "TORNA", "D3", 2))))
         ' With stock consumption off only the operation and machine rows are written; a closed operation takes no more.

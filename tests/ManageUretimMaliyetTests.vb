@@ -137,10 +137,10 @@ Public Class ManageUretimMaliyetTests
     <Fact>
     Public Sub MaliyetHesapla_ReceteAgacindanToplar()
         Recete()
-        ' Rows of TRECETEIZLE summed per stock and step, with the recipe's own quantities: MAMUL KES 75 and ISL 7,
-        ' HAM1 12*2, YARI KES (1*1+1)*15 = 30, HAM2 2*4.
+        ' Rows of TRECETEIZLE summed per stock and step, with the quantities along the path: MAMUL KES 75 and ISL 7,
+        ' HAM1 12*2, YARI (3 per MAMUL) KES (1*3+1)*15 = 60, HAM2 2*(3*4).
         Dim t = m.MaliyetHesapla(True, "MAMUL", 1D, db.Command, 1, "2", "", "", 0)
-        Assert.Equal({144D, 70D, 35D, 7D}, {t.ToplamMaliyet, t.IscilikMaliyet, t.GenelUretimMaliyet, t.ToplamSure})
+        Assert.Equal({190D, 90D, 45D, 9D}, {t.ToplamMaliyet, t.IscilikMaliyet, t.GenelUretimMaliyet, t.ToplamSure})
         ' Own rows only, step 2 of group ISIL, for 10.
         t = m.MaliyetHesapla(False, "MAMUL", 10D, db.Command, 1, "2", "", "ISIL", 2)
         Assert.Equal({70D, 70D, 0D}, {t.ToplamMaliyet, t.SatinalmaMaliyet, t.IscilikMaliyet})

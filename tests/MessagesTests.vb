@@ -122,7 +122,7 @@ Public Class MessagesTests
             ex = e
         End Try
         Assert.Equal("satır testi" & vbCrLf & ex.StackTrace, msg.InfoErrorStr(ex))
-        Dim izli As New IzliHata("at X.Y () in a.vb: line 42")
+        Dim izli As New IzliHata("at X.Y () in C:\src\a.vb:line 42")
         Assert.Equal(42, msg.GetErrorLine(izli))
         Assert.Equal(17, msg.GetErrorLine(New IzliHata("konum X.Y() : satır 17")))
         Assert.Equal(0, msg.GetErrorLine(New IzliHata("at X.Y ()")))

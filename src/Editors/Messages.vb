@@ -288,11 +288,11 @@ Public Class Messages
                 Dim lineNumberStr As String = ex.StackTrace.Substring(lineIndex + ": satır ".Length)
                 Integer.TryParse(lineNumberStr, errorLine)
             Else
-                ' No trailing space after the English marker. The leading space before the number
-                ' is absorbed by TryParse.
-                lineIndex = ex.StackTrace.LastIndexOf(": line")
+                ' A frame ends "file.vb:line 42". The leading space before the number is
+                ' absorbed by TryParse.
+                lineIndex = ex.StackTrace.LastIndexOf(":line")
                 If lineIndex <> -1 Then
-                    Dim lineNumberStr As String = ex.StackTrace.Substring(lineIndex + ": line".Length)
+                    Dim lineNumberStr As String = ex.StackTrace.Substring(lineIndex + ":line".Length)
                     Integer.TryParse(lineNumberStr, errorLine)
                 End If
             End If

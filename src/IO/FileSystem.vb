@@ -149,10 +149,10 @@ Public Class FileSystem
         Try
             Dim fi As New System.IO.FileInfo(FileName)
             Dim imageFormat As Boolean = True
-            ' ToUpper uses the current culture. The TIFF entry has a dotted capital İ, so it
-            ' matches ".tiff" only where i uppercases to İ, as in Turkish.
+            ' ToUpper uses the current culture. The GIF and TIFF entries with a dotted capital İ
+            ' match ".gif" and ".tiff" where i uppercases to İ, as in Turkish.
             Select Case fi.Extension.ToUpper
-                Case ".PNG", ".JPG", ".GIF", ".WEBP", ".TİFF", ".SVG", ".BMP", ".JPEG"
+                Case ".PNG", ".JPG", ".GIF", ".GİF", ".WEBP", ".TİFF", ".SVG", ".BMP", ".JPEG"
                 Case Else
                     imageFormat = False
             End Select
@@ -168,7 +168,7 @@ Public Class FileSystem
         Try
             Dim imageFormat As Boolean = True
             Select Case Exists.ToString.ToUpper
-                Case ".PNG", ".JPG", ".GIF", ".WEBP", ".TİFF", ".SVG", ".BMP", ".JPEG"
+                Case ".PNG", ".JPG", ".GIF", ".GİF", ".WEBP", ".TİFF", ".SVG", ".BMP", ".JPEG"
                 Case Else
                     imageFormat = False
             End Select

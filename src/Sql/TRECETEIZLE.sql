@@ -3,8 +3,9 @@
 -- followed by that recipe's rows, one level down, with the row's ID as their PARENTID. The recipe's row
 -- for its own stock (URTRECSTKKOD = URTRECKOD) is not opened again. ID is the path of URTRECDETID
 -- values ('5/9/12'), so a part used in two places gives two rows. URTRECMIKTAR stays the quantity per
--- one unit of the parent, as the recipe holds it; callers multiply it down the path (ID/PARENTID) where
--- they need totals. SEVIYE is the depth; expansion stops at 100 levels, so a recipe that contains
+-- one unit of the parent, as the recipe holds it; URTRECTOPMIKTAR is the quantity per one unit of
+-- @RECKOD along the path (level 1: URTRECMIKTAR; each next level: the parent's URTRECTOPMIKTAR times its
+-- own URTRECMIKTAR). SEVIYE is the depth; expansion stops at 100 levels, so a recipe that contains
 -- itself cannot loop.
 CREATE FUNCTION TRECETEIZLE (@RECKOD varchar(100))
 RETURNS TABLE
@@ -15,7 +16,8 @@ WITH Agac AS (
            CAST('0' AS varchar(64)) AS PARENTID,
            1 AS SEVIYE,
            D.URTRECKOD, D.URTRECSATIRTIP, D.URTRECSTKKOD, D.URTRECSTKCINS, D.URTRECSTKBRM, D.URTRECMIKTAR,
-           D.URTRECOPR, D.URTRECOPRSURE, D.URTRECSETUPSURE, D.URTRECISTASYON
+           D.URTRECOPR, D.URTRECOPRSURE, D.URTRECSETUPSURE, D.URTRECISTASYON,
+           CAST(D.URTRECMIKTAR AS decimal(28,8)) AS URTRECTOPMIKTAR
     FROM TURTRECDETAY D
     WHERE D.URTRECKOD = @RECKOD
 
@@ -25,7 +27,8 @@ WITH Agac AS (
            A.ID,
            A.SEVIYE + 1,
            D.URTRECKOD, D.URTRECSATIRTIP, D.URTRECSTKKOD, D.URTRECSTKCINS, D.URTRECSTKBRM, D.URTRECMIKTAR,
-           D.URTRECOPR, D.URTRECOPRSURE, D.URTRECSETUPSURE, D.URTRECISTASYON
+           D.URTRECOPR, D.URTRECOPRSURE, D.URTRECSETUPSURE, D.URTRECISTASYON,
+           CAST(A.URTRECTOPMIKTAR * D.URTRECMIKTAR AS decimal(28,8))
     FROM Agac A
     INNER JOIN TURTRECKART K ON K.URTRECKOD = A.URTRECSTKKOD AND K.URTRECCALFLAG = 1
     INNER JOIN TURTRECDETAY D ON D.URTRECKOD = K.URTRECKOD
@@ -33,6 +36,6 @@ WITH Agac AS (
       AND A.SEVIYE < 100
 )
 SELECT ID, PARENTID, SEVIYE, URTRECKOD, URTRECSATIRTIP, URTRECSTKKOD, URTRECSTKCINS, URTRECSTKBRM, URTRECMIKTAR,
-       URTRECOPR, URTRECOPRSURE, URTRECSETUPSURE, URTRECISTASYON
+       URTRECOPR, URTRECOPRSURE, URTRECSETUPSURE, URTRECISTASYON, URTRECTOPMIKTAR
 FROM Agac
 GO

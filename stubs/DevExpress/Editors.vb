@@ -135,6 +135,7 @@ Namespace DevExpress.XtraEditors
         Inherits Control
         Protected ReadOnly Kutu As New TextBox With {.Dock = DockStyle.Fill}
         Private _editValue As Object
+        Private bagli As Boolean
         Public Event EditValueChanged As EventHandler
 
         Protected Sub New()
@@ -151,6 +152,12 @@ Namespace DevExpress.XtraEditors
             End Get
             Set(value As Object)
                 _editValue = value
+                ' The derived editor's Properties exist by the first value; from then on a change
+                ' of their format or mask redraws the text, as the real control does.
+                If Not bagli Then
+                    AddHandler PropertiesBase.PropertiesChanged, Sub() Kutu.Text = GosterilenMetin()
+                    bagli = True
+                End If
                 Kutu.Text = GosterilenMetin()
                 RaiseEvent EditValueChanged(Me, EventArgs.Empty)
             End Set
@@ -325,15 +332,49 @@ Namespace DevExpress.XtraEditors.Mask
     End Enum
 
     Public Class MaskProperties
-        Public Property EditMask As String = ""
-        Public Property MaskType As MaskType = MaskType.None
+        Private _editMask As String = ""
+        Private _maskType As MaskType = MaskType.None
+        Private _useMaskAsDisplayFormat As Boolean
+        ''' <summary>Raised when the mask changes, so an editor showing it redraws.</summary>
+        Friend Event Changed As EventHandler
+
+        Public Property EditMask As String
+            Get
+                Return _editMask
+            End Get
+            Set(value As String)
+                _editMask = value
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property MaskType As MaskType
+            Get
+                Return _maskType
+            End Get
+            Set(value As MaskType)
+                _maskType = value
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
+
         Public Property UseMaskAsDisplayFormat As Boolean
+            Get
+                Return _useMaskAsDisplayFormat
+            End Get
+            Set(value As Boolean)
+                _useMaskAsDisplayFormat = value
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
     End Class
 
     Public Class MaskSettings
         Private ReadOnly degerler As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+        Friend Event Changed As EventHandler
         Public Sub [Set](name As String, value As Object)
             degerler(name) = value
+            RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
         Public Function [Get](name As String) As Object
             Dim v As Object = Nothing
@@ -452,6 +493,18 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property AutoHeight As Boolean = True
         Public ReadOnly Property DisplayFormat As New FormatInfo
         Public ReadOnly Property EditFormat As New FormatInfo
+        ''' <summary>Raised when a format or mask changes; an editor redraws its text.</summary>
+        Public Event PropertiesChanged As EventHandler
+
+        Public Sub New()
+            AddHandler DisplayFormat.Changed, AddressOf OnPropertiesChanged
+            AddHandler EditFormat.Changed, AddressOf OnPropertiesChanged
+        End Sub
+
+        Protected Sub OnPropertiesChanged(sender As Object, e As EventArgs)
+            RaiseEvent PropertiesChanged(Me, EventArgs.Empty)
+        End Sub
+
         Public Overridable Function GetDisplayText(value As Object) As String
             Return DisplayFormat.GetDisplayText(value)
         End Function
@@ -462,6 +515,11 @@ Namespace DevExpress.XtraEditors.Repository
         Public ReadOnly Property Mask As New Mask.MaskProperties
         Public ReadOnly Property MaskSettings As New Mask.MaskSettings
         Public Property UseMaskAsDisplayFormat As Boolean
+
+        Public Sub New()
+            AddHandler Mask.Changed, AddressOf OnPropertiesChanged
+            AddHandler MaskSettings.Changed, AddressOf OnPropertiesChanged
+        End Sub
 
         ''' <summary>The mask in force: the one set through MaskSettings, else Mask.EditMask.</summary>
         Public ReadOnly Property EditMask As String

@@ -67,8 +67,30 @@ Namespace DevExpress.Utils
 
     ''' <summary>A display or edit format: FormatString applied to the value as FormatType says.</summary>
     Public Class FormatInfo
-        Public Property FormatString As String = ""
-        Public Property FormatType As FormatType = FormatType.None
+        Private _formatString As String = ""
+        Private _formatType As FormatType = FormatType.None
+        ''' <summary>Raised when the format changes, so an editor showing it redraws.</summary>
+        Friend Event Changed As EventHandler
+
+        Public Property FormatString As String
+            Get
+                Return _formatString
+            End Get
+            Set(value As String)
+                _formatString = value
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property FormatType As FormatType
+            Get
+                Return _formatType
+            End Get
+            Set(value As FormatType)
+                _formatType = value
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
 
         Public Function GetDisplayText(value As Object) As String
             If value Is Nothing OrElse IsDBNull(value) Then Return ""

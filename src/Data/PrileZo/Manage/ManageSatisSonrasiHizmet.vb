@@ -210,13 +210,13 @@ SEROZKOD5,SERILKKULKOD,SERILKTAR,SERSONKULKOD,SERSONTAR) VALUES(" & Prm(Servis.S
 SERBILDIREN=" & Prm(Servis.SERBILDIREN) & ",SERBILDIRENTEL=" & Prm(Servis.SERBILDIRENTEL) & ",SEREPOSTA=" & Prm(Servis.SEREPOSTA) & ",SERCARULKE=" & Prm(Servis.SERCARULKE) & ",
 SERCARIL=" & Prm(Servis.SERCARIL) & ",SERCARILCE=" & Prm(Servis.SERCARILCE) & ",SERCARADRES=" & Prm(Servis.SERCARADRES) & ",SERFLAG=" & Prm(Servis.SERFLAG) & ",
 SERGARANTIFLAG=" & Prm(Servis.SERGARANTIFLAG) & ",SERCARUNVAN=" & Prm(Servis.SERCARUNVAN) & ",SERCARACIKLAMA=" & Prm(Servis.SERCARACIKLAMA) & ",
-SERTAR=" & Prm(Con.DateToSting(Servis.SERTAR)) & ",SERNO=" & Prm(Servis.SERNO) & ",SERSTKKOD=" & Prm(Servis.SERSTKKOD) & ",SERSTKCINSI=" & Prm(Servis.SERSTKCINSI) & ",
+SERTAR=" & Prm(Con.DateToSting(Servis.SERTAR, True)) & ",SERNO=" & Prm(Servis.SERNO) & ",SERSTKKOD=" & Prm(Servis.SERSTKKOD) & ",SERSTKCINSI=" & Prm(Servis.SERSTKCINSI) & ",
 SERSTKSERINO=" & Prm(Servis.SERSTKSERINO) & ",SERTEMSILCI=" & Prm(Servis.SERTEMSILCI) & ",SERONCELIK=" & Prm(Servis.SERONCELIK) & ",SERTALEP=" & Prm(Servis.SERTALEP) & ",
 SERBASTAR=" & Prm(Con.DateToSting(Servis.SERBASTAR)) & ",SERBITTAR=" & Prm(Con.DateToSting(Servis.SERBITTAR)) & ",SERBASTIME=" & Prm(Servis.SERBASTIME) & ",
 SERBITTIME=" & Prm(Servis.SERBITTIME) & ",SERKATEGORI=" & Prm(Servis.SERKATEGORI) & ",SERARIZA=" & Prm(Servis.SERARIZA) & ",
 SEROZKOD1=" & Prm(Servis.SEROZKOD1) & ",SEROZKOD2=" & Prm(Servis.SEROZKOD2) & ",SEROZKOD3=" & Prm(Servis.SEROZKOD3) & ",SEROZKOD4=" & Prm(Servis.SEROZKOD4) & ",
 SEROZKOD5=" & Prm(Servis.SEROZKOD5) & ",SERSONKULKOD=" & Prm(Servis.SERSONKULKOD) & ",
-SERSONTAR=" & Prm(Con.DateToSting(Servis.SERSONTAR)) & " WHERE SERID='" & SerId & "'"
+SERSONTAR=" & Prm(Con.DateToSting(Servis.SERSONTAR, True)) & " WHERE SERID='" & SerId & "'"
                     Command.ExecuteNonQuery()
                     Command.Parameters.Clear()
                     ' Fault rows are replaced, not merged, so TSERVISARIZA must hold the full set.

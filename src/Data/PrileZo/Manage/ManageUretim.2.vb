@@ -29,9 +29,6 @@ Namespace Data.PrileZo.Manage
 
             Dim ResultUretim As New List(Of IResultUretim)
 
-            'sonuç dönecek değile
-            Dim depolist As New List(Of IResultUretimHar)
-
             ' These values carry over from one row to the next. ExDepoKodu is assigned only when
             ' stock consumption is on, so with consumption off the result row keeps the value left
             ' by an earlier row, or empty.
@@ -42,6 +39,9 @@ Namespace Data.PrileZo.Manage
 
             Try
                 For Each Satir As ModelUretimGrup.TURTISFIS In IsEmri
+                    'sonuç dönecek değile: each work order's result holds its own movements
+                    Dim depolist As New List(Of IResultUretimHar)
+
                     If Satir.ISHAREKET Is Nothing OrElse Satir.ISHAREKET.Count = 0 Then
                         Throw New InvalidOperationException("Kapatılacak iş emri hareketi bulunamadı.")
                     End If

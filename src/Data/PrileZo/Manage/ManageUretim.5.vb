@@ -33,12 +33,12 @@ Partial Public Class ManageUretim
                     msg.SatinalmaMaliyet = MaliyetToplamiAna
                 End If
             Else
-                ' With sub-rows, the whole recipe tree is expanded and quantities are summed per
-                ' component and operation. Without them, only the item's own detail rows are read,
+                ' With sub-rows, the whole recipe tree is expanded and the quantities along each
+                ' path are summed per component and operation. Without them, only the item's own detail rows are read,
                 ' and their quantity is replaced by miktar.
                 If AltSatirlariHesapla = True Then
                     komut.CommandText = "SELECT URTRECSATIRTIP,URTRECSTKKOD,URTRECSTKCINS,
-                                    SUM(URTRECMIKTAR) URTRECMIKTAR,URTRECOPR,URTRECOPRSURE,URTRECSETUPSURE,URTRECISTASYON 
+                                    SUM(URTRECTOPMIKTAR) URTRECMIKTAR,URTRECOPR,URTRECOPRSURE,URTRECSETUPSURE,URTRECISTASYON 
                              FROM " & Islemler.SirketName & "..TRECETEIZLE('" & stkkod.Replace("'", "''") & "') TBL 
                              GROUP BY URTRECSTKKOD,URTRECSTKCINS,URTRECSATIRTIP,URTRECOPR,URTRECOPRSURE,URTRECSETUPSURE,URTRECISTASYON
                              ORDER BY URTRECSATIRTIP"
