@@ -192,11 +192,10 @@ Public Class ModelStokGrup
 
     ''' <summary>
     ''' One barcode of a stock card, held in STKKART.LISTSTKBARKOD. CreateStok writes the card's
-    ''' own STKKOD in place of STKBARSTKKOD.
+    ''' own STKKOD with it.
     ''' </summary>
     Public Class STKBARKOD
         Public STKBARKOD As String = ""
-        Public STKBARSTKKOD As String = ""
         Public STKBARBRMNO As Integer = 0
         Public STKBARKATSAYI As Decimal = 0
         Public STKBARTIP As Integer = 0
@@ -213,21 +212,18 @@ Public Class ModelStokGrup
     ''' <summary>
     ''' Related code of a stock card (identical, similar or alternative code), held in
     ''' STKKART.LISTSTKDETAY. InsertDetay writes the card's STKKOD and its own running item
-    ''' number in place of STKDETSKOD and STKDETITEMNO.
+    ''' number with it.
     ''' </summary>
     Public Class STKDETAY
         Public STKDETBKOD As String = ""
-        Public STKDETSKOD As String = ""
         Public STKDETTIP As Integer = 0
-        Public STKDETITEMNO As Integer = 0
     End Class
 
     ''' <summary>
     ''' One price row of a stock card, held in STKKART.LISTSTKFIYAT. InsertFiyat writes the
-    ''' card's STKKOD in place of STKFIYSTKKOD.
+    ''' card's STKKOD with it.
     ''' </summary>
     Public Class STKFIYAT
-        Public STKFIYSTKKOD As String = ""
         Public STKFIYDEPKOD As String = ""
         ''' <summary>
         ''' Price number, kept as text like the price numbers on the customer card.
@@ -260,14 +256,10 @@ Public Class ModelStokGrup
 
     ''' <summary>
     ''' Dimension row of a stock card, held in STKKART.LISTSTKEBAT: seven quantity and unit pairs.
-    ''' InsertEbat writes module 1, subject 1, the card's STKKOD and a running line number in
-    ''' place of EBATMODUL, EBATKONU, EBATKOD and EBATSIRANO.
+    ''' InsertEbat writes module 1, subject 1, the card's STKKOD and a running line number with
+    ''' it.
     ''' </summary>
     Public Class EBATLAR
-        Public EBATMODUL As Integer = 0
-        Public EBATKONU As Integer = 0
-        Public EBATKOD As String = ""
-        Public EBATSIRANO As Integer = 0
         Public EBATMIK1 As Decimal = 0
         Public EBATBIR1 As String = ""
         Public EBATMIK2 As Decimal = 0
@@ -285,14 +277,11 @@ Public Class ModelStokGrup
     End Class
 
     ''' <summary>
-    ''' Generic extra-value row for a stock card: GENMODUL and GENKONU pick the meaning, and one
-    ''' of the GEN value slots carries the data. InsertGenelOzellikler writes 1 and 1 for
-    ''' GENMODUL and GENKONU.
+    ''' Generic extra-value row for a stock card: one of the GEN value slots carries the data.
+    ''' InsertGenelOzellikler writes it under module 1 and subject 1.
     ''' </summary>
     Public Class TSTKGENEL
         Public GENSTKKOD As String = ""
-        Public GENMODUL As Integer = 0
-        Public GENKONU As Integer = 0
         Public GENINT As Integer = 0
         Public GENSTR As String = ""
         Public GENDBL As Decimal = 0
@@ -301,10 +290,9 @@ Public Class ModelStokGrup
 
     ''' <summary>
     ''' Order and production reservation limits of a stock card per depot, held in
-    ''' STKKART.LISTREZERV. InsertStkRezerv writes the card's STKKOD in place of STKREZSTKKOD.
+    ''' STKKART.LISTREZERV. InsertStkRezerv writes the card's STKKOD with it.
     ''' </summary>
     Public Class STKREZERV
-        Public STKREZSTKKOD As String = ""
         Public STKREZDEPKOD As String = ""
         Public STKREZGIRSIPTEMGUN As Integer = 0
         Public STKREZGIRSIPTESGUN As Integer = 0
@@ -342,8 +330,7 @@ Public Class ModelStokGrup
 
     ''' <summary>
     ''' Stock slip header. STKHARLIST holds its lines. InsertStokFis writes GCFLAG, KAYONC, DEPO,
-    ''' OZELFIS and IADE from the slip type and TOPISK, TOPKDV and TOPOTUT from the lines, so the
-    ''' values set here for those are not saved.
+    ''' OZELFIS and IADE from the slip type, so the values set here for those are not saved.
     ''' </summary>
     Public Class STKFIS
         ''' <summary>
@@ -382,15 +369,12 @@ Public Class ModelStokGrup
         Public STKFISPARTIKOD As String = ""
         Public STKFISMASMER As String = ""
         Public STKFISTOPBTUT As Decimal = 0
-        Public STKFISTOPISK As Decimal = 0
         Public STKFISTOPNTUT As Decimal = 0
-        Public STKFISTOPKDV As Decimal = 0
         Public STKFISTOPKTUT As Decimal = 0
         Public STKFISSEVNO As Integer = 0
         Public STKFISISYKOD As String = ""
         Public STKFISOTVFLAG As Integer = 0
         Public STKFISTOPOTV As Decimal = 0
-        Public STKFISTOPOTUT As Decimal = 0
         Public STKFISDOVKOD As String = ""
         Public STKFISDOVTUR As String = ""
         Public STKFISDOVKUR As Decimal = 0
@@ -413,20 +397,7 @@ Public Class ModelStokGrup
     ''' CARKOD is left "", InsertStokFis uses the header's value.
     ''' </summary>
     Public Class STKHAR
-        ''' <summary>
-        ''' InsertStokFis writes the header's date, not this one.
-        ''' </summary>
-        Public STKHARTAR As Date = "01.01.1900"
-        Public STKHARREFNO As Integer = 0
-        Public STKHARTIPI As Integer = 0
-        Public STKHARGCFLAG As Integer = 0
-        Public STKHARKAYONC As Integer = 0
-        Public STKHARDEPO As Integer = 0
-        Public STKHAROZELFIS As Integer = 0
-        Public STKHARIADE As Integer = 0
-        Public STKHARKAYNAK As Integer = 0
         Public STKHARCARKOD As String = ""
-        Public STKHARREFNO2 As Integer = 0
         Public STKHARANADEPO As String = ""
         Public STKHARKARDEPO As String = ""
         Public STKHARSTKKOD As String = ""
@@ -441,7 +412,6 @@ Public Class ModelStokGrup
         Public STKHARMIKTAR4 As Decimal = 0
         Public STKHARMIKTAR5 As Decimal = 0
         Public STKHARFIYAT As Decimal = 0
-        Public STKHARTUTAR As Decimal = 0
         Public STKHARDOVKOD As String = ""
         Public STKHARDOVTUR As String = ""
         Public STKHARDOVTUTAR As Decimal = 0
@@ -463,11 +433,6 @@ Public Class ModelStokGrup
         Public STKHARISKGTUT3 As Decimal = 0
         Public STKHARISKGTUT4 As Decimal = 0
         Public STKHARISKGTUT5 As Decimal = 0
-        Public STKHARDIGERIND As Decimal = 0
-        Public STKHARTOPLAMIND As Decimal = 0
-        Public STKHARKDVMATRAH As Decimal = 0
-        Public STKHARKDVTUTAR As Decimal = 0
-        Public STKHARTOPLAMTUT As Decimal = 0
         Public STKHARVADETAR As Date = "01.01.1900"
         Public STKHARACIKLAMA1 As String = ""
         Public STKHARACIKLAMA2 As String = ""
@@ -487,14 +452,10 @@ Public Class ModelStokGrup
         ''' </summary>
         Public STKHARSIRANO As Integer = 0
         Public STKHARTOPLAMMAS As Decimal = 0
-        Public STKHARNETTUTAR As Decimal = 0
-        Public STKHARNETFIYAT As Decimal = 0
         Public STKHARMALIYET As Decimal = 0
-        Public STKHAROTVMATRAH As Decimal = 0
         Public STKHAROTVORAN As Decimal = 0
         Public STKHAROTVFIYAT As Decimal = 0
         Public STKHARTOPOTV As Decimal = 0
-        Public STKHAROTVTUTAR As Decimal = 0
         Public STKHARDOVFIYAT As Decimal = 0
         Public STKHAREBTEN As Decimal = 0
         Public STKHAREBTBOY As Decimal = 0
