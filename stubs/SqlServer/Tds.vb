@@ -343,11 +343,14 @@ Public Class TdsConnection
             Dim name = If(n = &HFFFF, "#" & r.ReadUInt16(), Encoding.Unicode.GetString(r.ReadBytes(n * 2)))
             r.ReadUInt16()
             Dim ps As New List(Of (Name As String, Value As Variable, Output As Boolean))
+            Dim varsayilanlar As New List(Of String)
             While r.BaseStream.Position < r.BaseStream.Length AndAlso Not NextIsSeparator(r)
                 Dim pname = Encoding.Unicode.GetString(r.ReadBytes(r.ReadByte() * 2))
                 Dim status = r.ReadByte()
                 Dim v = ReadValue(r)
                 ps.Add((If(pname = "", Nothing, pname), v, (status And 1) = 1))
+                ' A parameter sent as "default" (a client parameter whose value is null) has no value.
+                If (status And 2) = 2 Then varsayilanlar.Add(pname)
             End While
             Dim outputs As List(Of (Name As String, Value As Variable, Output As Boolean))
             Dim status2 = 0
@@ -360,6 +363,7 @@ Public Class TdsConnection
                 For Each p In ps.Skip(2)
                     Dim t As SqlType = Nothing
                     If Not decl.TryGetValue(p.Name, t) Then Throw New SqlError(8145, $"{p.Name} is not a parameter for procedure sp_executesql.")
+                    If varsayilanlar.Contains(p.Name) Then Throw New SqlError(8178, $"The parameterized query '({ToText(ps(1).Value.Value)})' expects the parameter '{p.Name}', which was not supplied.")
                     vars(p.Name).Value = ToStore(p.Value.Value, t, p.Value.Type)
                 Next
                 Ses.RunBatch(ToText(ps(0).Value.Value), vars, True)
