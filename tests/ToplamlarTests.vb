@@ -50,6 +50,11 @@ Public Class ToplamlarTests
         Assert.Equal(180D, r.NetTutar)
         Assert.Equal(45D, r.NetFiyat)
         Assert.Equal(0D, r.KdvTutari)
+        ' VAT is taken after the general discount, and the total carries both.
+        Dim k = t.Calculate(New Toplamlar.Values With {.Miktar = 4, .Fiyat = 50, .GenIskYuz1 = 10, .KdvYuz = 20})
+        Assert.Equal({180D, 36D, 216D}, {k.KdvMatrahi, k.KdvTutari, k.ToplamTutar})
+        k = t.Calculate(New Toplamlar.Values With {.Miktar = 4, .DovFiyat = 5, .DovKur = 30, .GenIskYuz1 = 10, .KdvYuz = 20})
+        Assert.Equal({540D, 108D, 648D}, {k.KdvMatrahi, k.KdvTutari, k.ToplamTutar})
         ' A zero quantity gives the net amount as the price instead of dividing by zero.
         Dim s = t.Calculate(New Toplamlar.Values With {.Miktar = 0, .Fiyat = 50, .KdvYuz = 20})
         Assert.Equal(0D, s.NetFiyat)

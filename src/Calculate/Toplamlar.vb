@@ -338,9 +338,11 @@ Public Class Toplamlar
                 End If
 
 
-                ' The general discount is taken only from IResult.KdvMatrahi. The local KdvMatrahi
-                ' and DovKdvMatrahi used for VAT below keep it.
+                ' The general discount is taken from IResult.KdvMatrahi and from the local
+                ' KdvMatrahi and DovKdvMatrahi used for VAT below.
                 IResult.KdvMatrahi = IResult.KdvMatrahi - GenelIskTutari1
+                KdvMatrahi = KdvMatrahi - GenelIskTutari1
+                DovKdvMatrahi = DovKdvMatrahi - SGenIskYuzTut
 
             End If
 
@@ -352,7 +354,7 @@ Public Class Toplamlar
                 'KDV
                 If (Value.DovKur > 0) Then
 
-                    ' VAT is taken on the base after line discounts only.
+                    ' VAT is taken on the base after line discounts and the general discount.
                     SKdvTutari = (DovKdvMatrahi * Value.KdvYuz) / 100
                     KdvTutari = SKdvTutari * Value.DovKur
 
@@ -388,8 +390,7 @@ Public Class Toplamlar
             IResult.GenelIskTutari1 = GenelIskTutari1
 
 
-            ' This adds VAT to the local KdvMatrahi, which still includes the general discount
-            ' amount.
+            ' This adds VAT to the local KdvMatrahi, after the general discount.
             IResult.ToplamTutar = KdvTutari + KdvMatrahi
 
             ' The ÖTV base subtracts line discounts but not the general discount. Example: 1500
