@@ -118,18 +118,22 @@ Public Class EtaControlsTests
 
     <Fact>
     Public Sub KasaCalisma_GunHaftaAyYil()
-        Yanitla(DialogResult.OK, DialogResult.OK, DialogResult.OK, DialogResult.OK)
+        TurkceKultur()
+        Yanitla(DialogResult.OK, DialogResult.OK, DialogResult.OK, DialogResult.OK, DialogResult.OK, DialogResult.OK)
         Assert.True(c.KasaCalisma(1, Now))
         Assert.False(c.KasaCalisma(1, Now.AddDays(-1)))
-        Assert.True(c.KasaCalisma(2, Now.AddDays(-21)))
-        Assert.False(c.KasaCalisma(2, Now.AddDays(-1)))
-        Assert.True(c.KasaCalisma(3, Now.AddYears(-2)))
+        ' The week starts on Monday in Turkish; the same weekday weeks apart is another week.
+        Dim haftaBasi = Today.AddDays(-((7 + Today.DayOfWeek - DayOfWeek.Monday) Mod 7))
+        Assert.True(c.KasaCalisma(2, haftaBasi))
+        Assert.False(c.KasaCalisma(2, haftaBasi.AddDays(-1)))
+        Assert.False(c.KasaCalisma(2, Now.AddDays(-21)))
+        Assert.False(c.KasaCalisma(3, Now.AddYears(-2)))
         Assert.False(c.KasaCalisma(3, Now.AddMonths(-1)))
         Assert.True(c.KasaCalisma(4, New Date(Now.Year, 1, 1)))
         Assert.False(c.KasaCalisma(4, Now.AddYears(1)))
         Assert.True(c.KasaCalisma(5, New Date(2001, 1, 1)))
         Dim kutu = "Seçmiş Olduğunuz Kasa Kartı " & vbCrLf & "Çalışılan "
-        Assert.Equal({kutu & "Günde Değil ...", kutu & "Haftada Değil ...", kutu & "Ayda Değil ...", kutu & "Yılda Değil ..."}, metinler)
+        Assert.Equal({kutu & "Günde Değil ...", kutu & "Haftada Değil ...", kutu & "Haftada Değil ...", kutu & "Ayda Değil ...", kutu & "Ayda Değil ...", kutu & "Yılda Değil ..."}, metinler)
     End Sub
 
     <Fact>

@@ -66,10 +66,11 @@ Namespace Data.Eta
                 oku = Command.ExecuteReader
                 If oku.Read Then
                     Result = True
-                    Dim STKCALFLAG As Enums.Eta.CalFlag = CInt(oku("STKCALFLAG").ToString)
+                    Dim STKCALFLAGText As String = oku("STKCALFLAG").ToString
                     ' The reader is closed before any dialog is shown. This frees the shared
                     ' connection while the user answers.
                     oku.Close()
+                    Dim STKCALFLAG As Enums.Eta.CalFlag = CInt(STKCALFLAGText)
 
                     ' Result is already True here, so Acik and any flag value outside these three
                     ' cases accept the card.
@@ -234,9 +235,12 @@ Namespace Data.Eta
                 If oku.Read Then
 
                     ' Flags are read as text and converted to Integer.
-                    Dim CarCalFlag As Integer = oku("CARCALFLAG").ToString.Trim
-                    Dim CarKaraListeFlag As Integer = oku("CARKARALISTEFLAG").ToString.Trim
+                    Dim CarCalFlagText As String = oku("CARCALFLAG").ToString.Trim
+                    Dim CarKaraListeFlagText As String = oku("CARKARALISTEFLAG").ToString.Trim
                     Dim CarUyari As String = oku("CARUYARI").ToString.Trim
+                    oku.Close()
+                    Dim CarCalFlag As Integer = CarCalFlagText
+                    Dim CarKaraListeFlag As Integer = CarKaraListeFlagText
 
                     ' A flag outside 0, 1 and 2 leaves Result False and shows no message.
                     Select Case CarCalFlag
@@ -368,12 +372,13 @@ Namespace Data.Eta
                 Dim oku As SqlClient.SqlDataReader = Command.ExecuteReader
                 If oku.Read Then
 
-                    Dim MUHCALFLAG As Integer = oku("MUHCALFLAG").ToString.Trim
+                    Dim MUHCALFLAGText As String = oku("MUHCALFLAG").ToString.Trim
 
 
                     ' The first reader must be closed before the second ExecuteReader on the same
                     ' connection.
                     oku.Close()
+                    Dim MUHCALFLAG As Integer = MUHCALFLAGText
 
                     Result = True
 
@@ -383,7 +388,7 @@ Namespace Data.Eta
                         ' @Kod is still bound because parameters were not cleared. A sub-account
                         ' is any code that starts with this code followed by a space. For example,
                         ' "120" finds "120 01", but "1200" does not count.
-                        Command.CommandText = "select * from MUHHESAP WHERE MUHKOD LIKE @Kod + ' ' +'%'"
+                        Command.CommandText = "select * from " & Islemler.SirketName & "..MUHHESAP WHERE MUHKOD LIKE @Kod + ' ' +'%'"
                         oku = Command.ExecuteReader
                         ' Only leaf accounts are accepted. One sub-account row is enough to reject
                         ' the code.
@@ -460,9 +465,8 @@ Namespace Data.Eta
                     Msg.Mesaj("Seçmiş Olduğunuz Kasa Kartı " & vbCrLf & "Çalışılan Günde Değil ...", True)
                     Return False
                 End If
-                ' Kont 3 compares only the month number. A date in the same month of another year
-                ' passes.
-                If Kont = 3 And DateAndTime.Month(Now) <> DateAndTime.Month(Tarih) Then
+                ' Kont 3 compares the month and the year.
+                If Kont = 3 And (DateAndTime.Month(Now) <> DateAndTime.Month(Tarih) Or DateAndTime.Year(Now) <> DateAndTime.Year(Tarih)) Then
                     Msg.Mesaj("Seçmiş Olduğunuz Kasa Kartı " & vbCrLf & "Çalışılan Ayda Değil ...", True)
                     Return False
                 End If
@@ -471,9 +475,9 @@ Namespace Data.Eta
                     Msg.Mesaj("Seçmiş Olduğunuz Kasa Kartı " & vbCrLf & "Çalışılan Yılda Değil ...", True)
                     Return False
                 End If
-                ' Kont 2 compares only the weekday, not the week. Any date on the same weekday
-                ' passes, however far apart.
-                If Kont = 2 And DateAndTime.Now.DayOfWeek <> Tarih.DayOfWeek Then
+                ' Kont 2 compares the start of the week, using the current culture's first day of
+                ' the week.
+                If Kont = 2 And HaftaBasi(DateAndTime.Now) <> HaftaBasi(Tarih) Then
                     Msg.Mesaj("Seçmiş Olduğunuz Kasa Kartı " & vbCrLf & "Çalışılan Haftada Değil ...", True)
                     Return False
                 End If
@@ -483,6 +487,11 @@ Namespace Data.Eta
             Catch ex As Exception
                 Throw
             End Try
+        End Function
+
+        Private Function HaftaBasi(ByVal Gun As Date) As Date
+            Dim IlkGun As Integer = CInt(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.FirstDayOfWeek)
+            Return Gun.Date.AddDays(-((7 + CInt(Gun.DayOfWeek) - IlkGun) Mod 7))
         End Function
 
         ''' <summary>
@@ -504,10 +513,11 @@ Namespace Data.Eta
                 Dim oku As SqlClient.SqlDataReader = Command.ExecuteReader()
                 If oku.Read Then
 
-                    ' BANHESCALFLAG is converted directly from the column. Values other than 0, 1
+                    ' BANHESCALFLAG is converted after the reader is closed. Values other than 0, 1
                     ' and 2 leave Result False with no message.
-                    Dim BANHESCALFLAG As Integer = oku("BANHESCALFLAG")
+                    Dim BANHESCALFLAGText As String = oku("BANHESCALFLAG").ToString
                     oku.Close()
+                    Dim BANHESCALFLAG As Integer = BANHESCALFLAGText
 
                     Select Case BANHESCALFLAG
                         Case 0
