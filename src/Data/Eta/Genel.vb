@@ -391,23 +391,25 @@ Namespace Data.Eta
             Try
                 ' The picture is read over its own connection and command, so the shared Command's
                 ' text and parameters are left untouched.
-                Dim ConnectionSql As New SqlConnection
-                ConnectionSql.ConnectionString = Command.Connection.ConnectionString
-                If ConnectionSql.State = ConnectionState.Open Then ConnectionSql.Close()
-                ConnectionSql.Open()
-                Dim Komut As New SqlCommand
-                Komut.Connection = ConnectionSql
-                Komut.CommandText = "SELECT TOP 1 RESIMDETAY FROM " & Islemler.SirketName & "..RESIMLER WITH(NOLOCK) WHERE RESIMMODUL='" & modul & "' AND RESIMKONU=1 AND RESIMTIP=1 AND RESIMKOD=@RESIMKOD AND RESIMITEMNO=1"
-                Komut.Parameters.AddWithValue("@RESIMKOD", If(kod, ""))
-                ' When no row matches, ExecuteScalar returns Nothing and the method returns
-                ' Nothing. A DBNull value makes the cast throw, and the Catch below also turns
-                ' that into Nothing.
-                Dim bytes() As Byte = CType(Komut.ExecuteScalar, Byte())
-                If bytes Is Nothing Then Return Nothing
-                ' The stream is not disposed, because Image.FromStream needs it open for as long
-                ' as the image is used.
-                Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream(bytes)
-                Return System.Drawing.Image.FromStream(ms)
+                Using ConnectionSql As New SqlConnection
+                    ConnectionSql.ConnectionString = Command.Connection.ConnectionString
+                    If ConnectionSql.State = ConnectionState.Open Then ConnectionSql.Close()
+                    ConnectionSql.Open()
+                    Using Komut As New SqlCommand
+                        Komut.Connection = ConnectionSql
+                        Komut.CommandText = "SELECT TOP 1 RESIMDETAY FROM " & Islemler.SirketName & "..RESIMLER WITH(NOLOCK) WHERE RESIMMODUL='" & modul & "' AND RESIMKONU=1 AND RESIMTIP=1 AND RESIMKOD=@RESIMKOD AND RESIMITEMNO=1"
+                        Komut.Parameters.AddWithValue("@RESIMKOD", If(kod, ""))
+                        ' When no row matches, ExecuteScalar returns Nothing and the method returns
+                        ' Nothing. A DBNull value makes the cast throw, and the Catch below also turns
+                        ' that into Nothing.
+                        Dim bytes() As Byte = CType(Komut.ExecuteScalar, Byte())
+                        If bytes Is Nothing Then Return Nothing
+                        ' The stream is not disposed, because Image.FromStream needs it open for as long
+                        ' as the image is used.
+                        Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream(bytes)
+                        Return System.Drawing.Image.FromStream(ms)
+                    End Using
+                End Using
             Catch ex As Exception
                 Return Nothing
             End Try
