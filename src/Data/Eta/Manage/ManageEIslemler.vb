@@ -64,155 +64,156 @@ Namespace Data.Eta.Manage
                 ' comes from Islemler.SirketName, not MasterName.
                 Command.CommandText = "SELECT * FROM " & Islemler.SirketName & "..TSABITLER WITH(NOLOCK)
 WHERE SABITMODUL ='" & 25 & "' AND SABITKULKOD=''"
-                Dim Reader As SqlDataReader = Command.ExecuteReader()
+                Using Reader As SqlDataReader = Command.ExecuteReader()
 
-                Do While Reader.Read()
+                    Do While Reader.Read()
 
-                    ' Each row fills one field, chosen by SABITKONU. Rows with an unlisted
-                    ' SABITKONU are skipped, and if a SABITKONU repeats, the last row read wins. A
-                    ' non-numeric SABITKONU makes CInt throw.
-                    If SabitKonuTip.Unvan = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.Unvan = CStr(Reader("SABITSTR"))
+                        ' Each row fills one field, chosen by SABITKONU. Rows with an unlisted
+                        ' SABITKONU are skipped, and if a SABITKONU repeats, the last row read wins. A
+                        ' non-numeric SABITKONU makes CInt throw.
+                        If SabitKonuTip.Unvan = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.Unvan = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.Soyad = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.Soyad = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Soyad = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.Soyad = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.Adi = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.Adi = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Adi = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.Adi = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.TcKimlikNo = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.TcNo = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.TcKimlikNo = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.TcNo = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.TicaretSicilNo = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.TicaretSicilNo = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.TicaretSicilNo = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.TicaretSicilNo = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.Yetkili = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.Yetkili = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Yetkili = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.Yetkili = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.SirketTuru = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.SirketTuru = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.SirketTuru = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.SirketTuru = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.FaaliyetTuru = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.FaaliyetTuru = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.FaaliyetTuru = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.FaaliyetTuru = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.FaaliyetKonusu = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.FAKonusu = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.FaaliyetKonusu = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.FAKonusu = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.Mersis_No = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.MersisNo = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Mersis_No = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.MersisNo = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.VergiDairesiKodu = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.VergiDairesiKodu = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.VergiDairesiKodu = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.VergiDairesiKodu = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.VergiDairesiAdi = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.VergiDairesiAdi = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.VergiDairesiAdi = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.VergiDairesiAdi = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.VergiDairesiHesapNo = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.VergiDairesiHesapNo = CStr(Reader("SABITSTR"))
-
-
-                    ElseIf SabitKonuTip.IsletmeMerkezi = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.IsletmeMerkezi = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Bulvar_Cadde_Sokak = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.BulvarCaddeSokak = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Bina_Adi = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.BinaAdi = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Bina_No = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.BinaNo = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Kapi_No = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.KapiNo = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Kasaba_Koy = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.KasabaKoy = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Mahalle_Semt_Ilce = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.MahalleSemtIlce = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Sehir = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.Sehir = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Posta_Kodu = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.PostaKodu = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Ulke = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.Ulke = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Telefon_No = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.TelefonNo = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Faks_No = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.FaksNo = CStr(Reader("SABITSTR"))
-
-                    ElseIf SabitKonuTip.Eposta_Kodu = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EpostaKodu = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.VergiDairesiHesapNo = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.VergiDairesiHesapNo = CStr(Reader("SABITSTR"))
 
 
-                    ElseIf SabitKonuTip.Web_Adresi = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.WebAdresi = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.IsletmeMerkezi = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.IsletmeMerkezi = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.KimlikTuru = CInt(Reader("SABITKONU").ToString) Then
-                        ' Unlike the other fields, this one is converted to a number, so a
-                        ' non-numeric SABITSTR throws here.
-                        ResultIsl.KimlikTuru = CInt(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Bulvar_Cadde_Sokak = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.BulvarCaddeSokak = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.MerkezIsyeri = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.MerkezIsyeriKodu = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Bina_Adi = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.BinaAdi = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_TcNo = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaTcNo = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Bina_No = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.BinaNo = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_VKNo = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaVergiHesNo = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Kapi_No = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.KapiNo = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Kimlik_Turu = CInt(Reader("SABITKONU").ToString) Then
-                        ' Same numeric conversion as KimlikTuru: a non-numeric SABITSTR throws.
-                        ResultIsl.EImzaKimlikTuru = CInt(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Kasaba_Koy = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.KasabaKoy = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Unvan = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaUnvan = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Mahalle_Semt_Ilce = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.MahalleSemtIlce = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Soyad = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaSoyad = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Sehir = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.Sehir = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Ad = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaAd = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Posta_Kodu = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.PostaKodu = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Bulvar_Cadde_Sokak = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaBulvarCaddeSokak = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Ulke = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.Ulke = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Bina_Adi = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaBinaAdi = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Telefon_No = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.TelefonNo = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Bina_No = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaBinaNo = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Faks_No = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.FaksNo = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Kapi_No = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaKapiNo = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Eposta_Kodu = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EpostaKodu = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Kasaba_Koy = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaKasabaKoy = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_MahalleSemtIlce = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaMahalleSemtIlce = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.Web_Adresi = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.WebAdresi = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Sehir = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaSehir = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.KimlikTuru = CInt(Reader("SABITKONU").ToString) Then
+                            ' Unlike the other fields, this one is converted to a number, so a
+                            ' non-numeric SABITSTR throws here.
+                            ResultIsl.KimlikTuru = CInt(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Posta_Kodu = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaPostaKodu = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.MerkezIsyeri = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.MerkezIsyeriKodu = CStr(Reader("SABITSTR"))
 
-                    ElseIf SabitKonuTip.EImza_Ulke = CInt(Reader("SABITKONU").ToString) Then
-                        ResultIsl.EImzaUlke = CStr(Reader("SABITSTR"))
+                        ElseIf SabitKonuTip.EImza_TcNo = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaTcNo = CStr(Reader("SABITSTR"))
 
-                    End If
+                        ElseIf SabitKonuTip.EImza_VKNo = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaVergiHesNo = CStr(Reader("SABITSTR"))
 
-                Loop
-                ' The reader must be closed before the shared command can run another query.
-                Reader.Close()
+                        ElseIf SabitKonuTip.EImza_Kimlik_Turu = CInt(Reader("SABITKONU").ToString) Then
+                            ' Same numeric conversion as KimlikTuru: a non-numeric SABITSTR throws.
+                            ResultIsl.EImzaKimlikTuru = CInt(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Unvan = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaUnvan = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Soyad = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaSoyad = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Ad = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaAd = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Bulvar_Cadde_Sokak = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaBulvarCaddeSokak = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Bina_Adi = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaBinaAdi = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Bina_No = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaBinaNo = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Kapi_No = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaKapiNo = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Kasaba_Koy = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaKasabaKoy = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_MahalleSemtIlce = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaMahalleSemtIlce = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Sehir = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaSehir = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Posta_Kodu = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaPostaKodu = CStr(Reader("SABITSTR"))
+
+                        ElseIf SabitKonuTip.EImza_Ulke = CInt(Reader("SABITKONU").ToString) Then
+                            ResultIsl.EImzaUlke = CStr(Reader("SABITSTR"))
+
+                        End If
+
+                    Loop
+                    ' The reader must be closed before the shared command can run another query.
+                    Reader.Close()
+                End Using
 
                 Return ResultIsl
 
