@@ -43,6 +43,8 @@ Public Class ManageHizmetPartiTests
         Dim hata = Assert.Throws(Of Exception)(Sub() m.InsertHizmet(New List(Of ModelYardimciAraclarGrup.HIZMET) From {Kart("H1", "Montaj", 1), Kart(Nothing, "Kodsuz", 2), Kart("H3", "Son", 3)}))
         Assert.Equal("Lütfen Hizmet Kodu Belirtiniz ...", hata.Message)
         Assert.Equal({"H1"}, db.Oku("SELECT HIZKOD FROM HIZMET").AsEnumerable().Select(Function(r) CStr(r(0))))
+        ' The module's lock row is set back.
+        Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=41").Rows.Count)
     End Sub
 
     Private Sub Hareket(parti As String, stk As String, depo As String, gc As Integer, miktar As Decimal)
