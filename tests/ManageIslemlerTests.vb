@@ -21,8 +21,8 @@ Public Class ManageIslemlerTests
         Assert.False(m.OzelKodKontrol(Moduller.Cari, 5, "BOLGE1"))
         Assert.False(m.OzelKodKontrol(Moduller.Stok, 4, "BOLGE1"))
         Assert.False(m.OzelKodKontrol(Moduller.Cari, 4, "BOLGE2"))
-        ' A failing query reads as not found.
-        Assert.False(New ManageIslemler("YOKSIRKET", db.Command, db.Master, "AYSE").OzelKodKontrol(Moduller.Cari, 4, "BOLGE1"))
+        ' A failing query is passed on, not read as not found.
+        Assert.Contains("YOKSIRKET", Assert.Throws(Of Exception)(Function() New ManageIslemler("YOKSIRKET", db.Command, db.Master, "AYSE").OzelKodKontrol(Moduller.Cari, 4, "BOLGE1")).Message)
     End Sub
 
     <Fact>

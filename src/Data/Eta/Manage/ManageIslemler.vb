@@ -65,8 +65,8 @@ WHERE OZKODMODUL='" & modul & "' AND OZKODKONU='" & konu & "' AND OZKODKODU=@OZK
                 Return True
             End If
         Catch ex As Exception
-            ' Any error while checking reads as not found.
-            Return False
+            ' Any error while checking is passed on to the caller.
+            Throw New Exception(ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Function
     ''' <summary>
