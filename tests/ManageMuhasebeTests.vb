@@ -34,6 +34,10 @@ Public Class ManageMuhasebeTests
             New ModelMuhasebeGrup.MUHHESAP With {.MUHKOD = "100"}, New ModelMuhasebeGrup.MUHHESAP With {.MUHKOD = ""}}))
         Assert.Equal("Muhasebe Kodu Belirtilmemiş ...", hata.Message)
         Assert.Equal({"100", "120 01", "320 01"}, Kodlar("SELECT MUHKOD FROM MUHHESAP ORDER BY MUHKOD"))
+        Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=4").Rows.Count)
+        ' A code is stored as cleaned, so "320-01" replaces the card "320 01".
+        m.InsertMuhasebe(New List(Of ModelMuhasebeGrup.MUHHESAP) From {New ModelMuhasebeGrup.MUHHESAP With {.MUHKOD = "320-01", .MUHADI1 = "Satıcılar"}})
+        Assert.Equal({"100", "120 01", "320 01"}, Kodlar("SELECT MUHKOD FROM MUHHESAP ORDER BY MUHKOD"))
     End Sub
 
     Private Sub FisTipi()
@@ -103,6 +107,7 @@ Public Class ManageMuhasebeTests
         Dim f = db.Oku("SELECT MUHFISREFNO, MUHFISBORCTOP, MUHFISALACAKTOP FROM MUHFIS ORDER BY 1").Rows
         Assert.Equal({"1:0:0", "3:0:0"}, f.Cast(Of DataRow).Select(Function(r) $"{r(0)}:{CInt(r(1))}:{CInt(r(2))}"))
         Assert.Equal(0, db.Oku("SELECT * FROM MUHHAR").Rows.Count)
+        Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=4").Rows.Count)
     End Sub
 
     <Fact>

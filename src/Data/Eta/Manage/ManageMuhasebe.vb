@@ -60,9 +60,9 @@ Namespace Data.Eta.Manage
         ''' and writes one log entry per account.
         ''' </summary>
         Public Sub InsertMuhasebe(ByVal _MuhHesap As List(Of MUHHESAP))
+            Dim LOCK As New Genel(Command)
+            LOCK.GetLockTable(Moduller.Muhasebe)
             Try
-                Dim LOCK As New Genel(Command)
-                LOCK.GetLockTable(Moduller.Muhasebe)
 
                 Dim Mizan As New Mizan(Command)
 
@@ -120,7 +120,7 @@ VALUES(@MUHKOD,@MUHADI1,@MUHADI2,@MUHADI3,@MUHMASMER,
                                     @MUHBRCBELTUR,@MUHALCBELTUR,@MUHEKCHAR1,@MUHEKCHAR2,@MUHEKINT1,
                                     @MUHEKINT2,@MUHEKTUT1,@MUHEKTUT2,
                                     @MUHEKORAN1,@MUHEKORAN2,@MUHTEVKOD)"
-                    AddParameter("@MUHKOD", MuhHesap.MUHKOD)
+                    AddParameter("@MUHKOD", MUHKOD)
                     AddParameter("@MUHADI1", MuhHesap.MUHADI1)
                     AddParameter("@MUHADI2", MuhHesap.MUHADI2)
                     AddParameter("@MUHADI3", MuhHesap.MUHADI3)
@@ -199,11 +199,13 @@ VALUES(@MUHKOD,@MUHADI1,@MUHADI2,@MUHADI3,@MUHMASMER,
 
                 Next
 
-                ' The table lock is released only after every account in the list has been
-                ' written.
+                ' On success the table lock is released only after every account in the list
+                ' has been written.
                 LOCK.SetLockTable(Moduller.Muhasebe)
 
             Catch ex As Exception
+                Command.Parameters.Clear()
+                LOCK.SetLockTable(Moduller.Muhasebe)
                 Throw
             End Try
         End Sub
@@ -223,9 +225,9 @@ VALUES(@MUHKOD,@MUHADI1,@MUHADI2,@MUHADI3,@MUHMASMER,
         ''' totals taken from the lines. The accounting table lock is held for the whole list.
         ''' </summary>
         Public Function InsertMuhasebeFis(ByVal _MuhFis As List(Of MUHFIS)) As List(Of IResult)
+            Dim LOCK As New Genel(Command)
+            LOCK.GetLockTable(Moduller.Muhasebe)
             Try
-                Dim LOCK As New Genel(Command)
-                LOCK.GetLockTable(Moduller.Muhasebe)
 
                 Dim Mizan As New Mizan(Command)
 
@@ -498,12 +500,15 @@ VALUES(
 
                 Next
 
-                ' The lock is released only after every voucher in the list has been written.
+                ' On success the lock is released only after every voucher in the list has been
+                ' written.
                 LOCK.SetLockTable(Moduller.Muhasebe)
 
                 Return IResultList
 
             Catch ex As Exception
+                Command.Parameters.Clear()
+                LOCK.SetLockTable(Moduller.Muhasebe)
                 Throw
             End Try
         End Function
