@@ -101,6 +101,13 @@ Public Class ManageSiparisTests
         Assert.Equal({"Ayşe"}, Satirlar("SELECT ACIKDETAY FROM ACIKLAMALAR"))
         Assert.Equal({"4:8", "5:101", "6:1"}, Satirlar("SELECT EVRSIRANO, EVRNO FROM EVRAKNO ORDER BY 1"))
         Assert.Equal({"2"}, Satirlar("SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL=17"))
+
+        ' An order without a date is written with today's, header and lines alike.
+        Dim tarihsiz = Fis(201, Satir("C", 1))
+        tarihsiz.SIPFISTAR = Nothing
+        Dim tarihsizNo = m.CreateSiparis(New List(Of ModelSiparisGrup.SIPFIS) From {tarihsiz}).Single().RefNo
+        Dim bugun = Today.ToString("yyyy-MM-dd")
+        Assert.Equal({bugun & ":" & bugun}, Satirlar("SELECT SIPFISTAR, SIPHARTAR FROM SIPFIS, SIPHAR WHERE SIPFISREFNO=@0 AND SIPHARREFNO=@0", tarihsizNo))
     End Sub
 
     <Fact>

@@ -62,6 +62,7 @@ Public Class ManageSiparis
                     Throw New Exception("Sipariş Fiş Tipi Belirtiniz ...")
                 End If
                 Dim Tarih As String = If(sip.SIPFISTAR.Year = 1, Now.ToString("yyyyMMdd"), sip.SIPFISTAR.ToString("yyyyMMdd"))
+                If sip.SIPFISTAR.Year = 1 Then sip.SIPFISTAR = Now.Date
                 ' A source of 0 defaults to 17. The value is written back so lines and totals
                 ' inherit it.
                 Dim Kaynak As Integer = If(sip.SIPFISKAYNAK = 0, 17, sip.SIPFISKAYNAK)
