@@ -122,9 +122,9 @@ Public Class ModelCariGrup
 
         Public CARFISTIPI As Integer
 
-        Private CARFISKAYONC As Integer
+        Public CARFISKAYONC As Integer
 
-        Private CARFISOZELFIS As Integer
+        Public CARFISOZELFIS As Integer
 
         Public CARFISKAYNAK As Integer
 
