@@ -17,7 +17,7 @@ Public Class ModelYardimciAraclarGrup
         ''' </summary>
         Public PlakaKodu As String = ""
         Public IlAdi As String
-        Protected ReadOnly Property IlceAdi As Boolean
+        Public IlceAdi As String
         Public VergiDairesiAdi As String
 
     End Class
