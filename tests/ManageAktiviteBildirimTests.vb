@@ -60,10 +60,10 @@ Public Class ManageAktiviteBildirimTests
         akt.DeleteAktiviteIlgili(Moduller.Cari, "C2", 5, 0)
         Assert.Equal(1, db.Deger("SELECT COUNT(*) FROM TEKAKT WHERE TEKAKTKOD=@0", "C2"))
         Assert.Equal(0, db.Deger("SELECT COUNT(*) FROM TEKAKTILG WHERE TEKAKTILGKOD=@0", "C2"))
-        ' Zero takes every sequence number of RefNo and Kod, whatever the module.
+        ' Zero takes every sequence number of RefNo and Kod in the module; another module's stay.
         akt.DeleteAktivite(Moduller.Cari, "C1", 5, 0)
-        Assert.Equal({"C2"}, Satirlar("SELECT TEKAKTKOD FROM TEKAKT"))
-        Assert.Empty(Satirlar("SELECT * FROM TEKAKTILG"))
+        Assert.Equal({"C1|103", "C2|2"}, Satirlar("SELECT TEKAKTKOD, TEKAKTMODUL FROM TEKAKT ORDER BY TEKAKTKOD"))
+        Assert.Equal({"C1|103"}, Satirlar("SELECT TEKAKTILGKOD, TEKAKTILGMODUL FROM TEKAKTILG"))
     End Sub
 
     <Fact>

@@ -171,8 +171,8 @@ TEKAKTILGKOD,TEKAKTILGMODUL) VALUES(@TEKAKTILGSATKOD,@TEKAKTILGREFNO,@TEKAKTILGS
             Return L
         End Function
         ''' <summary>
-        ''' The delete filters by RefNo and Kod. SiraNo 0 removes every sequence number under that
-        ''' pair, and any other value removes just that one.
+        ''' The delete filters by RefNo, Kod and module. SiraNo 0 removes every sequence number under
+        ''' that key, and any other value removes just that one.
         ''' </summary>
         Public Sub DeleteAktivite(ByVal Mdl As Enums.Moduller, ByVal Kod As String, ByVal RefNo As Integer, ByVal SiraNo As Integer)
             Try
@@ -183,9 +183,10 @@ TEKAKTILGKOD,TEKAKTILGMODUL) VALUES(@TEKAKTILGSATKOD,@TEKAKTILGREFNO,@TEKAKTILGS
 
                 Command.Parameters.Clear()
                 Command.CommandText = "DELETE FROM " & Catalog & "..TEKAKT WHERE TEKAKTREFNO=@RefNo
-AND TEKAKTKOD=@Kod " & SrN & ""
+AND TEKAKTKOD=@Kod AND TEKAKTMODUL=@Modul " & SrN & ""
                 Command.Parameters.AddWithValue("@RefNo", CStr(RefNo))
                 Command.Parameters.AddWithValue("@Kod", Kod)
+                Command.Parameters.AddWithValue("@Modul", CStr(Mdl))
                 ' @SiraNo is always supplied, even when the SrN filter that uses it is left out.
                 Command.Parameters.AddWithValue("@SiraNo", CStr(SiraNo))
                 Command.ExecuteNonQuery()
@@ -233,17 +234,18 @@ AND TEKAKTKOD=@Kod " & SrN & ""
 
                 If imageBytes IsNot Nothing AndAlso imageBytes.Length > 0 Then
                     Using ms As New MemoryStream(imageBytes)
-                        Dim originalImage As Image = Image.FromStream(ms)
+                        Using originalImage As Image = Image.FromStream(ms)
 
-                        ' The image is always scaled to 16x16 whatever its aspect ratio, so a
-                        ' 32x16 source is squeezed to half width. It is drawn at the cell's
-                        ' top-left corner.
-                        Using smallImage As Bitmap = New Bitmap(16, 16)
-                            Using g As Graphics = Graphics.FromImage(smallImage)
-                                g.DrawImage(originalImage, 0, 0, 16, 16)
+                            ' The image is always scaled to 16x16 whatever its aspect ratio, so a
+                            ' 32x16 source is squeezed to half width. It is drawn at the cell's
+                            ' top-left corner.
+                            Using smallImage As Bitmap = New Bitmap(16, 16)
+                                Using g As Graphics = Graphics.FromImage(smallImage)
+                                    g.DrawImage(originalImage, 0, 0, 16, 16)
+                                End Using
+
+                                e.Cache.DrawImage(smallImage, e.Bounds.Location)
                             End Using
-
-                            e.Cache.DrawImage(smallImage, e.Bounds.Location)
                         End Using
                     End Using
                 End If
@@ -254,13 +256,14 @@ AND TEKAKTKOD=@Kod " & SrN & ""
             Try
                 If Command.Connection.State = ConnectionState.Closed Then Command.Connection.Open()
                 Dim SrN As String = ""
-                ' A zero SiraNo deletes every related row for RefNo and Kod, the same as
+                ' A zero SiraNo deletes every related row for RefNo, Kod and module, the same as
                 ' DeleteAktivite.
                 If SiraNo = 0 Then Else SrN = " AND TEKAKTILGSIRANO=@SiraNo"
                 Command.Parameters.Clear()
-                Command.CommandText = "DELETE FROM " & Catalog & "..TEKAKTILG WHERE TEKAKTILGREFNO=@RefNo AND TEKAKTILGKOD=@Kod " & SrN & ""
+                Command.CommandText = "DELETE FROM " & Catalog & "..TEKAKTILG WHERE TEKAKTILGREFNO=@RefNo AND TEKAKTILGKOD=@Kod AND TEKAKTILGMODUL=@Modul " & SrN & ""
                 Command.Parameters.AddWithValue("@RefNo", CStr(RefNo))
                 Command.Parameters.AddWithValue("@Kod", If(Kod, ""))
+                Command.Parameters.AddWithValue("@Modul", CStr(Mdl))
                 Command.Parameters.AddWithValue("@SiraNo", CStr(SiraNo))
 
                 Command.ExecuteNonQuery()
@@ -312,35 +315,36 @@ AND TEKAKTILGREFNO=@RefNo AND TEKAKTILGMODUL=@Modul"
                 Command.CommandText = "select top 1 * from " & Catalog & "..TEKAKT WITH(NOLOCK)
 WHERE TEKAKTKOD=@Kod AND TEKAKTSIRANO=@SiraNo AND TEKAKTREFNO=@RefNo AND TEKAKTMODUL=@Modul"
 
-                Dim Dr As SqlDataReader = Command.ExecuteReader
-                If Dr.Read = True Then
-                    ' Converting a trimmed string to Integer throws on an empty value. The
-                    ' exception is rethrown to the caller.
-                    L.TEKAKTREFNO = CType(Dr("TEKAKTREFNO").ToString.Trim, Integer)
-                    L.TEKAKTKOD = Dr("TEKAKTKOD").ToString.Trim
-                    L.TEKAKTSIRANO = Dr("TEKAKTSIRANO").ToString.Trim
-                    L.TEKAKTMODUL = CType(Dr("TEKAKTMODUL").ToString.Trim, Enums.Moduller)
-                    L.TEKAKTTAMAM = Dr("TEKAKTTAMAM").ToString.Trim
-                    L.TEKAKTTAR = Dr("TEKAKTTAR").ToString.Trim
-                    L.TEKAKTNOT = Dr("TEKAKTNOT").ToString.Trim
-                    L.TEKAKTHATIRLAT = Dr("TEKAKTHATIRLAT").ToString.Trim
-                    ' A null or empty reminder date becomes the "1900-01-01 00:00:00.000" string,
-                    ' so callers never see an empty value here. A DBNull converts to "" through
-                    ' ToString.
-                    L.TEKAKTHATTAR = If(Dr("TEKAKTHATTAR").ToString.Trim = "" Or Dr("TEKAKTHATTAR") Is Nothing, "1900-01-01 00:00:00.000", Dr("TEKAKTHATTAR").ToString.Trim)
-                    L.TEKAKTHATNOT = Dr("TEKAKTHATNOT").ToString.Trim
-                    L.TEKAKTEKLEYEN = Dr("TEKAKTEKLEYEN").ToString.Trim
-                    L.TEKAKTGUNCELLEYEN = Dr("TEKAKTGUNCELLEYEN").ToString.Trim
-                    L.TEKAKTEKLEMETAR = Dr("TEKAKTEKLEMETAR").ToString.Trim
-                    L.TEKAKTGUNCELLEMETAR = Dr("TEKAKTGUNCELLEMETAR").ToString.Trim
-                    L.TEKAKTDURUMU = Dr("TEKAKTDURUMU").ToString.Trim
-                    L.TEKAKTNEDEN = CType(Dr("TEKAKTNEDEN").ToString.Trim, Integer)
-                    L.TEKAKTOKMESAJ = Dr("TEKAKTOKMESAJ").ToString.Trim
-                    L.LISTILGILI = L_Ilg
-                    Dr.Close()
-                Else
-                    Dr.Close()
-                End If
+                Using Dr As SqlDataReader = Command.ExecuteReader
+                    If Dr.Read = True Then
+                        ' Converting a trimmed string to Integer throws on an empty value. The
+                        ' exception is rethrown to the caller.
+                        L.TEKAKTREFNO = CType(Dr("TEKAKTREFNO").ToString.Trim, Integer)
+                        L.TEKAKTKOD = Dr("TEKAKTKOD").ToString.Trim
+                        L.TEKAKTSIRANO = Dr("TEKAKTSIRANO").ToString.Trim
+                        L.TEKAKTMODUL = CType(Dr("TEKAKTMODUL").ToString.Trim, Enums.Moduller)
+                        L.TEKAKTTAMAM = Dr("TEKAKTTAMAM").ToString.Trim
+                        L.TEKAKTTAR = Dr("TEKAKTTAR").ToString.Trim
+                        L.TEKAKTNOT = Dr("TEKAKTNOT").ToString.Trim
+                        L.TEKAKTHATIRLAT = Dr("TEKAKTHATIRLAT").ToString.Trim
+                        ' A null or empty reminder date becomes the "1900-01-01 00:00:00.000" string,
+                        ' so callers never see an empty value here. A DBNull converts to "" through
+                        ' ToString.
+                        L.TEKAKTHATTAR = If(Dr("TEKAKTHATTAR").ToString.Trim = "" Or Dr("TEKAKTHATTAR") Is Nothing, "1900-01-01 00:00:00.000", Dr("TEKAKTHATTAR").ToString.Trim)
+                        L.TEKAKTHATNOT = Dr("TEKAKTHATNOT").ToString.Trim
+                        L.TEKAKTEKLEYEN = Dr("TEKAKTEKLEYEN").ToString.Trim
+                        L.TEKAKTGUNCELLEYEN = Dr("TEKAKTGUNCELLEYEN").ToString.Trim
+                        L.TEKAKTEKLEMETAR = Dr("TEKAKTEKLEMETAR").ToString.Trim
+                        L.TEKAKTGUNCELLEMETAR = Dr("TEKAKTGUNCELLEMETAR").ToString.Trim
+                        L.TEKAKTDURUMU = Dr("TEKAKTDURUMU").ToString.Trim
+                        L.TEKAKTNEDEN = CType(Dr("TEKAKTNEDEN").ToString.Trim, Integer)
+                        L.TEKAKTOKMESAJ = Dr("TEKAKTOKMESAJ").ToString.Trim
+                        L.LISTILGILI = L_Ilg
+                        Dr.Close()
+                    Else
+                        Dr.Close()
+                    End If
+                End Using
 
                 Return L
             Catch ex As Exception
