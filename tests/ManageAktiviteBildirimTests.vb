@@ -150,6 +150,10 @@ Public Class ManageAktiviteBildirimTests
         Assert.Equal({"K1_0_0_0_0_4.obredex", "K7_0_0_0_0_5.obredex"}, dosyalar().Where(Function(f) f.Contains("_0_0_0_0_")).ToArray())
         Assert.Equal({"BAŞLIK: Toplantı", "KOD: ", "BİLDİRİM ID: 5", "REFNO: 0", "AÇIKLAMA: Saat 10'da", "OLUŞTURAN: K1"},
                      System.IO.File.ReadAllLines(System.IO.Path.Combine(Islemler.Path.BildirimPath, "K7_0_0_0_0_5.obredex")).Take(6))
+
+        ' A module without its own topics is written with an empty topic text.
+        m.BildirimYaz(Moduller.Cari, 1, 1, "C1", 3)
+        Assert.Equal({"2|1||Zehra Tarafından "}, Satirlar("SELECT MODUL, KONU, KONUACIKLAMA, ACIKLAMA FROM TBILDIRIM WHERE MODUL=@0", 2))
     End Sub
 
     <Fact>
@@ -171,7 +175,8 @@ Public Class ManageAktiviteBildirimTests
         ' A reminder reaches the sender too; a code missing from CARKART is named from SATKART.
         m.BildirimYazAkt(2, 2, "P1", 6, 1, 43, #2024-03-05#, "'K1','K2'", True, "Yarın ara")
         Assert.Equal("Zehra Tarafından Aday AŞ Adlı Potansiyel Cari İçin Aktivite Oluşturuldu.", db.Deger("SELECT ACIKLAMA FROM TBILDIRIM WHERE ID=@0", 2))
-        Assert.Equal({"AÇIKLAMA: Yarın ara", "AKTİVİTE MODUL: 43"}, dosya("K1_103_2_2_6_2.obredex").Where(Function(s) s.StartsWith("AÇIKLAMA") OrElse s.StartsWith("AKTİVİTE MODUL")))
+        Assert.Equal({"BAŞLIK: Zehra Tarafından Aday AŞ Adlı Cari İçin Oluşturulan Hatırlatma !", "AÇIKLAMA: Yarın ara", "AKTİVİTE MODUL: 43"},
+                     dosya("K1_103_2_2_6_2.obredex").Where(Function(s) s.StartsWith("BAŞLIK") OrElse s.StartsWith("AÇIKLAMA") OrElse s.StartsWith("AKTİVİTE MODUL")))
         Assert.True(System.IO.File.Exists(System.IO.Path.Combine(Islemler.Path.BildirimPath, "K2_103_2_2_6_3.obredex")))
 
         Dim g = m.BildirimAciklamaGetir(Moduller.Kalite, KaliteLogKonu.KaliteKontrolKabul, "Ali")

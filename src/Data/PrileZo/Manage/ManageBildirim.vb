@@ -52,7 +52,7 @@ Public Class ManageBildirim
             Command.Parameters.AddWithValue("@MODUL", Modul)
             Command.Parameters.AddWithValue("@MODULACIKLAMA", modulName)
             Command.Parameters.AddWithValue("@KONU", Konu)
-            Command.Parameters.AddWithValue("@KONUACIKLAMA", mesajBaslik)
+            Command.Parameters.AddWithValue("@KONUACIKLAMA", If(mesajBaslik, ""))
             Command.Parameters.AddWithValue("@TIPI", Tipi)
             Command.Parameters.AddWithValue("@ACIKLAMA", Aciklama)
             Command.Parameters.AddWithValue("@KYTKOD", KytKod)
@@ -153,17 +153,18 @@ Public Class ManageBildirim
                 System.IO.Directory.CreateDirectory(Path)
             End If
             Dim Aciklama As String = ""
-            Command.CommandText = $"SELECT TOP 1 CARUNVAN FROM {Islemler.SirketName}..CARKART WHERE CARKOD=@KYTKOD"
+            Command.CommandText = $"SELECT TOP 1 CARUNVAN FROM {SirketName}..CARKART WHERE CARKOD=@KYTKOD"
             Command.Parameters.Clear()
             Command.Parameters.AddWithValue("@KYTKOD", KytKod)
             Dim CariAdi As String = Command.ExecuteScalar()
             If CariAdi <> "" Then
                 Aciklama = $"{KulAdi} Tarafından {CariAdi} Adlı Cari İçin Aktivite Oluşturuldu."
             Else
-                Command.CommandText = $"SELECT TOP 1 SATUNVAN FROM {Islemler.SirketName}..SATKART WHERE SATKOD=@KYTKOD"
+                Command.CommandText = $"SELECT TOP 1 SATUNVAN FROM {SirketName}..SATKART WHERE SATKOD=@KYTKOD"
                 Command.Parameters.Clear()
                 Command.Parameters.AddWithValue("@KYTKOD", KytKod)
                 Dim PotansiyelAdi As String = Command.ExecuteScalar()
+                CariAdi = PotansiyelAdi
                 Aciklama = $"{KulAdi} Tarafından {PotansiyelAdi} Adlı Potansiyel Cari İçin Aktivite Oluşturuldu."
             End If
 
