@@ -75,10 +75,10 @@ Public Class ManageDepoTalepFuarTests
         Assert.Equal(6, m.Takip(k))
         k.Connection.Close()
 
-        ' A slip without a line list: the error is shown, the slip stays written and its id is returned.
+        ' A slip without a line list: the error is shown and no id is returned; the slip stays written.
         Dim metinler As New List(Of String)
         Cevapla(MesajKutusu(DialogResult.OK, metinler))
-        Assert.Equal({1}, m.CreateDepoTalep(New List(Of ModelDepoTalep.TDEPTALFIS) From {New ModelDepoTalep.TDEPTALFIS}))
+        Assert.Null(m.CreateDepoTalep(New List(Of ModelDepoTalep.TDEPTALFIS) From {New ModelDepoTalep.TDEPTALFIS}))
         Assert.StartsWith("Boş (null)", metinler.Single())
         Assert.Equal(1, db.Oku("SELECT * FROM TDEPTALFIS").Rows.Count)
     End Sub

@@ -141,8 +141,8 @@ WHERE TALFISID=@TALFISID"
 			End Try
 		End Function
 		''' <summary>
-		''' A failing line stops the remaining lines. The error is only shown, so CreateDepoTalep
-		''' carries on with the next slip.
+		''' A failing line stops the remaining lines. The error is passed on, so CreateDepoTalep
+		''' shows it and returns Nothing.
 		''' </summary>
 		Public Sub CreateDepoTalepHar(_Hareket As TDEPTALFIS)
 			Try
@@ -174,7 +174,7 @@ VALUES(@TALHARFISID,@TALHARTAKIPNO,@TALHARSTKKOD,@TALHARSTKCINS,@TALHARSTKBRM,
 					Command.Parameters.Clear()
 				Next
 			Catch ex As Exception
-				Msg.Hata(ex)
+				Throw
 			End Try
 		End Sub
 		Public Sub DeleteDepoTalep(Id As Integer)
@@ -207,9 +207,9 @@ VALUES(@TALHARFISID,@TALHARTAKIPNO,@TALHARSTKKOD,@TALHARSTKCINS,@TALHARSTKBRM,
 		''' closed.
 		''' </summary>
 		Public Function Takip(command As SqlCommand) As Integer
+			Dim dr As SqlDataReader = Nothing
 			Try
 				Dim result As Integer = 0
-				Dim dr As SqlDataReader = Nothing
 				If command.Connection.State = ConnectionState.Closed Then command.Connection.Open()
 				' SABITLER is checked first. TSABITLER is read only when SABITLER has no matching
 				' row.
@@ -233,6 +233,7 @@ WHERE SABITMODUL='" & ElleVel.Obredex.Enums.Moduller.Depo & "' AND SABITKONU='" 
 			Catch ex As Exception
 				' Unlike the other methods, errors here are rethrown to the caller, with the stack
 				' trace appended to the message.
+				If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
 				Throw New Exception(ex.Message & vbNewLine & ex.StackTrace)
 			End Try
 		End Function
