@@ -29,10 +29,15 @@ Namespace Data.PrileZo.Manage
         End Class
 
         Public Function FuarKayitOlustur(model As List(Of TFUARFIS)) As List(Of ResultFuar)
+            Dim Tran As SqlTransaction = Nothing
             Try
                 Dim List As New List(Of ResultFuar)
                 Dim RefNo As Integer
                 If Command.Connection.State = ConnectionState.Closed Then Command.Connection.Open()
+                If Command.Transaction Is Nothing Then
+                    Tran = Command.Connection.BeginTransaction()
+                    Command.Transaction = Tran
+                End If
 
                 Dim FS As New FileSystem
                 For Each item In model
@@ -109,7 +114,7 @@ Namespace Data.PrileZo.Manage
                         RefNo = CInt(Command.ExecuteScalar)
                     End If
                     Dim KartVizitFile As String = item.KARTVIZITPATH & "\" & RefNo
-                    If Not My.Computer.FileSystem.DirectoryExists(KartVizitFile) Then
+                    If item.KARTVIZITPATH.ToString.Trim <> "" AndAlso Not My.Computer.FileSystem.DirectoryExists(KartVizitFile) Then
                         My.Computer.FileSystem.CreateDirectory(KartVizitFile)
                     End If
                     DeleteFuarHar(RefNo)
@@ -139,8 +144,16 @@ Namespace Data.PrileZo.Manage
                     Next
 
                 Next
+                If Tran IsNot Nothing Then
+                    Tran.Commit()
+                    Command.Transaction = Nothing
+                End If
                 Return List
             Catch ex As Exception
+                If Tran IsNot Nothing Then
+                    Tran.Rollback()
+                    Command.Transaction = Nothing
+                End If
                 Throw
             End Try
         End Function
