@@ -58,18 +58,25 @@ Public Class ManageIseAlimPersonelTests
     End Sub
 
     <Fact>
-    Public Sub IseAlim_EksikListeHataVerirYapilanlarKalir()
+    Public Sub IseAlim_EksikListeHataVerirHicbirSeyYazilmaz()
         Dim m As New ManageIseAlim(db.Command, db.Master, "AYSE", "Ayşe", db.Sirket, db.IK)
         Dim g = Aday()
         m.InsertIseAlim(g)
-        ' A list left Nothing: its stored rows are already deleted, the earlier lists rewritten, nothing is undone.
+        Dim ilk = Listeler()
+        ' A list left Nothing: the applicant and every list are rolled back to what was stored.
         g.Aday.ADAYADI = "Yeni"
         g.Sertifikalar.Clear()
         g.Referanslar = Nothing
         Dim ex = Assert.Throws(Of Exception)(Sub() m.InsertIseAlim(g))
         Assert.StartsWith("Hata oluştu: ", ex.Message)
-        Assert.Equal("Yeni", db.Deger($"SELECT ADAYADI FROM {db.IK}..TIK_ISEALIMADAY"))
-        Assert.Equal({"BAGLANTI 1 Web", "TECRUBE 1 T1", "TECRUBE 1 T2", "HOBI 1 Satranç", "OGRENIM 1 Lise", "DIL 1 EN", "BECERI 1 1"}, Listeler())
+        Assert.Equal("Ayşe", db.Deger($"SELECT ADAYADI FROM {db.IK}..TIK_ISEALIMADAY"))
+        Assert.Equal(ilk, Listeler())
+        ' A new applicant is not left behind, and keeps id 0 for the next try.
+        Dim yeni = Aday()
+        yeni.Referanslar = Nothing
+        Assert.Throws(Of Exception)(Sub() m.InsertIseAlim(yeni))
+        Assert.Equal(0, yeni.Aday.ADAYID)
+        Assert.Equal(1, CInt(db.Deger($"SELECT COUNT(*) FROM {db.IK}..TIK_ISEALIMADAY")))
     End Sub
 
     Private Shared Function Izin(Optional id As Integer = 0, Optional bas As Date = #3/15/2024 8:30:00 AM#) As ModelPersonel.PERIZIN

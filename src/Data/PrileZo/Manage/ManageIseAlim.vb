@@ -61,11 +61,18 @@ Public Class ManageIseAlim
         Dim Diller = model.Diller
         Dim Beceriler = model.Beceriler
 
-        ' Each statement runs as soon as it is reached. If one fails partway, the deletes and
-        ' inserts already done are not undone by this method.
+        ' Each statement runs inside one transaction, begun here unless the command already has
+        ' one. If one fails partway, the deletes and inserts already done are rolled back.
+        Dim Tran As SqlClient.SqlTransaction = Nothing
+        Dim YeniAday As Boolean = False
         Try
+            If Command.Transaction Is Nothing Then
+                Tran = Command.Connection.BeginTransaction()
+                Command.Transaction = Tran
+            End If
             ' Aday kaydet
             If Aday.ADAYID = 0 Then
+                YeniAday = True
                 ' IKName is spliced into the text as the database part of a three-part table name,
                 ' and only the values go in as parameters. The same pattern holds for every
                 ' statement below.
@@ -196,7 +203,7 @@ Public Class ManageIseAlim
             ' below follows the same delete-then-insert rule.
             Command.ExecuteNonQuery()
             ' The delete for this table has already run when the loop starts. If the list is
-            ' Nothing, the stored rows are gone and the exception goes to the Catch.
+            ' Nothing, the exception goes to the Catch, which rolls the delete back.
             For Each Sertifika In Sertifikalar
                 ' CommandText is reassigned on each pass because the DELETE above left its own
                 ' text on the shared command.
@@ -339,12 +346,25 @@ Public Class ManageIseAlim
                 Command.ExecuteNonQuery()
             Next
 
+            If Tran IsNot Nothing Then
+                Tran.Commit()
+                Command.Transaction = Nothing
+            End If
+
             ' Set only after every list is written. On any failure the exception is thrown
             ' instead, and no result is returned.
             Result.AdayId = AdayId
 
             Return Result
         Catch ex As Exception
+            If Tran IsNot Nothing Then
+                Command.Transaction = Nothing
+                Try
+                    Tran.Rollback()
+                Catch
+                End Try
+                If YeniAday Then Aday.ADAYID = 0
+            End If
             ' Callers always get a plain Exception carrying only the message text. The original
             ' exception type and stack trace are not attached as InnerException.
             Throw New System.Exception("Hata oluştu: " & ex.Message)
