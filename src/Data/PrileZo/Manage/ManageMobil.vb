@@ -19,6 +19,7 @@ Namespace Data.PrileZo.Manage
         End Function
         Public Sub Create(_ParamList As List(Of ModelParametersMobil))
             Try
+                Command.CommandText = ""
                 For Each item In _ParamList
                     Command.CommandText += $" INSERT INTO {MasterName}..TSABITLERMOBIL(SABITSIRKET,SABITMODUL,SABITKONU,
                     SABITINT,SABITSTR,SABITDBL,SABITDATE,SABITYETGRUPID,SABITUYGULAMA) 
