@@ -136,6 +136,7 @@ Namespace Data.PrileZo.Manage
             End Try
         End Function
         Public Function CreateServis(Servis As TSERVIS) As List(Of IResultSatisSonrasiHizmet)
+            Dim Locked As Boolean = False
             Try
                 Dim Returned As New List(Of IResultSatisSonrasiHizmet)
                 Dim dr As SqlClient.SqlDataReader = Nothing
@@ -144,9 +145,10 @@ Namespace Data.PrileZo.Manage
                 Dim EventNo As Integer = 0
 
                 ' The lock is taken before the number is read, so reading the next number and
-                ' writing it back happen under the same lock. SetLockTable is reached only after
-                ' every later step succeeds.
+                ' writing it back happen under the same lock. SetLockTable releases it after the
+                ' last step, or in the catch block if a step fails.
                 General.GetLockTable(Moduller.Servis)
+                Locked = True
 
                 If SerId = 0 Then
 
@@ -236,6 +238,7 @@ VALUES('" & SerId & "'," & Prm(ArizaKod) & "," & Prm(ArizaAcik) & ")"
                 Command.Parameters.Clear()
                 General.SetSirketLog(Moduller.Servis, KulKod, SerId, "", Enums.Eta.SirlogKytTipi.Fis, Enums.Eta.SirlogKonu.Fis)
                 General.SetLockTable(Moduller.Servis)
+                Locked = False
 
                 Returned.Add(New IResultSatisSonrasiHizmet With {
                         .RefNo = SerId,
@@ -243,6 +246,10 @@ VALUES('" & SerId & "'," & Prm(ArizaKod) & "," & Prm(ArizaAcik) & ")"
                              })
                 Return Returned
             Catch ex As Exception
+                If Locked Then
+                    Command.Parameters.Clear()
+                    General.SetLockTable(Moduller.Servis)
+                End If
                 Throw New Exception(ex.Message & vbNewLine & ex.StackTrace)
             End Try
         End Function
