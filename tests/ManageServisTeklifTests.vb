@@ -203,7 +203,7 @@ Public Class ManageServisTeklifTests
         Params.ParamList.Siparis.GSatisSiparisFinansYayinIzinVer = 1
         ' A rejected quote is still turned into an order; the activity records it as lost.
         Assert.Equal(1, m.TeklifOnay(id, 203, Moduller.Teklif, Onay(TeklifOnayDurum.RedEdildi)))
-        Assert.Equal({"1:C9:Teklif Firması"}, Satirlar("SELECT SIPFISREFNO, SIPFISCARKOD, SIPFISCARUNVAN FROM SIPFIS"))
+        Assert.Equal({"1:C9:Gerçek Firma"}, Satirlar("SELECT SIPFISREFNO, SIPFISCARKOD, SIPFISCARUNVAN FROM SIPFIS"))
         Assert.Equal({"Çek:Tahsilat:Cari:C9:Gerçek Firma:2024-08-01:Taksit:120.5:TL:1:17:TEST"},
                      Satirlar("SELECT FINPLNKATEGORI, FINPLNISLEM, FINPLNKARTTIPI, FINPLNKARTKODU, FINPLNKARTUNVAN, FINPLNVADETAR, FINPLNACIKLAMA, FINPLNTUTAR, FINPLNDDOVIZKODU, FINPLNKAYNAKID, FINPLNKAYNAK, FINPLNILKKULKOD FROM FINPLN"))
         Assert.Equal({$"{id}:1:Kaybedildi:Ayşe Tarafından Teklif Kaybedildi"}, Satirlar("SELECT TEKFISONAYREFNO, TEKFISONAYFLAG, TEKAKTDURUMU, TEKAKTOKMESAJ FROM TTEKFISONAY, TEKAKT"))

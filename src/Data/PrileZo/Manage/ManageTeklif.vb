@@ -106,7 +106,7 @@ VALUES('{Con.DateToSting(Fis.TEKFISTAR)}','{Fis.TEKFISID}','{satir.TFTTIPI}','{s
                 ' The date, ref number and all other fields come from each row. Nothing is taken
                 ' from a header.
                 For Each satir In _Toplam.OrderBy(Function(x) x.THTKONU)
-                    Command.CommandText = $"INSERT INTO TTEKHARTOPLAM(THTTAR,THTREFNO,THTTIPI,THTGCFLAG,THTKAYONC,THTAKFLAG,THTKAYNAK,THTIADEFLAG,THTKDVDAHILFLAG,
+                    Command.CommandText = $"INSERT INTO {Islemler.SirketName}..TTEKHARTOPLAM(THTTAR,THTREFNO,THTTIPI,THTGCFLAG,THTKAYONC,THTAKFLAG,THTKAYNAK,THTIADEFLAG,THTKDVDAHILFLAG,
 THTCARKOD,THTEVRAKNO1,THTEVRAKNO2,THTEVRAKNO3,THTKONU,THTBASLIK,THTTUTAR,THTONCELIK,THTFORMUL,THTMATRAH,THTORAN,THTKDVORAN,THTDOVKOD,THTDOVTUR,THTDOVTUTAR,
 THTVADETAR,THTTAMSAYI1,THTTAMSAYI2,THTTAMSAYI3,THTKOSUL,THTACIKLAMA1,THTSAYI1,THTVADESAYI,THTKARTKOD,THTEFATFLAG) 
 VALUES('{Con.DateToSting(satir.THTTAR)}','{satir.THTREFNO}','{satir.THTTIPI}','{satir.THTGCFLAG}','{satir.THTKAYONC}',
@@ -397,7 +397,7 @@ FROM {Islemler.SirketName}..TTEKHAR WITH(NOLOCK) WHERE TEKHARTEKFISID='{TeklifId
                         _Fis.Add(New Data.Eta.Models.ModelSiparisGrup.SIPFIS With {.SIPFISADRES1 = Adres1,
                               .SIPFISADRES2 = Adres2,
                               .SIPFISADRES3 = Adres3,
-                              .SIPFISCARUNVAN = drSip("TEKFISCARUNVAN").ToString.Trim,
+                              .SIPFISCARUNVAN = CariUnv,
                               .SIPFISCARKOD = CariKod,
                               .SIPFISEVRAKNO2 = drSip("TEKFISEVRAKNO").ToString.Trim,
                               .SIPFISANADEPO = drSip("TEKFISDEPOKOD").ToString.Trim,
