@@ -314,19 +314,19 @@ ORDER BY
                 Command.Parameters.AddWithValue("@istasyonKodu", istasyonKodu)
 
                 ' This reader must be closed before the break query runs on the same command.
-                Dim reader = Command.ExecuteReader()
-                While reader.Read()
-                    Dim basSaatStr = reader("MAKMESBASSAAT").ToString()
-                    Dim bitSaatStr = reader("MAKMESBITSAAT").ToString()
+                Using reader = Command.ExecuteReader()
+                    While reader.Read()
+                        Dim basSaatStr = reader("MAKMESBASSAAT").ToString()
+                        Dim bitSaatStr = reader("MAKMESBITSAAT").ToString()
 
-                    ' TimeSpan.Parse throws on text it cannot read, and a NULL column gives empty
-                    ' text.
-                    Dim basSaat = TimeSpan.Parse(basSaatStr)
-                    Dim bitSaat = TimeSpan.Parse(bitSaatStr)
+                        ' TimeSpan.Parse throws on text it cannot read, and a NULL column gives empty
+                        ' text.
+                        Dim basSaat = TimeSpan.Parse(basSaatStr)
+                        Dim bitSaat = TimeSpan.Parse(bitSaatStr)
 
-                    mesaiAraliklari.Add((basSaat, bitSaat))
-                End While
-                reader.Close()
+                        mesaiAraliklari.Add((basSaat, bitSaat))
+                    End While
+                End Using
 
                 ' A station with no shift rows has no working time, so breaks are not read.
                 If mesaiAraliklari.Count = 0 Then Return 0
@@ -336,17 +336,17 @@ ORDER BY
                 Command.Parameters.Clear()
                 Command.Parameters.AddWithValue("@istasyonKodu", istasyonKodu)
 
-                Dim readerMola = Command.ExecuteReader()
-                While readerMola.Read()
-                    Dim basSaatStr = readerMola("MAKMOLABASSAAT").ToString()
-                    Dim bitSaatStr = readerMola("MAKMOLABITSAAT").ToString()
+                Using readerMola = Command.ExecuteReader()
+                    While readerMola.Read()
+                        Dim basSaatStr = readerMola("MAKMOLABASSAAT").ToString()
+                        Dim bitSaatStr = readerMola("MAKMOLABITSAAT").ToString()
 
-                    Dim basSaat = TimeSpan.Parse(basSaatStr)
-                    Dim bitSaat = TimeSpan.Parse(bitSaatStr)
+                        Dim basSaat = TimeSpan.Parse(basSaatStr)
+                        Dim bitSaat = TimeSpan.Parse(bitSaatStr)
 
-                    molaAraliklari.Add((basSaat, bitSaat))
-                End While
-                readerMola.Close()
+                        molaAraliklari.Add((basSaat, bitSaat))
+                    End While
+                End Using
 
                 ' 1. Gün mesaileri ve moladan sonra hesaplama yapılır
                 Dim tarih As Date = basTarih.Date
