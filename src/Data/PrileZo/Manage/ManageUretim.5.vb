@@ -107,7 +107,7 @@ Partial Public Class ManageUretim
                                             msg.SatinalmaMaliyet = MaliyetToplamiAna
                                         End If
                                     Else
-                                        Dim urtrecoprsureislem As Decimal = (CDec(If(urtrecOprSureArr(j) <> "" And urtrecOprSureArr(j) <> "0", urtrecOprSureArr(j), 0)) * (If(Fason = 1, 1, urtrecmiktar))) + CDec(If(urtrecOprSetupSureArr(j) <> "" And urtrecOprSetupSureArr(j) <> "0", urtrecOprSetupSureArr(j), 0))
+                                        Dim urtrecoprsureislem As Decimal = (CDec(If(urtrecOprSureArr(j) <> "" And urtrecOprSureArr(j) <> "0", urtrecOprSureArr(j), 0)) * (If(Fason = 1, 1, urtrecmiktar))) + CDec(If(j < urtrecOprSetupSureArr.Length AndAlso urtrecOprSetupSureArr(j) <> "" AndAlso urtrecOprSetupSureArr(j) <> "0", urtrecOprSetupSureArr(j), 0))
                                         komut.CommandText = "SELECT MAKISCILIKMALIYET,MAKGENELURTMALIYET FROM " & Islemler.SirketName & "..TMAKINE WHERE MAKKOD='" & urtrecIstasyonArr(j).ToString.Trim.Replace("'", "''") & "'"
                                         Dim dtOpr As New DataTable
                                         Dim dadOpr As New SqlDataAdapter(komut)
@@ -145,6 +145,7 @@ Partial Public Class ManageUretim
             msg.ToplamMaliyet = MaliyetToplamiAna
             Return msg
         Catch ex As Exception
+            Throw
         End Try
 
     End Function
