@@ -108,9 +108,9 @@ Public Class ManageUretimMaliyetTests
         t = m.MaliyetHesaplaTeorik(False, "MAMUL", 10D, db.Command, "1", "2", "", "", 0)
         Assert.Equal({70D, 230D, 115D, 415D, 23D}, {t.SatinalmaMaliyet, t.IscilikMaliyet, t.GenelUretimMaliyet, t.ToplamMaliyet, t.ToplamSure})
 
-        ' No recipe: the latest price as it stands (not times the quantity), at its date's rates; no price: flagged.
+        ' No recipe: the latest price times the quantity, at its date's rates; no price: flagged.
         t = m.MaliyetHesaplaTeorik(True, "HAM1", 5D, db.Command, "1", "2", "", "", 0)
-        Assert.Equal({12D, 12D, 12D / 35}, {t.SatinalmaMaliyet, t.ToplamMaliyet, t.ToplamMaliyetEuro})
+        Assert.Equal({60D, 60D, 60D / 35}, {t.SatinalmaMaliyet, t.ToplamMaliyet, t.ToplamMaliyetEuro})
         Assert.True(m.MaliyetHesaplaTeorik(True, "YOK", 1D, db.Command, "1", "2", "", "", 0).MaliyetsizSaha)
         ' With the recipe module off, MAMUL is priced as a purchase too.
         Islemler.Config(0).MdlUretimRecete = False

@@ -38,7 +38,7 @@ Partial Public Class ManageUretim
                 If Maliyetler.Rows.Count > 0 Then
                     DovizBilgisiYukle(yeniMaliyet, komut, Maliyetler, Maliyetler(0)("STKHARTAR"))
 
-                    yeniMaliyet.SatinalmaMaliyet = Maliyetler(0)("STKHARFIYAT")
+                    yeniMaliyet.SatinalmaMaliyet = CDec(Maliyetler(0)("STKHARFIYAT")) * miktar
                     yeniMaliyet.ToplamMaliyet = yeniMaliyet.SatinalmaMaliyet
                     DovizMaliyetleriniHesapla(yeniMaliyet)
                     MaliyetToplaminaEkle(ToplamMaliyetler, yeniMaliyet)
@@ -285,7 +285,7 @@ OPTION (MAXRECURSION 100)"
                                     End If
 
                                 Else
-                                    Dim hesaplanatoplamsure As Decimal = (CDec(If(arrsure(j) <> "" And arrsure(j) <> "0", arrsure(j), 0)) * If(disarimi = 1, 1, urtboyutekimik)) + CDec(If(subarrsure(j) <> "" And subarrsure(j) <> "0", subarrsure(j), 0))
+                                    Dim hesaplanatoplamsure As Decimal = (DecimalDeger(ListeDegeri(arrsure, j)) * If(disarimi = 1, 1, urtboyutekimik)) + DecimalDeger(ListeDegeri(subarrsure, j))
                                     komut.CommandText = "SELECT MAKISCILIKMALIYET,MAKGENELURTMALIYET FROM " & Islemler.SirketName & "..TMAKINE WHERE MAKKOD=@MAKKOD"
                                     komut.Parameters.Add("@MAKKOD", SqlDbType.VarChar).Value = arristasyon(j).ToString.Trim
                                     Dim dtmaliyet As New DataTable
@@ -295,8 +295,8 @@ OPTION (MAXRECURSION 100)"
                                     If dtmaliyet.Rows.Count > 0 Then
                                         Dim saatlikiscilik As Decimal = dtmaliyet(0)("MAKISCILIKMALIYET")
                                         Dim saatlikgenelgider As Decimal = dtmaliyet(0)("MAKGENELURTMALIYET")
-                                        Dim surem As Decimal = If(j > arrsure.Length - 1, 0, arrsure(j))
-                                        Dim surestm As Decimal = If(j > subarrsure.Length - 1, 0, subarrsure(j))
+                                        Dim surem As Decimal = DecimalDeger(ListeDegeri(arrsure, j))
+                                        Dim surestm As Decimal = DecimalDeger(ListeDegeri(subarrsure, j))
                                         ' Run time scales with quantity, but setup time is added
                                         ' once. For example, 0.5 per unit × 10 units + 2 setup =
                                         ' 7; a labour rate of 40 then gives 280.
