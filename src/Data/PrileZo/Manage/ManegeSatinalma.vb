@@ -605,10 +605,9 @@ VALUES(" & AddParam(item.ADRMODUL) & "," & AddParam(item.ADRKONU) & "," & AddPar
                 For Each item In _MuhKontrol.LISTMUHKONTROL
                     item.MUHKONTKOD = _MuhKontrol.SATKOD
                     Command.Parameters.Clear()
-                    ' The table name has no catalog prefix, so the row goes to the connection's
-                    ' current database; SATKART and ADRESLER use SirketName. The same holds for
-                    ' KIMLIKLER and STKTEDARIK below.
-                    Command.CommandText = "INSERT INTO MUHKONTROL(MUHKONTMODUL,MUHKONTKONU,MUHKONTTIP,MUHKONTKOD,MUHKONTREFNO,
+                    ' The table name carries the SirketName catalog prefix, as SATKART and
+                    ' ADRESLER do. The same holds for KIMLIKLER and STKTEDARIK below.
+                    Command.CommandText = "INSERT INTO " & SirketName & "..MUHKONTROL(MUHKONTMODUL,MUHKONTKONU,MUHKONTTIP,MUHKONTKOD,MUHKONTREFNO,
 MUHKONTISLEM,MUHKONTITEMNO,MUHKONTINT,MUHKONTSTR,MUHKONTDBL,MUHKONTDATE) VALUES(" & AddParam(item.MUHKONTMODUL) & "," & AddParam(item.MUHKONTKONU) & ",
 " & AddParam(item.MUHKONTTIP) & "," & AddParam(item.MUHKONTKOD) & "," & AddParam(item.MUHKONTREFNO) & "," & AddParam(item.MUHKONTISLEM) & "," & AddParam(item.MUHKONTITEMNO) & ",
 " & AddParam(item.MUHKONTINT) & "," & AddParam(item.MUHKONTSTR) & "," & AddParam(Con.DecimalToSting(item.MUHKONTDBL)) & "," & AddParam(Con.DateToSting(item.MUHKONTDATE)) & ")"
@@ -625,7 +624,7 @@ MUHKONTISLEM,MUHKONTITEMNO,MUHKONTINT,MUHKONTSTR,MUHKONTDBL,MUHKONTDATE) VALUES(
                 For Each item In _Kimlikler.LISTKIMLIKLER
                     item.KIMKOD = _Kimlikler.SATKOD
                     Command.Parameters.Clear()
-                    Command.CommandText = "INSERT INTO KIMLIKLER(KIMMODUL,KIMKONU,KIMKOD,KIMITEMNO,KIMVERDAIRE,KIMVERHESNO,KIMDOGTAR,KIMDOGYERI,
+                    Command.CommandText = "INSERT INTO " & SirketName & "..KIMLIKLER(KIMMODUL,KIMKONU,KIMKOD,KIMITEMNO,KIMVERDAIRE,KIMVERHESNO,KIMDOGTAR,KIMDOGYERI,
                     KIMBABAADI,KIMANAADI,KIMCINSIYET,KIMMEDENIHAL,KIMTAHSIL,KIMDINI,KIMKANGRUBU,KIMNUFBELSERI,KIMNUFBELNO,KIMNUFIL,KIMNUFILCE,KIMNUFMAHKOY,KIMNUFCILT,
                     KIMNUFAILENO,KIMNUFSIRA,KIMNUFVERYER,KIMNUFVERNEDEN,KIMNUFVERKAYIT,KIMNUFVERTARIH,KIMEHLIYETNO,KIMEHLIYETSINIF,KIMEHLVERTARIH,KIMSSKNO,KIMBAGKURNO,
                     KIMPASAPORTNO,KIMMERNISNO,KIMDIGEVRAK,KIMOZKOD,KIMACIK1,KIMACIK2,KIMACIK3,KIMUYRUKTC,KIMUYRUKDIGER,KIMDIGULKE) 
@@ -653,7 +652,7 @@ MUHKONTISLEM,MUHKONTITEMNO,MUHKONTINT,MUHKONTSTR,MUHKONTDBL,MUHKONTDATE) VALUES(
                 For Each item In _StkTedarik.LISTSTKTEDARIK
                     item.STKTEDCARKOD = _StkTedarik.SATKOD
                     Command.Parameters.Clear()
-                    Command.CommandText = "INSERT INTO STKTEDARIK(STKTEDSTKKOD,STKTEDBKOD,STKTEDSIRANO,STKTEDCARKOD,STKTEDGUN,STKTEDSIPMINMIKTAR,
+                    Command.CommandText = "INSERT INTO " & SirketName & "..STKTEDARIK(STKTEDSTKKOD,STKTEDBKOD,STKTEDSIRANO,STKTEDCARKOD,STKTEDGUN,STKTEDSIPMINMIKTAR,
                     STKTEDSIPMAXMIKTAR) VALUES(" & AddParam(item.STKTEDSTKKOD) & "," & AddParam(item.STKTEDBKOD) & "," & AddParam(item.STKTEDSIRANO) & "," & AddParam(item.STKTEDCARKOD) & ",
                     " & AddParam(item.STKTEDGUN) & "," & AddParam(Con.DecimalToSting(item.STKTEDSIPMINMIKTAR)) & "," & AddParam(Con.DecimalToSting(item.STKTEDSIPMAXMIKTAR)) & ")"
                     Command.ExecuteNonQuery()
