@@ -152,6 +152,13 @@ Public Class ExportsTests
         Assert.Equal(4, System.IO.File.ReadAllLines(Dosya("bant.csv")).Length)
         Assert.Equal({"BOLGE,TUTAR", "Ege,""14,75""", "Marmara,20"}, System.IO.File.ReadAllLines(Dosya("pivot.csv")))
         Assert.Equal("KOD,ADI,BOLGE,TUTAR", System.IO.File.ReadAllLines(Dosya("rapor.csv"))(0))
+
+        ' A file that can't be written is reported to the user.
+        Islemler.ApplicationServerPath = klasor
+        Dim metinler As New List(Of String)
+        Cevapla(MesajKutusu(DialogResult.OK, metinler))
+        ex.Csv(Gorunum(Of GridView)(), Dosya(System.IO.Path.Combine("yok", "grid.csv")))
+        Assert.Single(metinler)
     End Sub
 
 End Class

@@ -41,12 +41,13 @@ Public Class Exports
     ''' prompt appears.
     ''' </summary>
     Public Sub Excel(ByVal grid As DevExpress.XtraGrid.Views.Grid.GridView, ByVal FileName As String, ByVal Format As ExcelFormat)
-        ' Any exception from the dialog, the export or starting the viewer ends the method without
-        ' a message, so the caller cannot tell success from failure.
+        ' Any exception from the dialog, the export or starting the viewer ends the method after
+        ' showing its message; the caller still cannot tell success from failure.
         Try
             Dim saveFileDialog1 As New SaveFileDialog()
             saveFileDialog1.FileName = FileName
             saveFileDialog1.Filter = ExcelFilter
+            If Format = ExcelFormat.xlsx Then saveFileDialog1.Filter &= "|Excel (*.xlsx)|*.xlsx" : saveFileDialog1.FilterIndex = 2
             If saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Dim xlsxOptions As New XlsxExportOptionsEx
                 Dim xlsOptions As New XlsExportOptionsEx
@@ -66,7 +67,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     Public Sub Excel(grid As DevExpress.XtraGrid.Views.BandedGrid.BandedGridView, ByVal FileName As String, ByVal Format As ExcelFormat)
@@ -77,6 +78,7 @@ Public Class Exports
             Dim saveFileDialog1 As New SaveFileDialog()
             saveFileDialog1.FileName = FileName
             saveFileDialog1.Filter = ExcelFilter
+            If Format = ExcelFormat.xlsx Then saveFileDialog1.Filter &= "|Excel (*.xlsx)|*.xlsx" : saveFileDialog1.FilterIndex = 2
             If saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Dim xlsxOptions As New XlsxExportOptionsEx
                 Dim xlsOptions As New XlsExportOptionsEx
@@ -96,7 +98,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     Public Sub Excel(Grid As DevExpress.XtraPivotGrid.PivotGridControl, ByVal FileName As String, ByVal Format As ExcelFormat)
@@ -105,6 +107,7 @@ Public Class Exports
             Dim saveFileDialog1 As New SaveFileDialog()
             saveFileDialog1.FileName = FileName
             saveFileDialog1.Filter = ExcelFilter
+            If Format = ExcelFormat.xlsx Then saveFileDialog1.Filter &= "|Excel (*.xlsx)|*.xlsx" : saveFileDialog1.FilterIndex = 2
             If saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Dim xlsxOptions As New XlsxExportOptionsEx
                 Dim xlsOptions As New XlsExportOptionsEx
@@ -121,7 +124,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     ''' <summary>
@@ -133,6 +136,7 @@ Public Class Exports
             Dim saveFileDialog1 As New SaveFileDialog()
             saveFileDialog1.FileName = FileName
             saveFileDialog1.Filter = ExcelFilter
+            If Format = ExcelFormat.xlsx Then saveFileDialog1.Filter &= "|Excel (*.xlsx)|*.xlsx" : saveFileDialog1.FilterIndex = 2
             If saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 If Format = ExcelFormat.xls Then
                     Rpr.ExportToXls(saveFileDialog1.FileName, Nothing)
@@ -143,7 +147,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
 
@@ -153,6 +157,7 @@ Public Class Exports
             Dim saveFileDialog1 As New SaveFileDialog()
             saveFileDialog1.FileName = FileName
             saveFileDialog1.Filter = WordFilter
+            If Format = WordFormat.Docx Then saveFileDialog1.Filter &= "|Word (*.docx)|*.docx" : saveFileDialog1.FilterIndex = 2
             If saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' Doc writes RTF content under the chosen name. Docx writes an Office Open XML
                 ' document.
@@ -164,7 +169,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     Public Sub Word(grid As DevExpress.XtraGrid.Views.BandedGrid.BandedGridView, ByVal FileName As String, ByVal Format As WordFormat)
@@ -172,6 +177,7 @@ Public Class Exports
             Dim saveFileDialog1 As New SaveFileDialog()
             saveFileDialog1.FileName = FileName
             saveFileDialog1.Filter = WordFilter
+            If Format = WordFormat.Docx Then saveFileDialog1.Filter &= "|Word (*.docx)|*.docx" : saveFileDialog1.FilterIndex = 2
             If saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 If Format = WordFormat.Doc Then
                     grid.ExportToRtf(saveFileDialog1.FileName)
@@ -181,7 +187,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     Public Sub Word(grid As DevExpress.XtraPivotGrid.PivotGridControl, ByVal FileName As String, ByVal Format As WordFormat)
@@ -189,6 +195,7 @@ Public Class Exports
             Dim saveFileDialog1 As New SaveFileDialog()
             saveFileDialog1.FileName = FileName
             saveFileDialog1.Filter = WordFilter
+            If Format = WordFormat.Docx Then saveFileDialog1.Filter &= "|Word (*.docx)|*.docx" : saveFileDialog1.FilterIndex = 2
             If saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 If Format = WordFormat.Doc Then
                     grid.ExportToRtf(saveFileDialog1.FileName)
@@ -198,7 +205,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
 
@@ -217,7 +224,7 @@ Public Class Exports
             If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(FileName)
 
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
 
@@ -231,12 +238,17 @@ Public Class Exports
             Dim PrintingSys As New DevExpress.XtraPrinting.PrintingSystemBase()
             PrintingSys.PageSettings.Landscape = True
             PrintingSys.PageSettings.PaperKind = DevExpress.Drawing.Printing.DXPaperKind.A4
-            grid.ExportToPdf(FileName, xyz)
+            Dim link As New PrintableComponentLinkBase(PrintingSys)
+            link.Component = grid.GridControl
+            link.Landscape = True
+            link.PaperKind = DevExpress.Drawing.Printing.DXPaperKind.A4
+            link.CreateDocument()
+            PrintingSys.ExportToPdf(FileName, xyz)
 
             If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(FileName)
 
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
 
     End Sub
@@ -248,7 +260,7 @@ Public Class Exports
             grid.ExportToPdf(FileName)
             If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(FileName)
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     ''' <summary>
@@ -259,7 +271,7 @@ Public Class Exports
             grid.ExportToPdf(FileName)
             If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(FileName)
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
 
@@ -271,7 +283,7 @@ Public Class Exports
             Rpr.ExportToPdf(FileName, Nothing)
             If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(FileName)
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
 
@@ -284,7 +296,7 @@ Public Class Exports
             grid.ExportToCsv(FileName)
             If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(FileName)
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     ''' <summary>
@@ -301,7 +313,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     Public Sub Csv(grid As DevExpress.XtraPivotGrid.PivotGridControl, ByVal FileName As String)
@@ -315,7 +327,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
     ''' <summary>
@@ -332,7 +344,7 @@ Public Class Exports
                 If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(saveFileDialog1.FileName)
             End If
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
 

@@ -30,6 +30,28 @@ Namespace DevExpress.XtraPrinting
     Public Class PrintingSystemBase
         Inherits Component
         Public ReadOnly Property PageSettings As New PageSettings
+        Friend Property Document As DevExpress.Internal.ShownTable
+
+        Public Sub ExportToPdf(filePath As String, options As PdfExportOptions)
+            Document.Write(filePath, DevExpress.Internal.ExportFormat.Pdf)
+        End Sub
+    End Class
+
+    ''' <summary>Prints a grid control's main view into the printing system's document.</summary>
+    Public Class PrintableComponentLinkBase
+        Private ReadOnly PrintingSystem As PrintingSystemBase
+        Public Property Component As Object
+        Public Property Landscape As Boolean
+        Public Property PaperKind As DevExpress.Drawing.Printing.DXPaperKind = DevExpress.Drawing.Printing.DXPaperKind.A4
+
+        Public Sub New(printingSystem As PrintingSystemBase)
+            Me.PrintingSystem = printingSystem
+        End Sub
+
+        Public Sub CreateDocument()
+            PrintingSystem.Document = CType(CType(Component, DevExpress.XtraGrid.GridControl).MainView, DevExpress.XtraGrid.Views.Base.ColumnView).Gosterilen()
+            PrintingSystem.Document.Landscape = Landscape
+        End Sub
     End Class
 End Namespace
 
@@ -47,6 +69,7 @@ Namespace DevExpress.Internal
     Public Class ShownTable
         Public ReadOnly Property Captions As New List(Of String)
         Public ReadOnly Property Rows As New List(Of Object())
+        Public Property Landscape As Boolean = True
 
         Public Shared Function Text(value As Object) As String
             If value Is Nothing OrElse IsDBNull(value) Then Return ""
@@ -138,15 +161,15 @@ Namespace DevExpress.Internal
             Dim belge As New PdfSharp.Pdf.PdfDocument()
             Dim yazi As New PdfSharp.Drawing.XFont("Sans", 8)
             Dim kalin As New PdfSharp.Drawing.XFont("Sans", 8, PdfSharp.Drawing.XFontStyleEx.Bold)
-            Dim genislik = 780.0 / Math.Max(1, Captions.Count)
+            Dim genislik = If(Landscape, 780.0, 535.0) / Math.Max(1, Captions.Count)
             Dim sayfa As PdfSharp.Pdf.PdfPage = Nothing
             Dim g As PdfSharp.Drawing.XGraphics = Nothing
             Dim y = 0.0
             For r = -1 To Rows.Count - 1
-                If g Is Nothing OrElse y > 560 Then
+                If g Is Nothing OrElse y > If(Landscape, 560, 800) Then
                     If g IsNot Nothing Then g.Dispose()
                     sayfa = belge.AddPage()
-                    sayfa.Orientation = PdfSharp.PageOrientation.Landscape
+                    sayfa.Orientation = If(Landscape, PdfSharp.PageOrientation.Landscape, PdfSharp.PageOrientation.Portrait)
                     g = PdfSharp.Drawing.XGraphics.FromPdfPage(sayfa)
                     y = 30
                 End If
