@@ -59,7 +59,7 @@ Public Class HaneBoy
             RepositoryItemButtonEdit.DisplayFormat.FormatType = DevExpress.Utils.FormatType.Numeric
             RepositoryItemButtonEdit.EditFormat.FormatString = Format
             RepositoryItemButtonEdit.EditFormat.FormatType = DevExpress.Utils.FormatType.Numeric
-            RepositoryItemButtonEdit.MaskSettings.Set("mask", Format)
+            RepositoryItemButtonEdit.MaskSettings.Configure(Of DevExpress.Data.Mask.Internal.MaskSettings.Numeric)(Sub(settings) settings.MaskExpression = Format)
             RepositoryItemButtonEdit.Name = "CalcEditN2"
             RepositoryItemButtonEdit.UseMaskAsDisplayFormat = True
         Catch ax As Exception

@@ -381,6 +381,20 @@ Namespace DevExpress.XtraEditors.Mask
             degerler.TryGetValue(name, v)
             Return v
         End Function
+        ''' <summary>Gives the editor a numeric mask with the expression that configure sets.</summary>
+        Public Sub Configure(Of T As {DevExpress.Data.Mask.Internal.MaskSettings.Numeric, New})(configure As Action(Of T))
+            Dim ayar As New T
+            configure(ayar)
+            [Set]("mask", ayar.MaskExpression)
+        End Sub
+    End Class
+End Namespace
+
+Namespace DevExpress.Data.Mask.Internal
+    Public Class MaskSettings
+        Public Class Numeric
+            Public Property MaskExpression As String
+        End Class
     End Class
 End Namespace
 
