@@ -87,15 +87,15 @@ Public Class MessagesTests
 
     <Fact>
     Public Sub BildirimAlert_HtmlIcerikVeTamamKapatir()
-        msg.BildirimAlert("Hatırlatma", "Toplantı 14:00", Messages.BildirimTipi.Hatirlatma, "REF-7", 5)
+        msg.BildirimAlert("Hatırlatma", "Toplantı <14:00> & yemek", Messages.BildirimTipi.Hatirlatma, "REF-7", 5)
         Bekle(200)
         Dim alert = AcikForm(Of DevExpress.XtraBars.Alerter.AlertForm)()
         Dim etiketler = Tum(alert).OfType(Of Label).ToList()
-        Assert.Contains(etiketler, Function(l) l.Text = "Toplantı 14:00")
+        Assert.Contains(etiketler, Function(l) l.Text = "Toplantı <14:00> & yemek")
         Assert.Contains(etiketler, Function(l) l.Text = "REF-7")
         Assert.Contains(etiketler, Function(l) l.Text = "Okundu Olarak İşaretle")
         ' A click elsewhere pins the alert; OK closes it.
-        etiketler.First(Function(l) l.Text = "Toplantı 14:00").GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(etiketler.First(Function(l) l.Text = "Toplantı 14:00"), {EventArgs.Empty})
+        etiketler.First(Function(l) l.Text = "Toplantı <14:00> & yemek").GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(etiketler.First(Function(l) l.Text = "Toplantı <14:00> & yemek"), {EventArgs.Empty})
         Assert.True(alert.Pinned)
         Dim tamam = etiketler.First(Function(l) l.Text = "OK")
         tamam.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tamam, {EventArgs.Empty})
@@ -105,11 +105,11 @@ Public Class MessagesTests
 
     <Fact>
     Public Sub ShowSuccessSplash_MesajiGosterir()
-        msg.ShowSuccessSplash("Aktarım bitti", Messages.BildirimTipi.Hata)
+        msg.ShowSuccessSplash("Aktarım <bitti> & tamam", Messages.BildirimTipi.Hata)
         Bekle(200)
         Dim f = Application.OpenForms.OfType(Of XtraForm).Last(Function(x) Tum(x).OfType(Of HtmlContentControl).Any())
         Dim metinler = Tum(f).OfType(Of Label).Select(Function(l) l.Text).ToList()
-        Assert.Contains("Aktarım bitti", metinler)
+        Assert.Contains("Aktarım <bitti> & tamam", metinler)
         Assert.Contains("HATA", metinler)
     End Sub
 

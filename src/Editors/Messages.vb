@@ -598,8 +598,8 @@ Public Class Messages
 <div class='container'>
     <div class='popup'>
         <img src='" & iconName & "' class='image' />
-        <div class='caption'>" & baslik & "</div>
-        <div class='text'>" & metin & "</div>
+        <div class='caption'>" & System.Net.WebUtility.HtmlEncode(baslik) & "</div>
+        <div class='text'>" & System.Net.WebUtility.HtmlEncode(metin) & "</div>
         " & metaHtml & "
         <div class='actions'>
             " & buttonHtml & "
@@ -736,8 +736,8 @@ Public Class Messages
                         height: 100%;
                         padding: 0 20px;
                         background-color: #FFFFFF;
-                        border-left: 8px solid " & AccentColor & ";
                         border: 1px solid #E0E0E0;
+                        border-left: 8px solid " & AccentColor & ";
                         box-sizing: border-box;
                     }
                     .icon-box {
@@ -777,7 +777,7 @@ Public Class Messages
                         <div class='icon-box'>" & IconChar & "</div>
                         <div class='content'>
                             <div class='title'>" & TitleText & "</div>
-                            <div class='message'>" & Message & "</div>
+                            <div class='message'>" & System.Net.WebUtility.HtmlEncode(Message) & "</div>
                         </div>
                     </div>
                 "
