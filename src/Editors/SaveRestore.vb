@@ -22,6 +22,8 @@ Public Class SaveRestore
     Private Shared Property _SaveRestorePath As String
     Private Shared Property _KulKod As String
     Private Shared Property _name As String
+    ' Form name each control attached to this instance was registered with.
+    Private ReadOnly _names As New Dictionary(Of Object, String)
     ''' <summary>
     ''' Formun bulunduğu program adı gibi bir bağımsız birimi ayırt etmek için kullanılır.
     ''' </summary>
@@ -36,32 +38,35 @@ Public Class SaveRestore
         viewObject.OptionsLayout.StoreFormatRules = True
         viewObject.OptionsLayout.StoreDataSettings = True
         FormName = name
+        _names(viewObject) = name
         ' The layout is restored before the change handlers are added. The column moves and width
         ' changes that restoring causes therefore do not write the same layout straight back.
         Restore(viewObject, name)
         AddHandler viewObject.ColumnPositionChanged, AddressOf ColumnChanged
         AddHandler viewObject.ColumnWidthChanged, AddressOf ColumnChanged
-        AddHandler viewObject.FormatConditions.CollectionChanged, AddressOf ColumnChanged
+        AddHandler viewObject.FormatConditions.CollectionChanged, Sub(s, e) ColumnChanged(viewObject, e)
     End Sub
     Public Sub EventObject(ByVal viewObject As BandedGridView, ByVal name As String)
         viewObject.OptionsLayout.StoreAppearance = True
         viewObject.OptionsLayout.StoreFormatRules = True
         viewObject.OptionsLayout.StoreDataSettings = True
         FormName = name
+        _names(viewObject) = name
         Restore(viewObject, name)
         AddHandler viewObject.ColumnPositionChanged, AddressOf ColumnChanged
         AddHandler viewObject.ColumnWidthChanged, AddressOf ColumnChanged
-        AddHandler viewObject.FormatConditions.CollectionChanged, AddressOf ColumnChanged
+        AddHandler viewObject.FormatConditions.CollectionChanged, Sub(s, e) ColumnChanged(viewObject, e)
     End Sub
     Public Sub EventObject(ByVal viewObject As AdvBandedGridView, ByVal name As String)
         viewObject.OptionsLayout.StoreAppearance = True
         viewObject.OptionsLayout.StoreFormatRules = True
         viewObject.OptionsLayout.StoreDataSettings = True
         FormName = name
+        _names(viewObject) = name
         Restore(viewObject, name)
         AddHandler viewObject.ColumnPositionChanged, AddressOf ColumnChanged
         AddHandler viewObject.ColumnWidthChanged, AddressOf ColumnChanged
-        AddHandler viewObject.FormatConditions.CollectionChanged, AddressOf ColumnChanged
+        AddHandler viewObject.FormatConditions.CollectionChanged, Sub(s, e) ColumnChanged(viewObject, e)
     End Sub
     ''' <summary>
     ''' Tile views are saved on column moves and format rule changes only; no width event is hooked.
@@ -71,9 +76,10 @@ Public Class SaveRestore
         viewObject.OptionsLayout.StoreFormatRules = True
         viewObject.OptionsLayout.StoreDataSettings = True
         FormName = name
+        _names(viewObject) = name
         Restore(viewObject, name)
         AddHandler viewObject.ColumnPositionChanged, AddressOf ColumnChanged
-        AddHandler viewObject.FormatConditions.CollectionChanged, AddressOf ColumnChanged
+        AddHandler viewObject.FormatConditions.CollectionChanged, Sub(s, e) ColumnChanged(viewObject, e)
     End Sub
     ''' <summary>
     ''' Card views are saved on column moves and format rule changes only; no width event is hooked.
@@ -83,15 +89,17 @@ Public Class SaveRestore
         viewObject.OptionsLayout.StoreFormatRules = True
         viewObject.OptionsLayout.StoreDataSettings = True
         FormName = name
+        _names(viewObject) = name
         Restore(viewObject, name)
         AddHandler viewObject.ColumnPositionChanged, AddressOf ColumnChanged
-        AddHandler viewObject.FormatConditions.CollectionChanged, AddressOf ColumnChanged
+        AddHandler viewObject.FormatConditions.CollectionChanged, Sub(s, e) ColumnChanged(viewObject, e)
     End Sub
     Public Sub EventObject(ByVal viewObject As PivotGridControl, ByVal name As String)
         viewObject.OptionsLayout.StoreAppearance = True
         viewObject.OptionsLayout.StoreFormatRules = True
         viewObject.OptionsLayout.StoreDataSettings = True
         FormName = name
+        _names(viewObject) = name
         Restore(viewObject, name)
         ' The pivot grid is saved from its two width events only.
         AddHandler viewObject.CustomColumnWidth, AddressOf ColumnChanged
@@ -102,13 +110,15 @@ Public Class SaveRestore
         viewObject.OptionsLayout.StoreFormatRules = DevExpress.Utils.DefaultBoolean.True
         viewObject.OptionsLayout.StoreDataSettings = DevExpress.Utils.DefaultBoolean.True
         FormName = name
+        _names(viewObject) = name
         Restore(viewObject, name)
         AddHandler viewObject.ColumnPositionChanged, AddressOf ColumnChanged
         AddHandler viewObject.ColumnWidthChanged, AddressOf ColumnChanged
-        AddHandler viewObject.FormatConditions.CollectionChanged, AddressOf ColumnChanged
+        AddHandler viewObject.FormatConditions.CollectionChanged, Sub(s, e) ColumnChanged(viewObject, e)
     End Sub
     Public Sub EventObject(ByVal viewObject As SplitContainerControl, ByVal name As String)
         FormName = name
+        _names(viewObject) = name
         ' Restore runs before the splitter handlers are added, so restoring the position does not
         ' trigger a save.
         Restore(viewObject, name)
@@ -117,6 +127,7 @@ Public Class SaveRestore
     End Sub
     Public Sub EventObject(ByVal viewObject As DockManager, ByVal name As String)
         FormName = name
+        _names(viewObject) = name
         ' Restore runs before the dock handlers are added, so restoring panels does not trigger a
         ' save. The layout is then saved after docking or sizing ends, a panel expands or
         ' collapses, or tab positions change.
@@ -135,11 +146,11 @@ Public Class SaveRestore
     ''' </summary>
     Private Sub ColumnChanged(ByVal sender As Object, ByVal e As EventArgs)
         Try
+            Dim FormName As String = _names(sender)
             If sender.GetType() = GetType(GridView) Then
                 Dim view As GridView = TryCast(sender, GridView)
-                ' FormName is read when the event fires, not when the view was attached. The file
-                ' name therefore uses the name from the most recent EventObject call on any
-                ' instance.
+                ' The form name is the one this control was registered with when it was
+                ' attached.
                 Save(view, FormName)
             ElseIf sender.GetType() = GetType(BandedGridView) Then
                 ' The variable is typed GridView, so the GridView overload of Save runs. It builds
