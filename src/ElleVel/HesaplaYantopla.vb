@@ -45,6 +45,7 @@ Public Class HesaplaYantopla
                 FStkCins = _column.FieldName
             End If
         Next
+        YanBekle = False
     End Sub
 
 
@@ -84,16 +85,20 @@ Public Class HesaplaYantopla
             Komut.CommandText = "select TOP 1 * FROM STKKART WITH(NOLOCK) WHERE STKKOD=@STKKOD"
             Komut.Parameters.AddWithValue("@STKKOD", If(Kod, ""))
             Dim Sonuctext As SqlDataReader = Komut.ExecuteReader()
+            Dim Cins As String = Kod
             If Sonuctext.Read() Then
+                Cins = Sonuctext("STKCINSI").ToString()
                 Sonuctext.Close()
             Else
                 Sonuctext.Close()
             End If
             ' Writes to the focused row, not to a row handle taken from the event.
             View.SetFocusedRowCellValue(FStkKod, Kod)
-            View.SetFocusedRowCellValue(FStkCins, Kod)
+            View.SetFocusedRowCellValue(FStkCins, Cins)
         Catch ex As Exception
 
+        Finally
+            baglan.Close()
         End Try
     End Sub
 End Class
