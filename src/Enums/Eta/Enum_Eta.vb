@@ -213,7 +213,7 @@ Namespace Enums.Eta
             <ComponentModel.Description("Makine Özel Kod 2")> MakOzKod2 = 12
             <ComponentModel.Description("Makine Özel Kod 3")> MakOzKod3 = 13
             <ComponentModel.Description("Makine Özel Kod 4")> MakOzKod4 = 14
-            <ComponentModel.Description("Makine Özel Kod51")> MakOzKod5 = 15
+            <ComponentModel.Description("Makine Özel Kod 5")> MakOzKod5 = 15
             '-----------------------------------------------------------------
             <ComponentModel.Description("İş Emri Özel Kod 1")> FisOzKod1 = 16
             <ComponentModel.Description("İş Emri Özel Kod 2")> FisOzKod2 = 17
