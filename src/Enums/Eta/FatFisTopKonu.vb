@@ -17,7 +17,7 @@ Namespace Enums.Eta
         <Description("Kalem İndirim Tutarı 2")> KalIndTut2 = 7
         <Description("Kalem İndirim Tutarı 3")> KalIndTut3 = 8
         <Description("Kalem İndirim Tutarı 4")> KalIndTut4 = 9
-        <Description("Kalem İndirim Tutarı 1")> KalIndTut5 = 10
+        <Description("Kalem İndirim Tutarı 5")> KalIndTut5 = 10
 
         <Description("Kalem İndirim Tutarı 1")> SatInd1 = 11
         SatInd2 = 12
@@ -99,7 +99,7 @@ Namespace Enums.Eta
 
         <Description("E-FATURA(1)")> BelgeIdNo = 401
         <Description("E-FATURA(2)")> EvrenselTanımNo = 402
-        <Description("E-FATURA(3)")> ZarfDosyaNo = 404
+        <Description("E-FATURA(3)")> ZarfDosyaNo = 403
 
         <Description("E-FATURA(4)")> BelgeProfili = 404
         <Description("E-FATURA(5)")> BelgeDurumu = 405
