@@ -38,7 +38,7 @@ Namespace Enums.Eta
         <Description("9- Fatura_Tahsilat")>
         FaturaTahsilat = 9
 
-        <Description("9- Fatura_Tahsilat_Komisyonlu")>
+        <Description("10- Fatura_Tahsilat_Komisyonlu")>
         FaturaTahsilatKomisyonlu = 10
 
     End Enum
