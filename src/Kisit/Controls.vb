@@ -38,6 +38,9 @@ Namespace Kisit
                 DwKisit = DtKisit.DefaultView
             Catch ex As Exception
                 Msg.Hata(ex)
+                Throw
+            Finally
+                Con.Dispose()
             End Try
         End Sub
 
