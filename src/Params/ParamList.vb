@@ -802,9 +802,9 @@ Public Class ParamList
         Public Shared KNakliYekunEvrakNoTasi As Int32 = 0
         Public Shared KNakliYekunEvrakTasimaTipi As Int32 = 0
         Public Shared KKonumlanacakBolum As Int32 = 0
-        Public Shared KFisAciklamaOnDegerAciklama1 As Int32 = 0
-        Public Shared KFisAciklamaOnDegerAciklama2 As Int32 = 0
-        Public Shared KFisAciklamaOnDegerAciklama3 As Int32 = 0
+        Public Shared KFisAciklamaOnDegerAciklama1 As String = ""
+        Public Shared KFisAciklamaOnDegerAciklama2 As String = ""
+        Public Shared KFisAciklamaOnDegerAciklama3 As String = ""
         Public Shared KDefaultSatisFisTipi As Int32 = 0
         Public Shared KDefaultAlisFisTipi As Int32 = 0
         Public Shared KDefaultAlisCari As String = ""
