@@ -105,55 +105,56 @@ Public Class PathControls
             ' the master database.
             command.CommandText = "SELECT * FROM " & SirketName & "..[TPATH] WITH(NOLOCK)"
             Dim dr As SqlClient.SqlDataReader = command.ExecuteReader
+            Try
+                ' Every row is tested against every module code, so a later row with the same
+                ' PATHMODUL, and PATHKONU where used, overwrites an earlier one. A PATHMODUL that CInt
+                ' cannot convert throws, and the exception is rethrown below.
+                While dr.Read
+                    ' Module 140 has no default above and gets no company or period segments. Without
+                    ' such a row, KurumsalRaporlama keeps whatever value it already held.
+                    If 140 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.KurumsalRaporlama = dr("PATH").ToString.Trim & "\designs\"
+                    ' The PATH column only replaces the base folder. Company code, period and the
+                    ' module's subfolder are still appended as in the defaults.
+                    If 2000 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.DizaynPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\designs\"
+                    If 103 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.CrmDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Crm\"
+                    If 124 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.ServisDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Servis\"
+                    If 2 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.CariDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Cari\"
+                    If 1 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.StokDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Ürün\"
+                    If 39 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.BankaDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Banka\"
+                    If 38 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.KasaDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kasa\"
+                    ' For modules 130, 122, 134, 7 and 17, PATHKONU picks which subfolder of the
+                    ' module the row overrides.
+                    If 130 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Lantek.LantekFilePath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Lantek\Data\"
+                    If 130 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Lantek.CustomerFilePath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Lantek\Talep\"
+                    If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Path.KaliteDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Doküman\"
+                    If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Path.KaliteDOFPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\DOF\"
+                    If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 3 Then Islemler.Path.KaliteNDTPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\NDT\"
+                    If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 4 Then Islemler.Path.KaliteToplantiPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Toplantı\"
+                    If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 5 Then Islemler.Path.KaliteSertifikaPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Sertifika\"
+                    If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 6 Then Islemler.Path.KaliteKalibrasyonPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Kalibrasyon\"
+                    If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 7 Then Islemler.Path.KaliteBakimPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Bakım\"
+                    If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 8 Then Islemler.Path.KaliteUygunsuzlukPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Uygunsuzluk\"
+                    If 134 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Path.KaliteIsilDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite Isıl\"
+                    If 134 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Path.KaliteIsilIsEmriDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite Isıl\İş Emri\"
+                    If 137 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.FuarDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Fuar\"
+                    If 139 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.OnlineMutabakat = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Online Mutabakat\"
 
-            ' Every row is tested against every module code, so a later row with the same
-            ' PATHMODUL, and PATHKONU where used, overwrites an earlier one. A PATHMODUL that CInt
-            ' cannot convert throws, and the exception is rethrown below.
-            While dr.Read
-                ' Module 140 has no default above and gets no company or period segments. Without
-                ' such a row, KurumsalRaporlama keeps whatever value it already held.
-                If 140 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.KurumsalRaporlama = dr("PATH").ToString.Trim & "\designs\"
-                ' The PATH column only replaces the base folder. Company code, period and the
-                ' module's subfolder are still appended as in the defaults.
-                If 2000 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.DizaynPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\designs\"
-                If 103 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.CrmDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Crm\"
-                If 124 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.ServisDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Servis\"
-                If 2 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.CariDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Cari\"
-                If 1 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.StokDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Ürün\"
-                If 39 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.BankaDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Banka\"
-                If 38 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.KasaDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kasa\"
-                ' For modules 130, 122, 134, 7 and 17, PATHKONU picks which subfolder of the
-                ' module the row overrides.
-                If 130 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Lantek.LantekFilePath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Lantek\Data\"
-                If 130 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Lantek.CustomerFilePath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Lantek\Talep\"
-                If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Path.KaliteDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Doküman\"
-                If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Path.KaliteDOFPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\DOF\"
-                If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 3 Then Islemler.Path.KaliteNDTPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\NDT\"
-                If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 4 Then Islemler.Path.KaliteToplantiPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Toplantı\"
-                If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 5 Then Islemler.Path.KaliteSertifikaPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Sertifika\"
-                If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 6 Then Islemler.Path.KaliteKalibrasyonPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Kalibrasyon\"
-                If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 7 Then Islemler.Path.KaliteBakimPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Bakım\"
-                If 122 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 8 Then Islemler.Path.KaliteUygunsuzlukPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite\Uygunsuzluk\"
-                If 134 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Path.KaliteIsilDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite Isıl\"
-                If 134 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Path.KaliteIsilIsEmriDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Kalite Isıl\İş Emri\"
-                If 137 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.FuarDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Fuar\"
-                If 139 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.OnlineMutabakat = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Online Mutabakat\"
-
-                If 128 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.IseAlimPath = dr("PATH").ToString.Trim & "\" & Islemler.IKName & "\Ise Alim\"
-                If 121 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.InsanKaynaklariPath = dr("PATH").ToString.Trim & "\" & Islemler.IKName & "\İnsan Kaynakları\"
-                If 43 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.SatinalmaPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Satınalma\"
-                If 7 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Path.UretimReceteDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Uretim\Reçete\"
-                If 7 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Path.UretimEmriDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Uretim\Üretim Emri\"
-                If 17 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Path.SiparisPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Siparis\"
-                If 17 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Path.SiparisSikayetPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Siparis\Sikayet\"
-                If 101 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.TeklifPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Teklif\"
-                If 125 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.ServisTeklifPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Servis Teklif\"
-                If 143 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.BildirimPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Bildirim\"
-                If 1004 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.MAGTeknikServisDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\MAG Teknik Servis\"
-                If 136 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.PartiPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Parti\"
-            End While
-
-            dr.Close()
+                    If 128 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.IseAlimPath = dr("PATH").ToString.Trim & "\" & Islemler.IKName & "\Ise Alim\"
+                    If 121 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.InsanKaynaklariPath = dr("PATH").ToString.Trim & "\" & Islemler.IKName & "\İnsan Kaynakları\"
+                    If 43 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.SatinalmaPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Satınalma\"
+                    If 7 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Path.UretimReceteDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Uretim\Reçete\"
+                    If 7 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Path.UretimEmriDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Uretim\Üretim Emri\"
+                    If 17 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 1 Then Islemler.Path.SiparisPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Siparis\"
+                    If 17 = CInt(dr("PATHMODUL").ToString) And dr("PATHKONU") = 2 Then Islemler.Path.SiparisSikayetPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Siparis\Sikayet\"
+                    If 101 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.TeklifPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Teklif\"
+                    If 125 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.ServisTeklifPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Servis Teklif\"
+                    If 143 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.BildirimPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Bildirim\"
+                    If 1004 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.MAGTeknikServisDocumentPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\MAG Teknik Servis\"
+                    If 136 = CInt(dr("PATHMODUL").ToString) Then Islemler.Path.PartiPath = dr("PATH").ToString.Trim & "\" & SirketKodu & "\" & Donem & "\Parti\"
+                End While
+            Finally
+                dr.Close()
+            End Try
         Catch ex As Exception
             Throw ex
         End Try
