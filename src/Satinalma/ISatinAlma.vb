@@ -138,23 +138,24 @@ Public Class ISatinAlma
     ''' </summary>
     Shared Function GetFiyatCaption(ByVal View As Object, ByVal _command As SqlClient.SqlCommand) As DataTable
         Try
-            Dim _Baglanti As New SqlConnection
-            Dim sb = New SqlConnectionStringBuilder(_command.Connection.ConnectionString)
-            _Baglanti.ConnectionString = sb.ConnectionString
-            If _Baglanti.State = ConnectionState.Open Then _Baglanti.Close()
-            _Baglanti.Open()
-
-            Dim sqlcom As New SqlCommand
-            sqlcom.Connection = _Baglanti
-
-            sqlcom.CommandText = "SELECT * from BASLIKTANIM WITH(NOLOCK)" & vbLf &
-                                "WHERE BASTANMODUL='" & 106 & "'" & vbLf &
-                                "AND BASTANKONU=1 AND BASTANKULKOD=''" & vbLf &
-                                "order by BASTANITEMNO"
-
-            Dim adp As New SqlDataAdapter(sqlcom)
             Dim Tablo As New DataTable
-            adp.Fill(Tablo)
+            Using _Baglanti As New SqlConnection
+                Dim sb = New SqlConnectionStringBuilder(_command.Connection.ConnectionString)
+                _Baglanti.ConnectionString = sb.ConnectionString
+                If _Baglanti.State = ConnectionState.Open Then _Baglanti.Close()
+                _Baglanti.Open()
+
+                Dim sqlcom As New SqlCommand
+                sqlcom.Connection = _Baglanti
+
+                sqlcom.CommandText = "SELECT * from BASLIKTANIM WITH(NOLOCK)" & vbLf &
+                                    "WHERE BASTANMODUL='" & 106 & "'" & vbLf &
+                                    "AND BASTANKONU=1 AND BASTANKULKOD=''" & vbLf &
+                                    "order by BASTANITEMNO"
+
+                Dim adp As New SqlDataAdapter(sqlcom)
+                adp.Fill(Tablo)
+            End Using
 
             Dim Grd As GridView
             ' View must be a GridView; any other object fails on assignment.
@@ -360,6 +361,7 @@ Public Class ISatinAlma
             End If
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
