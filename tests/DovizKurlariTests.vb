@@ -8,9 +8,9 @@ Public Class DovizKurlariTests
     End Sub
 
     <Fact>
-    Public Sub List_OnDokuzKur()
+    Public Sub List_DosyadakiHerKur()
         Dim dt = New DovizKurlari().List()
-        Assert.Equal(19, dt.Rows.Count)
+        Assert.Equal(21, dt.Rows.Count)
         Assert.Equal("ABD DOLARI", dt.Rows(0)("Cinsi"))
         Assert.Equal("USD", dt.Rows(0)("Kisaltma"))
         Assert.Equal("42,4810", dt.Rows(0)("Alis"))
@@ -24,6 +24,11 @@ Public Class DovizKurlariTests
         Assert.Equal(42.5576D, r.UsdSatis)
         Assert.Equal(49.8812D, r.EuroAlis)
         Assert.Equal(49.9711D, r.EuroSatis)
+        ' The file's dot is the decimal mark whatever the culture.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Dim usd = New DovizKurlari().Detay().UsdAlis
+        TurkceKultur()
+        Assert.Equal(42.481D, usd)
     End Sub
 
     <Fact>

@@ -39,9 +39,8 @@ Namespace Views
                 t.Columns.Add("Efektif Alis")
                 t.Columns.Add("Efektif Satis")
                 Dim r As DataRow
-                ' Indexes 0 to 18 need at least nineteen Currency entries. With fewer, Item(i)
-                ' returns Nothing and the call fails.
-                For i As Integer = 0 To 18
+                ' One row is added for each Currency entry in the downloaded list.
+                For i As Integer = 0 To mylist.Count - 1
                     r = t.NewRow
                     r.Item(0) = adi.Item(i).InnerText.ToString
                     r.Item(1) = kod.Item(i).InnerText.ToString
@@ -59,18 +58,18 @@ Namespace Views
         Public Function Detay() As IResult
             Try
                 Dim r As New IResult
-                For i As Integer = 0 To 18
-                    ' Only the first nineteen entries are searched. A missing USD or EUR leaves
+                For i As Integer = 0 To mylist.Count - 1
+                    ' Every entry is searched. A missing USD or EUR leaves
                     ' its rates at zero.
                     If kod.Item(i).InnerText.ToString = "USD" Then
-                        ' CDec parses with the current culture, so this needs a comma decimal
+                        ' Rates are parsed with the invariant culture, which uses a dot decimal
                         ' mark. An empty rate throws.
-                        r.UsdAlis = CDec(Replace(doviz_alis.Item(i).InnerText.ToString, ".", ","))
-                        r.UsdSatis = CDec(Replace(doviz_satis.Item(i).InnerText.ToString, ".", ","))
+                        r.UsdAlis = Decimal.Parse(doviz_alis.Item(i).InnerText.ToString, System.Globalization.CultureInfo.InvariantCulture)
+                        r.UsdSatis = Decimal.Parse(doviz_satis.Item(i).InnerText.ToString, System.Globalization.CultureInfo.InvariantCulture)
                     End If
                     If kod.Item(i).InnerText.ToString = "EUR" Then
-                        r.EuroAlis = CDec(Replace(doviz_alis.Item(i).InnerText.ToString, ".", ","))
-                        r.EuroSatis = CDec(Replace(doviz_satis.Item(i).InnerText.ToString, ".", ","))
+                        r.EuroAlis = Decimal.Parse(doviz_alis.Item(i).InnerText.ToString, System.Globalization.CultureInfo.InvariantCulture)
+                        r.EuroSatis = Decimal.Parse(doviz_satis.Item(i).InnerText.ToString, System.Globalization.CultureInfo.InvariantCulture)
                     End If
                 Next
                 Return r
