@@ -37,6 +37,7 @@ Public NotInheritable Class ListeYenilemeYoneticisi
     Private Yenileniyor As Boolean
     Private Kapatildi As Boolean
     Private YenilemeSuresi As Integer
+    Private SonYenilemeHatali As Boolean
 
     Public ReadOnly Property OtomatikYenilemeAktif As Boolean
         Get
@@ -171,6 +172,7 @@ Public NotInheritable Class ListeYenilemeYoneticisi
     Private Sub DurumuGuncelle()
         ' While a refresh runs, the "Güncelleniyor..." text must not be overwritten.
         If Kapatildi OrElse Yenileniyor Then Return
+        SonYenilemeHatali = False
 
         If Not OtomatikYenileItem.Checked Then
             DurumYaz("Otomatik yenileme kapalı", Color.DimGray)
@@ -275,7 +277,7 @@ Public NotInheritable Class ListeYenilemeYoneticisi
         If Kapatildi OrElse Yenileniyor Then Return
         If OtomatikYenileItem.Checked AndAlso Date.Now >= SonrakiYenileme Then
             Await YenileAsync(kullaniciIstegi:=False)
-        Else
+        ElseIf Not SonYenilemeHatali Then
             DurumuGuncelle()
         End If
     End Sub
@@ -306,11 +308,13 @@ Public NotInheritable Class ListeYenilemeYoneticisi
             SonrakiYenilemeyiPlanla()
             YeniKayitSayisi = ListeGrid.DataRowCount - OncekiKayit
             BasariliOldu = True
+            SonYenilemeHatali = False
         Catch ex As Exception
             Hata = ex
             ' Rescheduling after a failure keeps the one-second timer from retrying on every tick.
             SonrakiYenilemeyiPlanla()
             DurumYaz($"Yenilenemedi • {Date.Now.ToString("HH:mm:ss")} • F5 ile tekrar deneyin", Color.Firebrick)
+            SonYenilemeHatali = True
         Finally
             ' The flag must clear on success, failure and early return, or every later refresh is
             ' blocked.
