@@ -89,6 +89,8 @@ Public Class Controls
         Catch ex As Exception
             Msg.Hata(ex)
 
+        Finally
+            baglan.Dispose()
         End Try
     End Sub
 
