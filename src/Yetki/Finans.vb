@@ -16,6 +16,6 @@ Public Enum Finans
     <Description("Nakit Akışı")>
     NakitAkisi = 4
     <Description("Bütçe")>
-    Butce = 4
+    Butce = 5
 End Enum
 End Namespace
