@@ -138,6 +138,7 @@ Public Class ManageStokFisTests
         modulsuz.STKFISKAYNAK = 0
         Assert.Equal("Lütfen Modül Belirtiniz ...", Assert.Throws(Of Exception)(Sub() Kayit(modulsuz)).Message)
         Assert.Equal(0, CInt(db.Deger("SELECT COUNT(*) FROM STKFIS")))
+        Assert.Equal(1, CInt(db.Deger("SELECT COUNT(*) FROM LOCKTABLE WHERE LOCKMODUL=1")))
 
         ' Approved types only, each with its general type.
         Dim l = m.GetFisTipList().OrderBy(Function(t) t.Stok.STKFTNO).ToList()

@@ -105,6 +105,7 @@ Public Class ManageStokTests
 
         Dim bos = Assert.Throws(Of Exception)(Sub() m.CreateStok(New List(Of ModelStokGrup.STKKART) From {New ModelStokGrup.STKKART}))
         Assert.Equal("Lütfen Ürün Kodu Belirtiniz ...", bos.Message)
+        Assert.Equal(1, Sayi("SELECT COUNT(*) FROM LOCKTABLE WHERE LOCKMODUL=1"))
     End Sub
 
     Private Shared Function MalKabul(id As Integer, irsNo As String, ParamArray miktarlar As Decimal()) As ModelStokGrup.TMALFIS_KABUL

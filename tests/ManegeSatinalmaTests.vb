@@ -119,11 +119,11 @@ Public Class ManegeSatinalmaTests
         Assert.Equal("43/P1/Kadıköy/123", String.Join("|", s.LISTKIMLIKLER.Select(Function(k) $"{k.KIMMODUL}/{k.KIMKOD}/{k.KIMVERDAIRE}/{k.KIMVERHESNO}")))
         Assert.Equal("H1/P1/5/10,5", String.Join("|", s.LISTSTKTEDARIK.Select(Function(t) $"{t.STKTEDSTKKOD}/{t.STKTEDCARKOD}/{t.STKTEDGUN}/{t.STKTEDSIPMINMIKTAR:0.##}")))
 
-        ' A card without a code stops the list before its lock row is set again.
+        ' A card without a code stops the list; its lock row is set again.
         Dim bos = Kart("Boş")
         bos.SATKOD = ""
         Assert.Equal("Lütfen Potansiyel Kodu Belirtiniz ...", Assert.Throws(Of Exception)(Sub() m.InsertPotansiyel(New List(Of ModelSatinalmaGrup.SATKART) From {bos})).Message)
-        Assert.Equal(0, CInt(db.Deger("SELECT COUNT(*) FROM LOCKTABLE")))
+        Assert.Equal({"43/0"}, Liste("SELECT LOCKMODUL, LOCKDEGER FROM LOCKTABLE"))
 
         ' Deleting removes the card, its children of the module, its activities and its log.
         db.Yaz("INSERT INTO ADRESLER(ADRMODUL, ADRKOD1) VALUES (1, 'P1')")

@@ -44,12 +44,12 @@ Namespace Data.Eta.Manage
         Public Sub CreateBankaHesap(BankaList As List(Of BANKHESAP))
 
 
+            Dim G As New Genel(Command)
+            G.GetLockTable(Moduller.Banka)
             Try
                 If BankaList.Count = 0 Then
                     Throw New Exception("Lütfen Kayıt Giriniz ...")
                 End If
-                Dim G As New Genel(Command)
-                G.GetLockTable(Moduller.Banka)
                 Mizan = New Mizan(Command)
 
                 For Each BH As BANKHESAP In BankaList
@@ -79,6 +79,7 @@ Namespace Data.Eta.Manage
                 Next
                 G.SetLockTable(Moduller.Banka)
             Catch ex As Exception
+                G.SetLockTable(Moduller.Banka)
                 Throw ex
             End Try
 
@@ -284,12 +285,12 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
 
         Public Function InsertBankaFis(Optional BankaFis As List(Of BANKAFIS) = Nothing) As List(Of IResult)
             Dim IResultList As New List(Of IResult)
+            Genel.GetLockTable(Moduller.Banka, Command)
             Try
 
 
                 Dim G As New Genel(Command)
                 Dim M As New Mizan(Command)
-                Genel.GetLockTable(Moduller.Banka, Command)
                 Dim DtHesap As New DataTable
                 Dim DaHesap As New SqlDataAdapter
                 Dim Conv As New Obredex.Convert
@@ -608,6 +609,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                 Genel.SetLockTable(Moduller.Banka, Command)
                 Return IResultList
             Catch ex As Exception
+                Genel.SetLockTable(Moduller.Banka, Command)
                 Msg.Hata(ex)
             End Try
         End Function

@@ -55,16 +55,15 @@ Namespace Data.Eta.Manage
         ''' shown and Nothing is returned.
         ''' </summary>
         Public Function InsertCariFis(ByVal _CariFis As List(Of CARFIS)) As List(Of IResult)
+            ' The lock is taken before any number is read or reserved and is released after the
+            ' balance refresh, or in the Catch when a step fails.
+            Genel.GetLockTable(Moduller.Cari, Command)
             Try
                 Dim GenelManage As New Genel(Command)
                 Dim MizManage As New Mizan(Command)
                 Dim dtCarTop As New DataTable
                 Dim da As New SqlDataAdapter
                 Dim CariList As New List(Of IResult)
-
-                ' The lock is taken before any number is read or reserved and is released only
-                ' after the balance refresh.
-                Genel.GetLockTable(Moduller.Cari, Command)
 
                 For Each fs As CARFIS In _CariFis
                     ' Settings are loaded per voucher from its own type, so vouchers in one list
@@ -198,6 +197,7 @@ Namespace Data.Eta.Manage
 
             Catch ex As Exception
                 ' Any exception is shown through Msg and the function returns Nothing.
+                Genel.SetLockTable(Moduller.Cari, Command)
                 Msg.Hata(ex)
                 Exit Function
             End Try
@@ -321,6 +321,7 @@ Namespace Data.Eta.Manage
         ''' or on any exception, nothing is written and RefNo is 0.
         ''' </summary>
         Public Function BankaToCari(ByVal Banka As ModelBankaGrup.BANKAFIS) As IResult
+            Dim Kilitli As Boolean = False
             Try
                 Dim cs As ModelBankaGrup.BANKAHAR = Banka.BANKAHAREKET.FirstOrDefault(Function(x) x.BANHARISTIPNO > 0 And x.BANHARKARTIP = 1)
                 If cs Is Nothing Then Return New IResult
@@ -331,6 +332,7 @@ Namespace Data.Eta.Manage
                     ParamBanGen As MdlFisTip.BankaGenel = ParamFisMan.ParamFisTip.BankaGenel
 
                 Genel.GetLockTable(Moduller.Cari, Command)
+                Kilitli = True
                 Dim CariRefNo As Integer = Fis.GetEtaRefNo(Moduller.Cari)
                 Dim CarKod As String = cs.BANHARKARKOD.Trim, CarUnvan As String = cs.BANHARKARUNVAN.Trim
 
@@ -396,6 +398,7 @@ Namespace Data.Eta.Manage
 
                 Return New IResult With {.RefNo = CariRefNo, .EvrakNo = Banka.BANFISEVRAKNO1, .KarRefNo = 0, .MuhRefNo = 0}
             Catch ex As Exception
+                If Kilitli Then Genel.SetLockTable(Moduller.Cari, Command)
                 Return New IResult
             End Try
         End Function

@@ -56,10 +56,10 @@ Namespace Data.Eta.Manage
         ''' logged and its balance refreshed from its movements.
         ''' </summary>
         Public Sub InsertKasa(ByVal _Kasa As List(Of KASAKART))
+            Genel.GetLockTable(Moduller.Kasa, Command)
             Try
                 Dim GenelManage As New Genel(Command)
                 Dim MizManage As New Mizan(Command)
-                Genel.GetLockTable(Moduller.Kasa, Command)
                 For Each Kart As KASAKART In _Kasa
                     DeleteKasa(Kart.KASKOD, False)
                     Command.CommandText = "INSERT INTO " + Islemler.SirketName + "..KASAKART(KASKOD,KASADI,KASADI2,KASADI3,KASYETKILI,KASYETKILI2,KASYETKILI3," & vbNewLine &
@@ -82,7 +82,7 @@ Namespace Data.Eta.Manage
                 Next
                 Genel.SetLockTable(Moduller.Kasa, Command)
             Catch x As Exception
-
+                Genel.SetLockTable(Moduller.Kasa, Command)
             End Try
         End Sub
         ''' <summary>
@@ -92,6 +92,9 @@ Namespace Data.Eta.Manage
         ''' IResult per voucher in input order.
         ''' </summary>
         Public Function InsertKasaFis(ByVal _KasaFis As List(Of KASAFIS)) As List(Of IResult)
+            ' The lock is taken before any number is read or reserved and is released after the
+            ' balance refresh, or in the Catch when a step fails.
+            Genel.GetLockTable(Moduller.Kasa, Command)
             Try
                 Dim GenelManage As New Genel(Command)
                 Dim MizManage As New Mizan(Command)
@@ -99,10 +102,6 @@ Namespace Data.Eta.Manage
                 Dim da As New SqlDataAdapter
                 Dim Con As New Obredex.Convert
                 Dim KasaList As New List(Of IResult)
-
-                ' The lock is taken before any number is read or reserved and is released only
-                ' after the balance refresh.
-                Genel.GetLockTable(Moduller.Kasa, Command)
 
                 Dim ControlsManage As New Controls(Command)
 
@@ -507,6 +506,7 @@ Namespace Data.Eta.Manage
 
             Catch ex As Exception
                 ' Any exception is shown through Msg and the function returns Nothing.
+                Genel.SetLockTable(Moduller.Kasa, Command)
                 Msg.Hata(ex)
                 Exit Function
             End Try

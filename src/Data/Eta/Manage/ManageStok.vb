@@ -44,11 +44,11 @@ Public Class ManageStok
 #Region "Stok Kart İşlemleri"
 
     Public Sub CreateStok(_StkKart As List(Of STKKART))
+        Dim Command1 As New Genel(Command)
+        Command1.GetLockTable(Enums.Moduller.Stok)
         Try
             Dim Reader As SqlDataReader = Nothing
-            Dim Command1 As New Genel(Command)
 
-            Command1.GetLockTable(Enums.Moduller.Stok)
             Dim Command2 As New Mizan(Command)
 
             For Each item As STKKART In _StkKart
@@ -204,6 +204,7 @@ Public Class ManageStok
             Command1.SetLockTable(Enums.Moduller.Stok)
 
         Catch ex As Exception
+            Command1.SetLockTable(Enums.Moduller.Stok)
             Throw ex
         End Try
     End Sub
@@ -528,15 +529,14 @@ Public Class ManageStok
     End Class
 
     Public Function InsertStokFis(sirketname As String, _StkFis As List(Of STKFIS)) As List(Of IResultStk)
+        If Islemler.SirketName Is Nothing Then
+            Islemler.SirketName = sirketname
+        End If
+        Dim Command_2 As New Genel(Command)
+        Command_2.GetLockTable(Enums.Moduller.Stok)
         Try
-            If Islemler.SirketName Is Nothing Then
-                Islemler.SirketName = sirketname
-            End If
             Dim Command_1 As New Genel(Command)
             Dim Con As New Obredex.Convert
-
-            Dim Command_2 As New Genel(Command)
-            Command_2.GetLockTable(Enums.Moduller.Stok)
 
             Dim Command_3 As New Mizan(Command)
             Dim Sonuc As New List(Of IResultStk)
@@ -878,6 +878,7 @@ STKFISOZKOD1,STKFISOZKOD2,STKFISOZKOD3,STKFISACIKLAMA1,STKFISACIKLAMA2,STKFISACI
             Return Sonuc
 
         Catch ex As Exception
+            Command_2.SetLockTable(Enums.Moduller.Stok)
             Throw ex
         End Try
     End Function

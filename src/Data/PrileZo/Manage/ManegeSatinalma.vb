@@ -739,15 +739,14 @@ MUHKONTISLEM,MUHKONTITEMNO,MUHKONTINT,MUHKONTSTR,MUHKONTDBL,MUHKONTDATE) VALUES(
         ''' its children, then the card and its lists are inserted.
         ''' </summary>
         Sub InsertPotansiyel(ByVal _SatKart As List(Of ModelSatinalmaGrup.SATKART))
+            ' GetLockTable runs once before the loop and SetLockTable once after it, or in the
+            ' Catch when an item throws. Items saved before the failing one stay written.
+            Dim Gen As New Eta.Genel(Command)
+            Gen.GetLockTable(Moduller.SatinAlma)
             Try
                 Dim dr As SqlDataReader = Nothing
                 Dim bool As Boolean = False
                 Dim Cv As Convert = New Convert
-                Dim Gen As New Eta.Genel(Command)
-                ' GetLockTable runs once before the loop and SetLockTable once after it. An
-                ' exception from any item jumps to the Catch, so SetLockTable is skipped. Items
-                ' saved before the failing one stay written.
-                Gen.GetLockTable(Moduller.SatinAlma)
                 For Each item In _SatKart
                     ' An empty or Nothing code throws. Cards earlier in the list are already saved
                     ' at that point.
@@ -825,6 +824,7 @@ SATEKDATE1,SATEKDATE2,SATEKDBL1,SATEKDBL2) VALUES(" & AddParam(item.SATKOD) & ",
                 Next
                 Gen.SetLockTable(Moduller.SatinAlma)
             Catch ex As Exception
+                Gen.SetLockTable(Moduller.SatinAlma)
                 Throw ex
             End Try
         End Sub
