@@ -44,12 +44,12 @@ Public Class ManageStok
 #Region "Stok Kart İşlemleri"
 
     Public Sub CreateStok(_StkKart As List(Of STKKART))
-        Dim Command1 As New Genel(Command)
-        Command1.GetLockTable(Enums.Moduller.Stok)
+        Dim GenelManage As New Genel(Command)
+        GenelManage.GetLockTable(Enums.Moduller.Stok)
         Try
             Dim Reader As SqlDataReader = Nothing
 
-            Dim Command2 As New Mizan(Command)
+            Dim MizManage As New Mizan(Command)
 
             For Each item As STKKART In _StkKart
                 If item.STKKOD = "" Then Throw New Exception("Lütfen Ürün Kodu Belirtiniz ...")
@@ -193,18 +193,18 @@ Public Class ManageStok
 
                 Call Command.ExecuteNonQuery()
 
-                Call Command1.SetSirketLog(Enums.Moduller.Stok, KulKod, 0, item.STKKOD,
+                Call GenelManage.SetSirketLog(Enums.Moduller.Stok, KulKod, 0, item.STKKOD,
                                            Enums.Eta.SirlogKytTipi.Kart,
                                            Enums.Eta.SirlogKonu.Kart)
 
-                Call Command2.Stok(item.STKKOD)
+                Call MizManage.Stok(item.STKKOD)
 
             Next
 
-            Command1.SetLockTable(Enums.Moduller.Stok)
+            GenelManage.SetLockTable(Enums.Moduller.Stok)
 
         Catch ex As Exception
-            Command1.SetLockTable(Enums.Moduller.Stok)
+            GenelManage.SetLockTable(Enums.Moduller.Stok)
             Throw ex
         End Try
     End Sub
@@ -532,13 +532,12 @@ Public Class ManageStok
         If Islemler.SirketName Is Nothing Then
             Islemler.SirketName = sirketname
         End If
-        Dim Command_2 As New Genel(Command)
-        Command_2.GetLockTable(Enums.Moduller.Stok)
+        Dim GenelManage As New Genel(Command)
+        GenelManage.GetLockTable(Enums.Moduller.Stok)
         Try
-            Dim Command_1 As New Genel(Command)
             Dim Con As New Obredex.Convert
 
-            Dim Command_3 As New Mizan(Command)
+            Dim MizManage As New Mizan(Command)
             Dim Sonuc As New List(Of IResultStk)
 
             For Each item As STKFIS In _StkFis
@@ -576,7 +575,7 @@ Public Class ManageStok
                 Dim ENo As Integer = MdlFisTip.STKFTEVRAKNO
 
                 If RefNo = 0 Then
-                    RefNo = Command_1.GetEtaRefNo(Enums.Moduller.Stok)
+                    RefNo = GenelManage.GetEtaRefNo(Enums.Moduller.Stok)
 
                     If DepoFlag = 1 Then
                         KarRefNo = RefNo + 1
@@ -850,18 +849,18 @@ STKFISOZKOD1,STKFISOZKOD2,STKFISOZKOD3,STKFISACIKLAMA1,STKFISACIKLAMA2,STKFISACI
                 If DepoFlag Then
                     Call StkFisCopy(RefNo, KarRefNo, FisTipi)
 
-                    Call Command_2.SetSirketLog(Enums.Moduller.Stok, KulKod, KarRefNo, "",
+                    Call GenelManage.SetSirketLog(Enums.Moduller.Stok, KulKod, KarRefNo, "",
                                            Enums.Eta.SirlogKytTipi.Fis,
                                            Enums.Eta.SirlogKonu.Fis)
                 End If
 
                 For Each Stok As String In StokKoduList
-                    Call Command_3.Stok(Stok)
+                    Call MizManage.Stok(Stok)
                 Next
 
-                If item.STKFISREFNO = 0 Then Command_2.SetEtaRefNo(Enums.Moduller.Stok, If(DepoFlag = 1, KarRefNo, RefNo))
+                If item.STKFISREFNO = 0 Then GenelManage.SetEtaRefNo(Enums.Moduller.Stok, If(DepoFlag = 1, KarRefNo, RefNo))
 
-                Command_2.SetSirketLog(Enums.Moduller.Stok, KulKod, RefNo, "",
+                GenelManage.SetSirketLog(Enums.Moduller.Stok, KulKod, RefNo, "",
                                        Enums.Eta.SirlogKytTipi.Fis,
                                        Enums.Eta.SirlogKonu.Fis)
 
@@ -873,12 +872,12 @@ STKFISOZKOD1,STKFISOZKOD2,STKFISOZKOD3,STKFISACIKLAMA1,STKFISACIKLAMA2,STKFISACI
 
             Next
 
-            Command_2.SetLockTable(Enums.Moduller.Stok)
+            GenelManage.SetLockTable(Enums.Moduller.Stok)
 
             Return Sonuc
 
         Catch ex As Exception
-            Command_2.SetLockTable(Enums.Moduller.Stok)
+            GenelManage.SetLockTable(Enums.Moduller.Stok)
             Throw ex
         End Try
     End Function
@@ -920,10 +919,10 @@ WHERE ACIKMODUL='" & 1 & "' AND ACIKREFNO='" & RefNo & "'"
                 Command.ExecuteNonQuery()
             End If
 
-            Dim Command_1 As New Mizan(Command)
+            Dim MizManage As New Mizan(Command)
 
             For index = 0 To dt.Rows.Count - 1 Step 1
-                Command_1.Stok(dt(index)(0).ToString)
+                MizManage.Stok(dt(index)(0).ToString)
             Next
 
         Catch ex As Exception
@@ -997,12 +996,12 @@ CASE WHEN STKHARDEPO=1 THEN STKHARANADEPO ELSE [STKHARKARDEPO] END,[STKHARSTKKOD
     Public Function FaturaToStok(Fatura As Models.ModelFaturaGrup.FATFIS) As IResultStk
         Try
 
-            Dim Command_1 As New Genel(Command)
+            Dim GenelManage As New Genel(Command)
 
             Dim StkRefNo As Integer = Fatura.FATFISSTKREFNO
             If StkRefNo = 0 Then
-                StkRefNo = Command_1.GetEtaRefNo(Enums.Moduller.Stok)
-                Command_1.SetEtaRefNo(Enums.Moduller.Stok, StkRefNo + 1)
+                StkRefNo = GenelManage.GetEtaRefNo(Enums.Moduller.Stok)
+                GenelManage.SetEtaRefNo(Enums.Moduller.Stok, StkRefNo + 1)
             End If
 
             Dim FatRefNo As String = Fatura.FATFISREFNO
@@ -1196,10 +1195,10 @@ STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT1,STKHAREKDOVT
     Public Function IrsaliyeToStok(Irsaliye As Models.ModelIrsaliyeGrup.IRSFIS) As IResultStk
         Try
 
-            Dim Command_1 As New Genel(Command)
+            Dim GenelManage As New Genel(Command)
 
-            Dim StkRefNo As String = Command_1.GetEtaRefNo(Enums.Moduller.Stok)
-            Command_1.SetEtaRefNo(Enums.Moduller.Stok, StkRefNo + 1)
+            Dim StkRefNo As String = GenelManage.GetEtaRefNo(Enums.Moduller.Stok)
+            GenelManage.SetEtaRefNo(Enums.Moduller.Stok, StkRefNo + 1)
             Dim IrsRefNo As String = Irsaliye.IRSFISREFNO
 
 
