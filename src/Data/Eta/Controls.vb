@@ -111,7 +111,7 @@ Namespace Data.Eta
 
                 ' Existence checks accept only a count of exactly 1. No match gives False, and so
                 ' do two or more rows with the same code.
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = True
@@ -142,7 +142,7 @@ Namespace Data.Eta
                 Command.Parameters.AddWithValue("@Kod", If(Kod, ""))
                 Command.CommandText = "SELECT count(*) FROM " & Islemler.SirketName & "..HIZMET WIH(NOLOCK) WHERE HIZKOD=@Kod"
 
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = True
@@ -175,7 +175,7 @@ Namespace Data.Eta
                 ' match exactly, so "d1" does not find "D1".
                 Command.CommandText = "SELECT count(*) FROM " & Islemler.SirketName & "..DEPO WIH(NOLOCK) WHERE DEPKOD=@Kod COLLATE Turkish_BIN;"
 
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = True
@@ -200,7 +200,7 @@ Namespace Data.Eta
                 Command.Parameters.AddWithValue("@Kod", If(Kod, ""))
                 Command.CommandText = "SELECT count(*) FROM " & Islemler.SirketName & "..PARTI WIH(NOLOCK) WHERE PARTIKOD=@Kod"
 
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = True
@@ -305,7 +305,7 @@ Namespace Data.Eta
                 Command.Parameters.AddWithValue("@Kod", If(Kod, ""))
                 Command.CommandText = "SELECT count(*) FROM " & Islemler.SirketName & "..SATKART WIH(NOLOCK) WHERE SATKOD=@Kod"
 
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = True
@@ -336,7 +336,7 @@ Namespace Data.Eta
                 Command.Parameters.AddWithValue("@Kod", If(Kod, ""))
                 Command.CommandText = "SELECT count(*) FROM " & Islemler.SirketName & "..SATKART WIH(NOLOCK) WHERE SATKOD=@Kod and SATOZELKARTNO=''"
 
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = False
@@ -433,7 +433,7 @@ Namespace Data.Eta
                 Command.Parameters.AddWithValue("@Kod", If(Kod, ""))
                 Command.CommandText = "SELECT count(*) FROM " & Islemler.SirketName & "..KASAKART WIH(NOLOCK) WHERE KASKOD=@Kod"
 
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = True
@@ -562,7 +562,7 @@ Namespace Data.Eta
                 Command.Parameters.AddWithValue("@Kod", If(Kod, ""))
                 Command.CommandText = "SELECT count(*) FROM " & Islemler.SirketName & "..SATPLSKART WIH(NOLOCK) WHERE SATPLSKOD=@Kod"
 
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = True
@@ -589,7 +589,7 @@ Namespace Data.Eta
                 Command.Parameters.AddWithValue("@Kod", If(Kod, ""))
                 Command.CommandText = "SELECT count(*) FROM " & Islemler.SirketName & "..MASRAFMER WIH(NOLOCK) WHERE MASMERKOD=@Kod"
 
-                Dim value As Integer = CStr(Command.ExecuteScalar.ToString)
+                Dim value As Integer = Command.ExecuteScalar.ToString
                 If value = 1 Then
 
                     Result = True
