@@ -234,7 +234,7 @@ Public Class Exports
     ''' </summary>
     Public Sub Pdf(grid As DevExpress.XtraGrid.Views.Grid.GridView, ByVal FileName As String)
         Try
-            Dim xyz As New PdfExportOptions
+            Dim pdfOptions As New PdfExportOptions
             Dim PrintingSys As New DevExpress.XtraPrinting.PrintingSystemBase()
             PrintingSys.PageSettings.Landscape = True
             PrintingSys.PageSettings.PaperKind = DevExpress.Drawing.Printing.DXPaperKind.A4
@@ -243,7 +243,7 @@ Public Class Exports
             link.Landscape = True
             link.PaperKind = DevExpress.Drawing.Printing.DXPaperKind.A4
             link.CreateDocument()
-            PrintingSys.ExportToPdf(FileName, xyz)
+            PrintingSys.ExportToPdf(FileName, pdfOptions)
 
             If Msg.Sor(OpenMessage, False) = System.Windows.Forms.DialogResult.OK Then System.Diagnostics.Process.Start(FileName)
 
