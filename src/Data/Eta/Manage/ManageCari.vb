@@ -21,14 +21,14 @@ Namespace Data.Eta.Manage
         Dim Con As New Obredex.Convert
 
         Public Sub New(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String)
-            NewMethod(_Command, _MasterName, _KulKod)
+            Hazirla(_Command, _MasterName, _KulKod)
         End Sub
 
         ''' <summary>
         ''' The connection string must be non-empty. An already open connection is reused, otherwise
         ''' it is opened here, and this class never closes it.
         ''' </summary>
-        Private Sub NewMethod(_Command As SqlCommand, _MasterName As String, _KulKod As String)
+        Private Sub Hazirla(_Command As SqlCommand, _MasterName As String, _KulKod As String)
             Me.Command = _Command
             If Command.Connection.ConnectionString = "" Then Throw New System.Exception("Sql Connection String Özelliği Başlatılmamış ...")
             If Command.Connection.State = ConnectionState.Open Then

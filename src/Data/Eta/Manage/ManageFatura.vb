@@ -95,21 +95,21 @@ Public Class ManageFatura
     ''' </summary>
     Dim StokTekrarBaglanti As Boolean = True
     Public Sub New(_Command As SqlCommand, _MasterName As String, _KulKod As String)
-        NewMethod(_Command, _MasterName, _KulKod)
+        Hazirla(_Command, _MasterName, _KulKod)
     End Sub
     ''' <summary>
     ''' This also sets Islemler.SirketName, which the line, totals, delete and select statements use
     ''' as the database name.
     ''' </summary>
     Public Sub New(_Command As SqlCommand, _MasterName As String, _KulKod As String, _SirketName As String)
-        NewMethod(_Command, _MasterName, _KulKod)
+        Hazirla(_Command, _MasterName, _KulKod)
         Islemler.SirketName = _SirketName
     End Sub
     ''' <summary>
     ''' A connection string is required. The connection is opened when it is not already open and is
     ''' left open afterwards, so closing it is up to the caller.
     ''' </summary>
-    Private Sub NewMethod(_Command As SqlCommand, _MasterName As String, _KulKod As String)
+    Private Sub Hazirla(_Command As SqlCommand, _MasterName As String, _KulKod As String)
         Command = _Command
         If Command.Connection.ConnectionString = "" Then
             Throw New Exception("Sql Connection String Özelliği Başlatılmamış ...")

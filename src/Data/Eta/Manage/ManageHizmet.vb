@@ -16,17 +16,17 @@ Public Class ManageHizmet
     ''' can pass a command that is already open.
     ''' </summary>
     Public Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
-        NewMethod(_Command, _MasterName, _KulKod)
+        Hazirla(_Command, _MasterName, _KulKod)
     End Sub
     ''' <summary>
     ''' Later queries put Islemler.SirketName in front of each table name, so this overload sets it
     ''' before any insert runs.
     ''' </summary>
     Public Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String, _SirketName As String)
-        NewMethod(_Command, _MasterName, _KulKod)
+        Hazirla(_Command, _MasterName, _KulKod)
         Islemler.SirketName = _SirketName
     End Sub
-    Private Sub NewMethod(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
+    Private Sub Hazirla(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
         With Me
             .Command = _Command
             If .Command.Connection.ConnectionString = "" Then

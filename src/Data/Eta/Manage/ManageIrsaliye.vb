@@ -23,7 +23,7 @@ Namespace Data.Eta.Manage
         Dim Sirket As String
 
         Public Sub New(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String, ByVal _SevNo As Integer)
-            NewMethod(_Command, _MasterName, _KulKod, _SevNo)
+            Hazirla(_Command, _MasterName, _KulKod, _SevNo)
         End Sub
 
         ''' <summary>
@@ -31,14 +31,14 @@ Namespace Data.Eta.Manage
         ''' other overload keeps whatever value Islemler.SirketName already holds.
         ''' </summary>
         Public Sub New(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String, ByVal _SevNo As Integer, _SirketName As String)
-            NewMethod(_Command, _MasterName, _KulKod, _SevNo)
+            Hazirla(_Command, _MasterName, _KulKod, _SevNo)
             Islemler.SirketName = _SirketName
         End Sub
         ''' <summary>
         ''' Genel and Mizan are given the same command, so they share its connection and parameter
         ''' collection.
         ''' </summary>
-        Private Sub NewMethod(_Command As SqlCommand, _MasterName As String, _KulKod As String, _SevNo As Integer)
+        Private Sub Hazirla(_Command As SqlCommand, _MasterName As String, _KulKod As String, _SevNo As Integer)
             Command = _Command
             MasterName = _MasterName
             KulKod = _KulKod

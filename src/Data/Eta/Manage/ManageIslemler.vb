@@ -18,7 +18,7 @@ Public Class ManageIslemler
     ''' Opens the connection when it is closed and checks that its connection string is set.
     ''' </summary>
     Public Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
-        NewMethod(_Command, _MasterName, _KulKod)
+        Hazirla(_Command, _MasterName, _KulKod)
     End Sub
 
     ''' <summary>
@@ -26,11 +26,11 @@ Public Class ManageIslemler
     ''' the table prefix.
     ''' </summary>
     Public Sub New(_Sirketname As String, _Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
-        NewMethod(_Command, _MasterName, _KulKod)
+        Hazirla(_Command, _MasterName, _KulKod)
         Islemler.SirketName = _Sirketname
     End Sub
 
-    Private Sub NewMethod(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
+    Private Sub Hazirla(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
         With Me
             .Command = _Command
             If .Command.Connection.ConnectionString = "" Then

@@ -20,7 +20,7 @@ Namespace Data.Eta.Manage
         ''' </summary>
         Public Sub New(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String)
             MyBase.New()
-            NewMethod(_Command, _MasterName, _KulKod)
+            Hazirla(_Command, _MasterName, _KulKod)
         End Sub
 
         ''' <summary>
@@ -29,11 +29,11 @@ Namespace Data.Eta.Manage
         ''' </summary>
         Public Sub New(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String, ByVal _SirketName As String)
             MyBase.New()
-            NewMethod(_Command, _MasterName, _KulKod)
+            Hazirla(_Command, _MasterName, _KulKod)
             Islemler.SirketName = _SirketName
         End Sub
 
-        Private Sub NewMethod(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String)
+        Private Sub Hazirla(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String)
             Command = _Command
             ' An empty connection string fails here with a clear message instead of failing later
             ' inside Open.

@@ -22,10 +22,10 @@ Public Class ManageSiparis
 
 #Region "New"
     Public Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
-        NewMethod(_Command, _MasterName, _KulKod)
+        Hazirla(_Command, _MasterName, _KulKod)
     End Sub
     Public Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String, _SirketName As String)
-        NewMethod(_Command, _MasterName, _KulKod)
+        Hazirla(_Command, _MasterName, _KulKod)
         ' Sets Islemler.SirketName, which every statement here uses as the database prefix.
         Islemler.SirketName = _SirketName
     End Sub
@@ -33,7 +33,7 @@ Public Class ManageSiparis
     ''' Throws if the connection string is empty. Any connection state other than Open leads to Open
     ''' being called. The connection stays open for the life of this object.
     ''' </summary>
-    Private Sub NewMethod(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
+    Private Sub Hazirla(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
         Command = _Command
         If Command.Connection.ConnectionString = "" Then
             Throw New Exception("Sql Connection String Özelliği Başlatılmamış ...")

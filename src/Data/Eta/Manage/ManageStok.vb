@@ -16,15 +16,15 @@ Public Class ManageStok
 #Region "Sabit Özellikler"
 
     Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
-        Call NewMethod(_Command, _MasterName, _KulKod)
+        Call Hazirla(_Command, _MasterName, _KulKod)
     End Sub
 
     Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String, _SirketName As String)
-        Call NewMethod(_Command, _MasterName, _KulKod)
+        Call Hazirla(_Command, _MasterName, _KulKod)
         Islemler.SirketName = _SirketName
     End Sub
 
-    Private Sub NewMethod(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
+    Private Sub Hazirla(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
         Command = _Command
         MasterName = _MasterName
         KulKod = _KulKod

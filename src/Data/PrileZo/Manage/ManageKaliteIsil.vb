@@ -16,18 +16,18 @@ Namespace Data.PrileZo.Manage
     Private General As ElleVel.Obredex.Data.Eta.Genel
 
     Public Sub New(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String)
-      NewMethod(_Command, _MasterName, _KulKod)
+      Hazirla(_Command, _MasterName, _KulKod)
     End Sub
     ''' <summary>
     ''' SirketName is the database name in every "Name..Table" statement below. The first
     ''' constructor leaves it as Islemler already holds it.
     ''' </summary>
     Public Sub New(ByVal _Command As SqlCommand, ByVal _MasterName As String, ByVal _KulKod As String, ByVal _SirketName As String)
-      NewMethod(_Command, _MasterName, _KulKod)
+      Hazirla(_Command, _MasterName, _KulKod)
       Islemler.SirketName = _SirketName
     End Sub
 
-    Private Sub NewMethod(_Command As SqlCommand, _MasterName As String, _KulKod As String)
+    Private Sub Hazirla(_Command As SqlCommand, _MasterName As String, _KulKod As String)
       Command = _Command
       ' An empty connection string is rejected before Open is tried.
       If Command.Connection.ConnectionString = "" Then

@@ -14,14 +14,14 @@ Namespace Data.PrileZo.Manage
         Private Con As New Convert
         Private General As Genel
         Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
-            NewMethod(_Command, _MasterName, _KulKod)
+            Hazirla(_Command, _MasterName, _KulKod)
         End Sub
         ''' <summary>
         ''' SirketName prefixes every table name. The three-argument constructor leaves it at
         ''' whatever value the base model holds.
         ''' </summary>
         Sub New(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String, _SirketName As String)
-            NewMethod(_Command, _MasterName, _KulKod)
+            Hazirla(_Command, _MasterName, _KulKod)
             Islemler.SirketName = _SirketName
         End Sub
 
@@ -29,7 +29,7 @@ Namespace Data.PrileZo.Manage
         ''' The command's connection is shared and left open after construction. It is opened only
         ''' if it is not open already, and an empty connection string stops construction first.
         ''' </summary>
-        Private Sub NewMethod(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
+        Private Sub Hazirla(_Command As SqlClient.SqlCommand, _MasterName As String, _KulKod As String)
             Command = _Command
             If Command.Connection.ConnectionString = "" Then Throw New Exception("Sql Connection String Özelliği Başlatılmamış ...")
             If Command.Connection.State = ConnectionState.Open Then

@@ -22,17 +22,17 @@ Namespace Data.PrileZo.Manage
         Public Shared TekHarTName As String = "TTEKHAR"
         Public Shared TekTopTName As String = "TTEKFISTOPLAM"
         Public Sub New(_Command As SqlCommand, _MasterName As String, _KulKod As String)
-            NewMethod(_Command, _MasterName, _KulKod)
+            Hazirla(_Command, _MasterName, _KulKod)
         End Sub
         Public Sub New(_Command As SqlCommand, _MasterName As String, _KulKod As String, _SirketName As String)
-            NewMethod(_Command, _MasterName, _KulKod)
+            Hazirla(_Command, _MasterName, _KulKod)
 
             ' Every query in this class prefixes table names with Islemler.SirketName, so this
             ' selects the database for all of them.
             Islemler.SirketName = _SirketName
         End Sub
 
-        Private Sub NewMethod(_Command As SqlCommand, _MasterName As String, _KulKod As String)
+        Private Sub Hazirla(_Command As SqlCommand, _MasterName As String, _KulKod As String)
             Command = _Command
             ' An empty connection string fails here, before any query runs. A closed connection is
             ' opened here and is not closed by this class.

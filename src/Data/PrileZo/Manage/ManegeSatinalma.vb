@@ -22,13 +22,13 @@ Namespace Data.PrileZo.Manage
         Dim Con As New Convert
         Dim Aktivite As Satinalma.ISatinAlma
         Sub New(ByVal _Command As SqlCommand, _MasterName As String, _KulKod As String, _Aktivite As Satinalma.ISatinAlma)
-            NewMethod(_Command, _MasterName, _KulKod, _Aktivite)
+            Hazirla(_Command, _MasterName, _KulKod, _Aktivite)
         End Sub
         ''' <summary>
         ''' SirketName set here is the catalog that the overloads without a catalog argument use.
         ''' </summary>
         Sub New(ByVal _Command As SqlCommand, _MasterName As String, _KulKod As String, _Aktivite As Satinalma.ISatinAlma, _SirketName As String)
-            NewMethod(_Command, _MasterName, _KulKod, _Aktivite)
+            Hazirla(_Command, _MasterName, _KulKod, _Aktivite)
             SirketName = _SirketName
         End Sub
 
@@ -36,7 +36,7 @@ Namespace Data.PrileZo.Manage
         ''' Opens the shared connection if it is not already open. The connection is left open for
         ''' every later call on this instance.
         ''' </summary>
-        Private Sub NewMethod(_Command As SqlCommand, _MasterName As String, _KulKod As String, _Aktivite As Satinalma.ISatinAlma)
+        Private Sub Hazirla(_Command As SqlCommand, _MasterName As String, _KulKod As String, _Aktivite As Satinalma.ISatinAlma)
             Command = _Command
             ' The empty-string check runs before Open so the failure carries this message.
             If Command.Connection.ConnectionString = "" Then Throw New Exception("Sql Connection String Özelliği Başlatılmamış ...")
