@@ -136,7 +136,7 @@ Namespace Data.PrileZo.Manage
             End Try
         End Function
         Public Function CreateServis(Servis As TSERVIS) As List(Of IResultSatisSonrasiHizmet)
-            Dim Locked As Boolean = False
+            Dim Kilitli As Boolean = False
             Try
                 Dim Returned As New List(Of IResultSatisSonrasiHizmet)
                 Dim dr As SqlClient.SqlDataReader = Nothing
@@ -148,7 +148,7 @@ Namespace Data.PrileZo.Manage
                 ' writing it back happen under the same lock. SetLockTable releases it after the
                 ' last step, or in the catch block if a step fails.
                 General.GetLockTable(Moduller.Servis)
-                Locked = True
+                Kilitli = True
 
                 If SerId = 0 Then
 
@@ -238,7 +238,7 @@ VALUES('" & SerId & "'," & Prm(ArizaKod) & "," & Prm(ArizaAcik) & ")"
                 Command.Parameters.Clear()
                 General.SetSirketLog(Moduller.Servis, KulKod, SerId, "", Enums.Eta.SirlogKytTipi.Fis, Enums.Eta.SirlogKonu.Fis)
                 General.SetLockTable(Moduller.Servis)
-                Locked = False
+                Kilitli = False
 
                 Returned.Add(New IResultSatisSonrasiHizmet With {
                         .RefNo = SerId,
@@ -246,7 +246,7 @@ VALUES('" & SerId & "'," & Prm(ArizaKod) & "," & Prm(ArizaAcik) & ")"
                              })
                 Return Returned
             Catch ex As Exception
-                If Locked Then
+                If Kilitli Then
                     Command.Parameters.Clear()
                     General.SetLockTable(Moduller.Servis)
                 End If
