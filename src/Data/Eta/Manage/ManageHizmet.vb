@@ -49,13 +49,11 @@ Public Class ManageHizmet
     ''' </summary>
     Public Sub InsertHizmet(_HizKart As List(Of HIZMET))
         Dim _General As New Genel(Command)
-        Dim _Kilitli As Boolean = False
+        _General.GetLockTable(Obredex.Enums.Moduller.Fatura2)
         Try
             Dim Dr As SqlClient.SqlDataReader = Nothing
             Dim _VarMi As Boolean = False
             Dim _Convert As New Obredex.Convert
-            _General.GetLockTable(Obredex.Enums.Moduller.Fatura2)
-            _Kilitli = True
             For Each xCari As HIZMET In _HizKart
                 ' A Nothing HIZKOD also equals String.Empty in VB, so it throws too; cards earlier
                 ' in the list stay written.
@@ -107,12 +105,10 @@ Public Class ManageHizmet
                     _General.SetSirketLog(Obredex.Enums.Moduller.Fatura2, KulKod, 0, xCari.HIZKOD, Obredex.Enums.Eta.SirlogKytTipi.Kart, Obredex.Enums.Eta.SirlogKonu.Kart)
                 End If
             Next
+            _General.SetLockTable(Obredex.Enums.Moduller.Fatura2)
         Catch ex As Exception
+            _General.SetLockTable(Obredex.Enums.Moduller.Fatura2)
             Throw ex
-        Finally
-            If _Kilitli Then
-                _General.SetLockTable(Obredex.Enums.Moduller.Fatura2)
-            End If
         End Try
     End Sub
     ''' <summary>

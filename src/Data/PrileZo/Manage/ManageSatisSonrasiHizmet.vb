@@ -136,19 +136,16 @@ Namespace Data.PrileZo.Manage
             End Try
         End Function
         Public Function CreateServis(Servis As TSERVIS) As List(Of IResultSatisSonrasiHizmet)
-            Dim Kilitli As Boolean = False
+            ' The lock is taken before the number is read, so reading the next number and
+            ' writing it back happen under the same lock. SetLockTable releases it after the
+            ' last step, or in the catch block if a step fails.
+            General.GetLockTable(Moduller.Servis)
             Try
                 Dim Returned As New List(Of IResultSatisSonrasiHizmet)
                 Dim dr As SqlClient.SqlDataReader = Nothing
                 Dim SerId As Integer = Servis.SERID
                 Dim SerNo As String = Servis.SERNO
                 Dim EventNo As Integer = 0
-
-                ' The lock is taken before the number is read, so reading the next number and
-                ' writing it back happen under the same lock. SetLockTable releases it after the
-                ' last step, or in the catch block if a step fails.
-                General.GetLockTable(Moduller.Servis)
-                Kilitli = True
 
                 If SerId = 0 Then
 
@@ -238,7 +235,6 @@ VALUES('" & SerId & "'," & Prm(ArizaKod) & "," & Prm(ArizaAcik) & ")"
                 Command.Parameters.Clear()
                 General.SetSirketLog(Moduller.Servis, KulKod, SerId, "", Enums.Eta.SirlogKytTipi.Fis, Enums.Eta.SirlogKonu.Fis)
                 General.SetLockTable(Moduller.Servis)
-                Kilitli = False
 
                 Returned.Add(New IResultSatisSonrasiHizmet With {
                         .RefNo = SerId,
@@ -246,10 +242,8 @@ VALUES('" & SerId & "'," & Prm(ArizaKod) & "," & Prm(ArizaAcik) & ")"
                              })
                 Return Returned
             Catch ex As Exception
-                If Kilitli Then
-                    Command.Parameters.Clear()
-                    General.SetLockTable(Moduller.Servis)
-                End If
+                Command.Parameters.Clear()
+                General.SetLockTable(Moduller.Servis)
                 Throw New Exception(ex.Message & vbNewLine & ex.StackTrace)
             End Try
         End Function
