@@ -93,6 +93,11 @@ Public Class GridTests
         Assert.True(veri.OptionsBehavior.Editable)
         Assert.False(veri.OptionsView.ShowIndicator)
         Assert.Equal(NewItemRowPosition.Bottom, veri.OptionsView.NewItemRowPosition)
+
+        ' An advanced banded list shows its totals footer too.
+        Dim bantli As New AdvBandedGridView
+        Call New Grid(bantli).ListeAyar(0, True)
+        Assert.True(bantli.OptionsView.ShowFooter)
     End Sub
 
     <Fact>

@@ -301,9 +301,9 @@ Public Class Grid
                         .OptionsLayout.StoreFormatRules = True
                         .OptionsView.ColumnHeaderAutoHeight = DevExpress.Utils.DefaultBoolean.True  'Sütun Başlığından Yüksekliğini arttır
                         If Footer Then
-                            .OptionsView.GroupFooterShowMode = True
+                            .OptionsView.ShowFooter = True
                         Else
-                            .OptionsView.GroupFooterShowMode = False
+                            .OptionsView.ShowFooter = False
                         End If
                         .OptionsCustomization.UseAdvancedCustomizationForm = DevExpress.Utils.DefaultBoolean.True
                         .OptionsView.EnableAppearanceEvenRow = True

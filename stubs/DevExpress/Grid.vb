@@ -481,7 +481,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Property ShowFooter As Boolean
         Public Property ShowIndicator As Boolean = True
         Public Property NewItemRowPosition As NewItemRowPosition = NewItemRowPosition.None
-        Public Property GroupFooterShowMode As Boolean
     End Class
 
     Public Class GridOptionsMenu
