@@ -97,6 +97,11 @@ Public Class ManageKaliteIsilTests
         Assert.Equal({"1/Menevişleme/1/A1/12"}, Liste("SELECT SIPFISREFNO, SIPFISACIKLAMA3, SIPHARREFNO, SIPHARSTKKOD, SIPHARMIKTAR FROM SIPFIS JOIN SIPHAR ON SIPHARREFNO=SIPFISREFNO"))
         Assert.Equal({"4/7", "6/2"}, Liste("SELECT EVRSIRANO, EVRNO FROM EVRAKNO ORDER BY 1"))
         Assert.Equal({"7/2", "17/2"}, Liste("SELECT HARREFMODUL, HARREFDEGER FROM HARREFNO ORDER BY 1"))
+        ' A line left with no photos saves too; the stored photos stay, as no entry names their folder.
+        a.ISLHAREKET(0).HAREKETRESIM.Clear()
+        Assert.Equal(1, Kaydet(a))
+        Assert.Equal({"3/1/A1"}, Liste("SELECT URTISHARID, URTISHARFISID, URTISHARSTKKOD FROM TKALISHARISIL"))
+        Assert.Equal({"K-ESKI-A2-5.jpg:101,115,107,105", "K001-A1-1.jpg:4,5", "X.jpg:120"}, Dosyalar())
         ' An empty list has no first result.
         Assert.Throws(Of ArgumentOutOfRangeException)(Function() Kaydet())
     End Sub

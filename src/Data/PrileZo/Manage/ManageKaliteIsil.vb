@@ -272,8 +272,9 @@ Namespace Data.PrileZo.Manage
                 '_____Resimler Siliniyor
                 Dim Newfile As New IO.FileSystem
                 ' Photos stored under this tracking number are cleared first, using the first
-                ' photo entry's path, so the list below is written in full.
-                Newfile.DeleteFile(siparisHar.HAREKETRESIM(0).URTISHARRESIMPATH, siparisHarTakipNo)
+                ' photo entry's path, so the list below is written in full. A line with no photo
+                ' entries names no folder and clears nothing.
+                If siparisHar.HAREKETRESIM.Count > 0 Then Newfile.DeleteFile(siparisHar.HAREKETRESIM(0).URTISHARRESIMPATH, siparisHarTakipNo)
 
                 For k As Integer = 0 To siparisHar.HAREKETRESIM.Count - 1
                   Dim depot As TKALISHARRESIM = siparisHar.HAREKETRESIM(k)
