@@ -201,12 +201,17 @@ Public Class ManageServisTeklifTests
             db.Yaz("INSERT INTO TODEMEPLAN(ODEKAYNAKREFNO, ODEMODUL, ODETIP, ODEVADETAR, ODEACIKLAMA, ODETUTAR, ODEDOVKOD) VALUES (@0, @1, @2, @3, @4, @5, @6)", id, 101, p(0), #8/1/2024#, "Taksit", p(1), "TL")
         Next
         Params.ParamList.Siparis.GSatisSiparisFinansYayinIzinVer = 1
-        ' A rejected quote is still turned into an order; the activity records it as lost.
-        Assert.Equal(1, m.TeklifOnay(id, 203, Moduller.Teklif, Onay(TeklifOnayDurum.RedEdildi)))
+        Assert.Equal(1, m.TeklifOnay(id, 203, Moduller.Teklif, Onay(TeklifOnayDurum.Onaylandi)))
         Assert.Equal({"1:C9:Gerçek Firma"}, Satirlar("SELECT SIPFISREFNO, SIPFISCARKOD, SIPFISCARUNVAN FROM SIPFIS"))
         Assert.Equal({"Çek:Tahsilat:Cari:C9:Gerçek Firma:2024-08-01:Taksit:120.5:TL:1:17:TEST"},
                      Satirlar("SELECT FINPLNKATEGORI, FINPLNISLEM, FINPLNKARTTIPI, FINPLNKARTKODU, FINPLNKARTUNVAN, FINPLNVADETAR, FINPLNACIKLAMA, FINPLNTUTAR, FINPLNDDOVIZKODU, FINPLNKAYNAKID, FINPLNKAYNAK, FINPLNILKKULKOD FROM FINPLN"))
-        Assert.Equal({$"{id}:1:Kaybedildi:Ayşe Tarafından Teklif Kaybedildi"}, Satirlar("SELECT TEKFISONAYREFNO, TEKFISONAYFLAG, TEKAKTDURUMU, TEKAKTOKMESAJ FROM TTEKFISONAY, TEKAKT"))
+        ' A rejected quote becomes no order and gives 0: its approval row and the lost activity only.
+        Dim red = Teklif("Kayıtlı", "C1")
+        Satir(red, 1, "A", 1, 10, 0)
+        db.Yaz("INSERT INTO TODEMEPLAN(ODEKAYNAKREFNO, ODEMODUL, ODETIP, ODETUTAR) VALUES (@0, @1, @2, @3)", red, 101, "Çek", 10)
+        Assert.Equal(0, m.TeklifOnay(red, 203, Moduller.Teklif, Onay(TeklifOnayDurum.RedEdildi)))
+        Assert.Equal("1:1:1:0", Satirlar("SELECT (SELECT COUNT(*) FROM SIPFIS), (SELECT COUNT(*) FROM SIPHAR), (SELECT COUNT(*) FROM FINPLN), TEKFISSIPREFNO FROM TTEKFIS WHERE TEKFISID=@0", red).Single())
+        Assert.Equal({$"{red}:1:Kaybedildi:Ayşe Tarafından Teklif Kaybedildi"}, Satirlar("SELECT TEKFISONAYREFNO, TEKFISONAYFLAG, TEKAKTDURUMU, TEKAKTOKMESAJ FROM TTEKFISONAY JOIN TEKAKT ON TEKAKTREFNO=TEKFISONAYREFNO WHERE TEKFISONAYREFNO=@0", red))
     End Sub
 
 End Class

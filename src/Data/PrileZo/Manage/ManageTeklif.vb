@@ -153,7 +153,8 @@ VALUES('{Con.DateToSting(satir.THTTAR)}','{satir.THTREFNO}','{satir.THTTIPI}','{
         ''' Builds a sales order from quote TeklifId. It copies the lines, matching item attributes,
         ''' extra fields, ACIKTIP 2 descriptions and, when enabled, the payment plan. It then
         ''' records the approval, links the quote to the order and logs a won or lost activity.
-        ''' Returns the new order ref number, or 0 when the quote header does not exist.
+        ''' Returns the new order ref number, or 0 when the quote header does not exist. A rejected
+        ''' quote gets only the approval row and the lost activity, and 0 is returned.
         ''' </summary>
         Public Function TeklifOnay(TeklifId As Integer, _FisTipi As Integer, Kaynak As ElleVel.Obredex.Enums.Moduller, _TeklifOnay As List(Of TTEKFISONAY)) As Integer
             Try
@@ -483,14 +484,15 @@ FROM {Islemler.SirketName}..TTEKHAR WITH(NOLOCK) WHERE TEKHARTEKFISID='{TeklifId
                         ' reader per connection unless multiple active result sets are enabled.
                         drSip.Close()
                         ' rslt(0).RefNo is the new order's ref number. Every record written after
-                        ' this point is linked to it.
-                        Dim rslt = mngSiparis.CreateSiparis(_Fis)
+                        ' this point is linked to it. Only an approved quote becomes an order; for
+                        ' a rejected one rslt(0).RefNo is 0. Only the first entry of _TeklifOnay is
+                        ' used, and an empty list throws here, before the order is created.
+                        Dim Onaylandi As Boolean = _TeklifOnay(0).TEKFISONAYFLAG = Enums.TeklifOnayDurum.Onaylandi
+                        Dim rslt = If(Onaylandi, mngSiparis.CreateSiparis(_Fis), New List(Of Data.Eta.Manage.ManageSiparis.Result) From {New Data.Eta.Manage.ManageSiparis.Result})
 
-                        Mzn.Siparis(rslt(0).RefNo)
+                        If Onaylandi Then Mzn.Siparis(rslt(0).RefNo)
 
-                        ' Only the first entry of _TeklifOnay is used, and an empty list throws
-                        ' here. The order has already been created by this point. The approval
-                        ' time is written as text in yyyyMMdd HH:mm:ss form.
+                        ' The approval time is written as text in yyyyMMdd HH:mm:ss form.
                         Command.CommandText = $"INSERT INTO {Islemler.SirketName}..TTEKFISONAY(TEKFISONAYREFNO, TEKFISONAYKULKOD, TEKFISONAYKULADI, TEKFISONAYFLAG, TEKFISONAYMESAJ, TEKFISONAYTAR, TEKFISONAYPCNAME)
 VALUES('{TeklifId}',@kulkod,@kuladi,'{CInt(_TeklifOnay(0).TEKFISONAYFLAG)}',@mesaj,'{Now.ToString("yyyyMMdd HH:mm:ss")}',@pcname)"
                         Command.Parameters.Clear()
@@ -502,13 +504,13 @@ VALUES('{TeklifId}',@kulkod,@kuladi,'{CInt(_TeklifOnay(0).TEKFISONAYFLAG)}',@mes
                         Command.Parameters.Clear()
                         ' TEKFISSIPREFNO links the quote to the order created from it.
                         Command.CommandText = $"UPDATE {Islemler.SirketName}..TTEKFIS SET TEKFISSIPREFNO='{rslt(0).RefNo}' WHERE TEKFISID='{TeklifId}' "
-                        Command.ExecuteNonQuery()
+                        If Onaylandi Then Command.ExecuteNonQuery()
 
                         '############ AÇIKLAMALARI AKTAR ...
 
                         Command.CommandText = $"SELECT * FROM {Islemler.SirketName}..ACIKLAMALAR WHERE ACIKREFNO='{TeklifId}' AND ACIKMODUL='{CInt(Kaynak)}' AND ACIKTIP='2' ORDER BY ACIKITEMNO"
                         Dim DtAcik As New DataTable
-                        Adp.Fill(DtAcik)
+                        If Onaylandi Then Adp.Fill(DtAcik)
                         For i As Integer = 0 To DtAcik.Rows.Count - 1
 
                             ' The module is changed only on the in-memory row. The quote's own
@@ -531,7 +533,7 @@ VALUES('{TeklifId}',@kulkod,@kuladi,'{CInt(_TeklifOnay(0).TEKFISONAYFLAG)}',@mes
 
                         ' The payment plan is copied into FINPLN only when the finance parameter
                         ' equals 1. Otherwise the order gets no planned collections.
-                        If Params.ParamList.Siparis.GSatisSiparisFinansYayinIzinVer = 1 Then
+                        If Onaylandi AndAlso Params.ParamList.Siparis.GSatisSiparisFinansYayinIzinVer = 1 Then
                             Command.CommandText = $"SELECT * FROM {Islemler.SirketName}..TODEMEPLAN WITH(NOLOCK) WHERE ODEKAYNAKREFNO='{TeklifId}' AND ODEMODUL='{CInt(Kaynak)}'  ORDER BY ODEREFNO"
                             Dim AdpOde As New SqlDataAdapter(Command)
                             Dim dt3 As New DataTable
