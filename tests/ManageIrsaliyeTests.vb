@@ -97,6 +97,21 @@ Public Class ManageIrsaliyeTests
     End Sub
 
     <Fact>
+    Public Sub CreateIrsaliye_StokFisiYalnizStokSatiriVeStokluTipte()
+        Dim a As New ModelIrsaliyeGrup.IRSHAR With {.IRSHARSTKKOD = "A", .IRSHARKODTIP = 1, .IRSHARMIKTAR = 1}
+        Dim f = Fis(a)
+        Assert.Equal("1:1:I012", Kaydet(f))
+        Assert.Equal(1, CInt(db.Deger("SELECT COUNT(*) FROM STKFIS")))
+        ' Type 303 makes no stock voucher, not even for a stock line.
+        db.Yaz("INSERT INTO IRSFISTIP(IRSFTNO, IRSFTEVRAKNO) VALUES (@0, @1)", 303, 3)
+        db.Yaz("INSERT INTO " & db.Master & "..IRSGENFISTIP(IRSGENFTNO, IRSGENFTTIP) VALUES (@0, @1)", 303, 2)
+        Dim g = Fis(New ModelIrsaliyeGrup.IRSHAR With {.IRSHARSTKKOD = "A", .IRSHARKODTIP = 1, .IRSHARMIKTAR = 1})
+        g.IRSFISTIPI = 303
+        Assert.Equal("2:0:I013", Kaydet(g))
+        Assert.Equal(1, CInt(db.Deger("SELECT COUNT(*) FROM STKFIS")))
+    End Sub
+
+    <Fact>
     Public Sub SelectIrsFisToplam_MetinlerStoksuzVeTipsizFis()
         Dim f = Fis()
         With f

@@ -244,13 +244,11 @@ Namespace Data.Eta.Manage
                         ' 202.
                         Sira2 += 1
                     Next
-                    ' The stock voucher is created exactly when at least one line has IRSHARKODTIP
-                    ' = 1. For example, two stock lines and one service line give StokCount 2, and
-                    ' a voucher is made.
+                    ' The stock voucher is created only when the note type asks for one and at
+                    ' least one line has IRSHARKODTIP = 1. For example, two stock lines and one
+                    ' service line give StokCount 2, and the type's setting decides.
                     If StokCount = 0 Then
                         StokIslem = False
-                    Else
-                        StokIslem = True
                     End If
 
                     ' The previous stock voucher is removed before anything is written. A new one
