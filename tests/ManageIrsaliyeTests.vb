@@ -101,14 +101,17 @@ Public Class ManageIrsaliyeTests
         Dim a As New ModelIrsaliyeGrup.IRSHAR With {.IRSHARSTKKOD = "A", .IRSHARKODTIP = 1, .IRSHARMIKTAR = 1}
         Dim f = Fis(a)
         Assert.Equal("1:1:I012", Kaydet(f))
-        Assert.Equal(1, CInt(db.Deger("SELECT COUNT(*) FROM STKFIS")))
+        ' Saved again with the line as a service: the old stock voucher goes, and its number with it.
+        f.IRSFISSTKREFNO = 1 : f.IRSTOPLAM = New List(Of ModelIrsaliyeGrup.IRSFISTOPLAM) : a.IRSHARKODTIP = 2
+        Assert.Equal("1:0:I012", Kaydet(f))
+        Assert.Equal({"0"}, Satirlar("SELECT IRSFISSTKREFNO FROM IRSFIS"))
         ' Type 303 makes no stock voucher, not even for a stock line.
         db.Yaz("INSERT INTO IRSFISTIP(IRSFTNO, IRSFTEVRAKNO) VALUES (@0, @1)", 303, 3)
         db.Yaz("INSERT INTO " & db.Master & "..IRSGENFISTIP(IRSGENFTNO, IRSGENFTTIP) VALUES (@0, @1)", 303, 2)
         Dim g = Fis(New ModelIrsaliyeGrup.IRSHAR With {.IRSHARSTKKOD = "A", .IRSHARKODTIP = 1, .IRSHARMIKTAR = 1})
         g.IRSFISTIPI = 303
         Assert.Equal("2:0:I013", Kaydet(g))
-        Assert.Equal(1, CInt(db.Deger("SELECT COUNT(*) FROM STKFIS")))
+        Assert.Equal(0, CInt(db.Deger("SELECT COUNT(*) FROM STKFIS")))
     End Sub
 
     <Fact>

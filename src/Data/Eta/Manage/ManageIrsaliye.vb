@@ -251,11 +251,12 @@ Namespace Data.Eta.Manage
                         StokIslem = False
                     End If
 
-                    ' The previous stock voucher is removed before anything is written. A new one
-                    ' is created further down only when StokIslem is True.
+                    ' The previous stock voucher is removed before anything is written, and its
+                    ' number with it. A new one is created further down only when StokIslem is True.
                     If Fis.IRSFISSTKREFNO <> 0 Then
                         Dim ManageStok = New ManageStok(Command, MasterName, KulKod)
                         ManageStok.DeleteStokFis(Fis.IRSFISSTKREFNO, sirketname)
+                        StkRefNo = 0
                     End If
 
                     ' The column list and the VALUES list must keep the same order and count. A
