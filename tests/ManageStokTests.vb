@@ -108,6 +108,24 @@ Public Class ManageStokTests
         Assert.Equal(1, Sayi("SELECT COUNT(*) FROM LOCKTABLE WHERE LOCKMODUL=1"))
     End Sub
 
+    <Fact>
+    Public Sub CreateStok_TirnakliMetinlerOlduguGibiYazilir()
+        Dim k = Kart("S1", "Sac")
+        k.STKURETADI = "O'Brien Makina" : k.STKTEDARIKADI = "Ali'nin Deposu" : k.STKBIRIM2 = "12'li"
+        k.LISTSTKBARKOD(0).STKBARBOYUT1 = "6'lı"
+        k.LISTSTKDETAY(0).STKDETBKOD = "O'R-1"
+        k.LISTSTKFIYAT(0).STKFIYDEPKOD = "Ali'nin"
+        k.LISTSTKEBAT(0).EBATBIR1 = "12'li"
+        k.LISTGENEL(0).GENSTR = "O'Ring"
+        Yeni().CreateStok(New List(Of ModelStokGrup.STKKART) From {k})
+        Assert.Equal({"O'Brien Makina", "Ali'nin Deposu", "12'li"}, db.Oku("SELECT STKURETADI, STKTEDARIKADI, STKBIRIM2 FROM STKKART").Rows(0).ItemArray)
+        Assert.Equal("6'lı", db.Deger("SELECT STKBARBOYUT1 FROM STKBARKOD"))
+        Assert.Equal("O'R-1", db.Deger("SELECT STKDETBKOD FROM STKDETAY WHERE STKDETITEMNO=1"))
+        Assert.Equal("Ali'nin", db.Deger("SELECT STKFIYDEPKOD FROM STKFIYAT"))
+        Assert.Equal("12'li", db.Deger("SELECT EBATBIR1 FROM EBATLAR WHERE EBATSIRANO=1"))
+        Assert.Equal("O'Ring", db.Deger("SELECT GENSTR FROM TSTKGENEL"))
+    End Sub
+
     Private Shared Function MalKabul(id As Integer, irsNo As String, ParamArray miktarlar As Decimal()) As ModelStokGrup.TMALFIS_KABUL
         Dim f As New ModelStokGrup.TMALFIS_KABUL With {.MALFISID = id, .MALFISTAR = #4/2/2024#, .MALFISIRSTAR = #4/1/2024#, .MALFISIRSNO = irsNo,
             .MALFISCARKOD = "320-01", .MALFISCARUNVAN = "Demir A.Ş.", .MALFISTSLMALAN = "Ali", .MALFISILKKULKOD = "AYSE", .MALFISILKTAR = #4/2/2024 9:30:00 AM#}

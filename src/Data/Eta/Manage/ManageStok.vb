@@ -141,6 +141,7 @@ Public Class ManageStok
                 If item.STKOZKOD4.Length > 40 Then item.STKOZKOD4 = item.STKOZKOD4.Substring(0, 40)
                 If item.STKOZKOD5.Length > 40 Then item.STKOZKOD5 = item.STKOZKOD5.Substring(0, 40)
 
+                Command.Parameters.Clear()
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..STKKART(STKKOD,STKCINSI,STKCINSI2,STKCINSI3,STKBIRIM,STKBIRIM2,STKBRM2CAR,STKBRM2BOL,STKBIRIM3,STKBRM3CAR,STKBRM3BOL,STKBIRIM4," &
                                       vbCrLf & "STKBRM4CAR,STKBRM4BOL,STKBIRIM5,STKBRM5CAR,STKBRM5BOL,STKOZKOD1,STKOZKOD2,STKOZKOD3,STKOZKOD4,STKOZKOD5,STKKARTTIP1,STKKARTTIP2,STKKARTTIP3,STKKARTTIP4,STKKARTTIP5," &
                                       vbCrLf & "STKKARTTIP6,STKKARTTIP7,STKKARTTIP8,STKKARTTIP9,STKKARTTIP10,STKKARTTIP11,STKKARTTIP12,STKKARTTIP13,STKKARTTIP14,STKBAKIYE,STKBAKIYE2,STKBAKIYE3,STKBAKIYE4,STKBAKIYE5," &
@@ -153,44 +154,101 @@ Public Class ManageStok
                                       vbCrLf & "STKREZGIRSIPTUT,STKREZCIKSIPMIK,STKREZCIKSIPTUT,STKREZGIRURTMIK,STKREZGIRURTTUT,STKREZCIKURTMIK,STKREZCIKURTTUT,STKOTVORAN,STKOTVTUTAR,STKFIREORAN,STKKARORAN,STKPARTIEVRAKNO," &
                                       vbCrLf & "STKOTVVERGIKOD,STKEKVERGIKOD,STKURESTKKOD,STKTEDSTKKOD,STKEKCHAR1,STKEKCHAR2,STKEKINT1,STKEKINT2,STKEKDATE1,STKEKDATE2,STKEKDBL1,STKEKDBL2,STKDISGTIPKOD,STKDISMENSEI,STKDISREJIM," &
                                       vbCrLf & "STKDISMARKATIP,STKDISMARKATUR,STKDISTESCILNO,STKDISMARKAADI,STKDISMARKAREFNO,STKDISKABBRM,STKDISKABNO,STKDISKABADET,STKOKCTARTFLAG,STKOKCPLUNO,STKOKCDEPNO,STKOKCGONFLAG) " &
-                                      vbCrLf & "VALUES('" & item.STKKOD & "','" & item.STKCINSI & "','" & item.STKCINSI2 & "','" & item.STKCINSI3 & "'," &
-                                      vbCrLf & "'" & item.STKBIRIM & "','" & item.STKBIRIM2 & "','" & Con.DecimalToSting(item.STKBRM2CAR) & "','" & Con.DecimalToSting(item.STKBRM2BOL) & "'," &
-                                      vbCrLf & "'" & item.STKBIRIM3 & "','" & Con.DecimalToSting(item.STKBRM3CAR) & "','" & Con.DecimalToSting(item.STKBRM3BOL) & "','" & item.STKBIRIM4 & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.STKBRM4CAR) & "','" & Con.DecimalToSting(item.STKBRM4BOL) & "','" & item.STKBIRIM5 & "','" & Con.DecimalToSting(item.STKBRM5CAR) & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.STKBRM5BOL) & "','" & item.STKOZKOD1 & "','" & item.STKOZKOD2 & "','" & item.STKOZKOD3 & "','" & item.STKOZKOD4 & "'," &
-                                      vbCrLf & "'" & item.STKOZKOD5 & "','" & item.STKKARTTIP1 & "','" & item.STKKARTTIP2 & "','" & item.STKKARTTIP3 & "','" & item.STKKARTTIP4 & "'," &
+                                      vbCrLf & "VALUES(@STKKOD,@STKCINSI,@STKCINSI2,@STKCINSI3," &
+                                      vbCrLf & "@STKBIRIM,@STKBIRIM2,'" & Con.DecimalToSting(item.STKBRM2CAR) & "','" & Con.DecimalToSting(item.STKBRM2BOL) & "'," &
+                                      vbCrLf & "@STKBIRIM3,'" & Con.DecimalToSting(item.STKBRM3CAR) & "','" & Con.DecimalToSting(item.STKBRM3BOL) & "',@STKBIRIM4," &
+                                      vbCrLf & "'" & Con.DecimalToSting(item.STKBRM4CAR) & "','" & Con.DecimalToSting(item.STKBRM4BOL) & "',@STKBIRIM5,'" & Con.DecimalToSting(item.STKBRM5CAR) & "'," &
+                                      vbCrLf & "'" & Con.DecimalToSting(item.STKBRM5BOL) & "',@STKOZKOD1,@STKOZKOD2,@STKOZKOD3,@STKOZKOD4," &
+                                      vbCrLf & "@STKOZKOD5,'" & item.STKKARTTIP1 & "','" & item.STKKARTTIP2 & "','" & item.STKKARTTIP3 & "','" & item.STKKARTTIP4 & "'," &
                                       vbCrLf & "'" & item.STKKARTTIP5 & "','" & item.STKKARTTIP6 & "','" & item.STKKARTTIP7 & "','" & item.STKKARTTIP8 & "','" & item.STKKARTTIP9 & "','" & item.STKKARTTIP10 & "'," &
                                       vbCrLf & "'" & item.STKKARTTIP11 & "','" & item.STKKARTTIP12 & "','" & item.STKKARTTIP13 & "','" & item.STKKARTTIP14 & "','" & Con.DecimalToSting(item.STKBAKIYE) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKBAKIYE2) & "','" & Con.DecimalToSting(item.STKBAKIYE3) & "','" & Con.DecimalToSting(item.STKBAKIYE4) & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.STKBAKIYE5) & "','" & Con.DecimalToSting(item.STKYAOFIYAT) & "','" & item.STKACIK1 & "','" & item.STKACIK2 & "','" & item.STKACIK3 & "'," &
-                                      vbCrLf & "'" & item.STKACIK4 & "','" & item.STKACIK5 & "','" & item.STKGENKDVNO & "','" & Con.DecimalToSting(item.STKGENISK1) & "','" & Con.DecimalToSting(item.STKGENISK2) & "'," &
+                                      vbCrLf & "'" & Con.DecimalToSting(item.STKBAKIYE5) & "','" & Con.DecimalToSting(item.STKYAOFIYAT) & "',@STKACIK1,@STKACIK2,@STKACIK3," &
+                                      vbCrLf & "@STKACIK4,@STKACIK5,'" & item.STKGENKDVNO & "','" & Con.DecimalToSting(item.STKGENISK1) & "','" & Con.DecimalToSting(item.STKGENISK2) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKGENISK3) & "','" & Con.DecimalToSting(item.STKGENISK4) & "','" & Con.DecimalToSting(item.STKGENISK5) & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.STKKRITIKSEVIYE) & "','" & Con.DecimalToSting(item.STKOPTIMALSEVIYE) & "','" & item.STKODEGUN & "','" & item.STKPROKOD & "'," &
-                                      vbCrLf & "'" & Con.DateToSting(item.STKSYFTARIHI) & "','" & item.STKSYFSAATI & "','" & item.STKBOZULMASURESI & "','" & item.STKKULLANIMSURESI & "'," &
+                                      vbCrLf & "'" & Con.DecimalToSting(item.STKKRITIKSEVIYE) & "','" & Con.DecimalToSting(item.STKOPTIMALSEVIYE) & "','" & item.STKODEGUN & "',@STKPROKOD," &
+                                      vbCrLf & "'" & Con.DateToSting(item.STKSYFTARIHI) & "',@STKSYFSAATI,'" & item.STKBOZULMASURESI & "','" & item.STKKULLANIMSURESI & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKEKSAHA1) & "','" & Con.DecimalToSting(item.STKEKSAHA2) & "','" & Con.DecimalToSting(item.STKEUAFIYAT) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKEPAFIYAT) & "','" & Con.DecimalToSting(item.STKEUSFIYAT) & "','" & Con.DecimalToSting(item.STKEPSFIYAT) & "'," &
-                                      vbCrLf & "'" & item.STKURTSNKOD & "','" & item.STKURTBRTIP & "','" & item.STKBOLKODU & "','" & item.STKREYKODU & "','" & item.STKRAFKODU & "','" & item.STKCALFLAG & "'," &
+                                      vbCrLf & "@STKURTSNKOD,'" & item.STKURTBRTIP & "',@STKBOLKODU,@STKREYKODU,@STKRAFKODU,'" & item.STKCALFLAG & "'," &
                                       vbCrLf & "'" & item.STKINDKONT & "','" & item.STKFIYDEGALFLAG & "','" & item.STKFIYDEGSATFLAG & "','" & item.STKIADEALFLAG & "','" & item.STKIADESATFLAG & "'," &
                                       vbCrLf & "'" & item.STKMIKKONTALFLAG & "','" & Con.DecimalToSting(item.STKMIKKONTALMIN) & "','" & Con.DecimalToSting(item.STKMIKKONTALMAX) & "','" & item.STKMIKKONTSATFLAG & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKMIKKONTSATMIN) & "','" & Con.DecimalToSting(item.STKMIKKONTSATMAX) & "','" & item.STKFIYKONTALFLAG & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKFIYKONTALMIN) & "','" & Con.DecimalToSting(item.STKFIYKONTALMAX) & "','" & item.STKFIYKONTSATFLAG & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.STKFIYKONTSATMIN) & "','" & Con.DecimalToSting(item.STKFIYKONTSATMAX) & "','" & item.STKOTOGIRFIY & "'," &
-                                      vbCrLf & "'" & item.STKOTOCIKFIY & "','" & item.STKDOVKOD1 & "','" & item.STKDOVTUR1 & "','" & item.STKDOVKOD2 & "','" & item.STKDOVTUR2 & "'," &
-                                      vbCrLf & "'" & item.STKDOVKOD3 & "','" & item.STKDOVTUR3 & "','" & item.STKDOVKOD4 & "','" & item.STKDOVTUR4 & "','" & item.STKDOVKOD5 & "'," &
-                                      vbCrLf & "'" & item.STKDOVTUR5 & "','" & item.STKURUNSOR & "','" & item.STKURETKOD & "','" & item.STKURETADI & "','" & item.STKTEDARIKKOD & "'," &
-                                      vbCrLf & "'" & item.STKTEDARIKADI & "','" & item.STKKALKONTKOD & "','" & item.STKSN1EVRAKNO & "','" & item.STKSN2EVRAKNO & "','" & item.STKGRUPKOD & "'," &
+                                      vbCrLf & "'" & Con.DecimalToSting(item.STKFIYKONTSATMIN) & "','" & Con.DecimalToSting(item.STKFIYKONTSATMAX) & "',@STKOTOGIRFIY," &
+                                      vbCrLf & "@STKOTOCIKFIY,@STKDOVKOD1,@STKDOVTUR1,@STKDOVKOD2,@STKDOVTUR2," &
+                                      vbCrLf & "@STKDOVKOD3,@STKDOVTUR3,@STKDOVKOD4,@STKDOVTUR4,@STKDOVKOD5," &
+                                      vbCrLf & "@STKDOVTUR5,@STKURUNSOR,@STKURETKOD,@STKURETADI,@STKTEDARIKKOD," &
+                                      vbCrLf & "@STKTEDARIKADI,@STKKALKONTKOD,'" & item.STKSN1EVRAKNO & "','" & item.STKSN2EVRAKNO & "',@STKGRUPKOD," &
                                       vbCrLf & "'" & item.STKSEVNO & "','" & Con.DecimalToSting(item.STKOZELBAKIYE) & "','" & Con.DecimalToSting(item.STKOZELBAKIYE2) & "','" & Con.DecimalToSting(item.STKOZELBAKIYE3) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKOZELBAKIYE4) & "','" & Con.DecimalToSting(item.STKOZELBAKIYE5) & "','" & Con.DecimalToSting(item.STKREZGIRSIPMIK) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKREZGIRSIPTUT) & "','" & Con.DecimalToSting(item.STKREZCIKSIPMIK) & "','" & Con.DecimalToSting(item.STKREZCIKSIPTUT) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKREZGIRURTMIK) & "','" & Con.DecimalToSting(item.STKREZGIRURTTUT) & "','" & Con.DecimalToSting(item.STKREZCIKURTMIK) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKREZCIKURTTUT) & "','" & Con.DecimalToSting(item.STKOTVORAN) & "','" & Con.DecimalToSting(item.STKOTVTUTAR) & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.STKFIREORAN) & "','" & Con.DecimalToSting(item.STKKARORAN) & "','" & item.STKPARTIEVRAKNO & "','" & item.STKOTVVERGIKOD & "'," &
-                                      vbCrLf & "'" & item.STKEKVERGIKOD & "','" & item.STKURESTKKOD & "','" & item.STKTEDSTKKOD & "','" & item.STKEKCHAR1 & "','" & item.STKEKCHAR2 & "','" & item.STKEKINT1 & "'," &
+                                      vbCrLf & "'" & Con.DecimalToSting(item.STKFIREORAN) & "','" & Con.DecimalToSting(item.STKKARORAN) & "','" & item.STKPARTIEVRAKNO & "',@STKOTVVERGIKOD," &
+                                      vbCrLf & "@STKEKVERGIKOD,@STKURESTKKOD,@STKTEDSTKKOD,@STKEKCHAR1,@STKEKCHAR2,'" & item.STKEKINT1 & "'," &
                                       vbCrLf & "'" & item.STKEKINT2 & "','" & Con.DateToSting(item.STKEKDATE1) & "','" & Con.DateToSting(item.STKEKDATE2) & "','" & Con.DecimalToSting(item.STKEKDBL1) & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.STKEKDBL2) & "','" & item.STKDISGTIPKOD & "','" & item.STKDISMENSEI & "','" & item.STKDISREJIM & "','" & item.STKDISMARKATIP & "'," &
-                                      vbCrLf & "'" & item.STKDISMARKATUR & "','" & item.STKDISTESCILNO & "','" & item.STKDISMARKAADI & "','" & item.STKDISMARKAREFNO & "','" & item.STKDISKABBRM & "'," &
-                                      vbCrLf & "'" & item.STKDISKABNO & "','" & item.STKDISKABADET & "','" & item.STKOKCTARTFLAG & "','" & item.STKOKCPLUNO & "','" & item.STKOKCDEPNO & "','" & item.STKOKCGONFLAG & "')"
+                                      vbCrLf & "'" & Con.DecimalToSting(item.STKEKDBL2) & "',@STKDISGTIPKOD,@STKDISMENSEI,@STKDISREJIM,'" & item.STKDISMARKATIP & "'," &
+                                      vbCrLf & "'" & item.STKDISMARKATUR & "',@STKDISTESCILNO,@STKDISMARKAADI,'" & item.STKDISMARKAREFNO & "',@STKDISKABBRM," &
+                                      vbCrLf & "@STKDISKABNO,'" & item.STKDISKABADET & "','" & item.STKOKCTARTFLAG & "','" & item.STKOKCPLUNO & "','" & item.STKOKCDEPNO & "','" & item.STKOKCGONFLAG & "')"
 
+                Command.Parameters.AddWithValue("@STKKOD", If(item.STKKOD, ""))
+                Command.Parameters.AddWithValue("@STKCINSI", If(item.STKCINSI, ""))
+                Command.Parameters.AddWithValue("@STKCINSI2", If(item.STKCINSI2, ""))
+                Command.Parameters.AddWithValue("@STKCINSI3", If(item.STKCINSI3, ""))
+                Command.Parameters.AddWithValue("@STKBIRIM", If(item.STKBIRIM, ""))
+                Command.Parameters.AddWithValue("@STKBIRIM2", If(item.STKBIRIM2, ""))
+                Command.Parameters.AddWithValue("@STKBIRIM3", If(item.STKBIRIM3, ""))
+                Command.Parameters.AddWithValue("@STKBIRIM4", If(item.STKBIRIM4, ""))
+                Command.Parameters.AddWithValue("@STKBIRIM5", If(item.STKBIRIM5, ""))
+                Command.Parameters.AddWithValue("@STKOZKOD1", If(item.STKOZKOD1, ""))
+                Command.Parameters.AddWithValue("@STKOZKOD2", If(item.STKOZKOD2, ""))
+                Command.Parameters.AddWithValue("@STKOZKOD3", If(item.STKOZKOD3, ""))
+                Command.Parameters.AddWithValue("@STKOZKOD4", If(item.STKOZKOD4, ""))
+                Command.Parameters.AddWithValue("@STKOZKOD5", If(item.STKOZKOD5, ""))
+                Command.Parameters.AddWithValue("@STKACIK1", If(item.STKACIK1, ""))
+                Command.Parameters.AddWithValue("@STKACIK2", If(item.STKACIK2, ""))
+                Command.Parameters.AddWithValue("@STKACIK3", If(item.STKACIK3, ""))
+                Command.Parameters.AddWithValue("@STKACIK4", If(item.STKACIK4, ""))
+                Command.Parameters.AddWithValue("@STKACIK5", If(item.STKACIK5, ""))
+                Command.Parameters.AddWithValue("@STKPROKOD", If(item.STKPROKOD, ""))
+                Command.Parameters.AddWithValue("@STKSYFSAATI", If(item.STKSYFSAATI, ""))
+                Command.Parameters.AddWithValue("@STKURTSNKOD", If(item.STKURTSNKOD, ""))
+                Command.Parameters.AddWithValue("@STKBOLKODU", If(item.STKBOLKODU, ""))
+                Command.Parameters.AddWithValue("@STKREYKODU", If(item.STKREYKODU, ""))
+                Command.Parameters.AddWithValue("@STKRAFKODU", If(item.STKRAFKODU, ""))
+                Command.Parameters.AddWithValue("@STKOTOGIRFIY", If(item.STKOTOGIRFIY, ""))
+                Command.Parameters.AddWithValue("@STKOTOCIKFIY", If(item.STKOTOCIKFIY, ""))
+                Command.Parameters.AddWithValue("@STKDOVKOD1", If(item.STKDOVKOD1, ""))
+                Command.Parameters.AddWithValue("@STKDOVTUR1", If(item.STKDOVTUR1, ""))
+                Command.Parameters.AddWithValue("@STKDOVKOD2", If(item.STKDOVKOD2, ""))
+                Command.Parameters.AddWithValue("@STKDOVTUR2", If(item.STKDOVTUR2, ""))
+                Command.Parameters.AddWithValue("@STKDOVKOD3", If(item.STKDOVKOD3, ""))
+                Command.Parameters.AddWithValue("@STKDOVTUR3", If(item.STKDOVTUR3, ""))
+                Command.Parameters.AddWithValue("@STKDOVKOD4", If(item.STKDOVKOD4, ""))
+                Command.Parameters.AddWithValue("@STKDOVTUR4", If(item.STKDOVTUR4, ""))
+                Command.Parameters.AddWithValue("@STKDOVKOD5", If(item.STKDOVKOD5, ""))
+                Command.Parameters.AddWithValue("@STKDOVTUR5", If(item.STKDOVTUR5, ""))
+                Command.Parameters.AddWithValue("@STKURUNSOR", If(item.STKURUNSOR, ""))
+                Command.Parameters.AddWithValue("@STKURETKOD", If(item.STKURETKOD, ""))
+                Command.Parameters.AddWithValue("@STKURETADI", If(item.STKURETADI, ""))
+                Command.Parameters.AddWithValue("@STKTEDARIKKOD", If(item.STKTEDARIKKOD, ""))
+                Command.Parameters.AddWithValue("@STKTEDARIKADI", If(item.STKTEDARIKADI, ""))
+                Command.Parameters.AddWithValue("@STKKALKONTKOD", If(item.STKKALKONTKOD, ""))
+                Command.Parameters.AddWithValue("@STKGRUPKOD", If(item.STKGRUPKOD, ""))
+                Command.Parameters.AddWithValue("@STKOTVVERGIKOD", If(item.STKOTVVERGIKOD, ""))
+                Command.Parameters.AddWithValue("@STKEKVERGIKOD", If(item.STKEKVERGIKOD, ""))
+                Command.Parameters.AddWithValue("@STKURESTKKOD", If(item.STKURESTKKOD, ""))
+                Command.Parameters.AddWithValue("@STKTEDSTKKOD", If(item.STKTEDSTKKOD, ""))
+                Command.Parameters.AddWithValue("@STKEKCHAR1", If(item.STKEKCHAR1, ""))
+                Command.Parameters.AddWithValue("@STKEKCHAR2", If(item.STKEKCHAR2, ""))
+                Command.Parameters.AddWithValue("@STKDISGTIPKOD", If(item.STKDISGTIPKOD, ""))
+                Command.Parameters.AddWithValue("@STKDISMENSEI", If(item.STKDISMENSEI, ""))
+                Command.Parameters.AddWithValue("@STKDISREJIM", If(item.STKDISREJIM, ""))
+                Command.Parameters.AddWithValue("@STKDISTESCILNO", If(item.STKDISTESCILNO, ""))
+                Command.Parameters.AddWithValue("@STKDISMARKAADI", If(item.STKDISMARKAADI, ""))
+                Command.Parameters.AddWithValue("@STKDISKABBRM", If(item.STKDISKABBRM, ""))
+                Command.Parameters.AddWithValue("@STKDISKABNO", If(item.STKDISKABNO, ""))
                 Call Command.ExecuteNonQuery()
 
                 Call GenelManage.SetSirketLog(Enums.Moduller.Stok, KulKod, 0, item.STKKOD,
@@ -212,11 +270,20 @@ Public Class ManageStok
     Public Sub InsertBarKod(_StkKod As String, _Barkod As List(Of STKBARKOD))
         Try
             For Each item As STKBARKOD In _Barkod
+                Command.Parameters.Clear()
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..STKBARKOD(STKBARKOD,STKBARSTKKOD,STKBARBRMNO,STKBARKATSAYI,STKBARTIP,STKBARYAPINO," &
-                                     vbCrLf & "STKBARBOYUT1,STKBARBOYUT2,STKBARBOYUT3,STKBARBOYUT4,STKBARBOYUT5,STKBARFIYTIP,STKBARITEMNO) VALUES('" & item.STKBARKOD & "','" & _StkKod & "'," &
-                                     vbCrLf & "'" & item.STKBARBRMNO & "','" & Con.DecimalToSting(item.STKBARKATSAYI) & "','" & item.STKBARTIP & "','" & item.STKBARYAPINO & "','" & item.STKBARBOYUT1 & "'," &
-                                     vbCrLf & "'" & item.STKBARBOYUT2 & "','" & item.STKBARBOYUT3 & "'," &
-                                     vbCrLf & "'" & item.STKBARBOYUT4 & "','" & item.STKBARBOYUT5 & "','" & item.STKBARFIYTIP & "','" & item.STKBARITEMNO & "')"
+                                     vbCrLf & "STKBARBOYUT1,STKBARBOYUT2,STKBARBOYUT3,STKBARBOYUT4,STKBARBOYUT5,STKBARFIYTIP,STKBARITEMNO) VALUES(@STKBARKOD,@STKBARSTKKOD," &
+                                     vbCrLf & "'" & item.STKBARBRMNO & "','" & Con.DecimalToSting(item.STKBARKATSAYI) & "','" & item.STKBARTIP & "','" & item.STKBARYAPINO & "',@STKBARBOYUT1," &
+                                     vbCrLf & "@STKBARBOYUT2,@STKBARBOYUT3," &
+                                     vbCrLf & "@STKBARBOYUT4,@STKBARBOYUT5,@STKBARFIYTIP,'" & item.STKBARITEMNO & "')"
+                Command.Parameters.AddWithValue("@STKBARKOD", If(item.STKBARKOD, ""))
+                Command.Parameters.AddWithValue("@STKBARSTKKOD", If(_StkKod, ""))
+                Command.Parameters.AddWithValue("@STKBARBOYUT1", If(item.STKBARBOYUT1, ""))
+                Command.Parameters.AddWithValue("@STKBARBOYUT2", If(item.STKBARBOYUT2, ""))
+                Command.Parameters.AddWithValue("@STKBARBOYUT3", If(item.STKBARBOYUT3, ""))
+                Command.Parameters.AddWithValue("@STKBARBOYUT4", If(item.STKBARBOYUT4, ""))
+                Command.Parameters.AddWithValue("@STKBARBOYUT5", If(item.STKBARBOYUT5, ""))
+                Command.Parameters.AddWithValue("@STKBARFIYTIP", If(item.STKBARFIYTIP, ""))
                 Command.ExecuteNonQuery()
             Next
         Catch ex As Exception
@@ -230,8 +297,11 @@ Public Class ManageStok
 
             For Each item As STKDETAY In _Detay
 
+                Command.Parameters.Clear()
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..STKDETAY(STKDETBKOD,STKDETSKOD,STKDETTIP,STKDETITEMNO) " &
-                                      vbCrLf & "VALUES('" & item.STKDETBKOD & "','" & _StkKod & "','" & CInt(item.STKDETTIP) & "','" & SiraNo & "')"
+                                      vbCrLf & "VALUES(@STKDETBKOD,@STKDETSKOD,'" & CInt(item.STKDETTIP) & "','" & SiraNo & "')"
+                Command.Parameters.AddWithValue("@STKDETBKOD", If(item.STKDETBKOD, ""))
+                Command.Parameters.AddWithValue("@STKDETSKOD", If(_StkKod, ""))
                 Command.ExecuteNonQuery()
 
                 SiraNo += 1
@@ -246,15 +316,24 @@ Public Class ManageStok
     Public Sub InsertFiyat(_StkKod As String, _Fiyat As List(Of STKFIYAT))
         Try
             For Each item As STKFIYAT In _Fiyat
+                Command.Parameters.Clear()
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..STKFIYAT(STKFIYSTKKOD,STKFIYDEPKOD,STKFIYNO,STKFIYITEMNO,STKFIYTUTAR,STKFIYDOVKOD,STKFIYDOVTUR," &
                                       vbCrLf & "STKFIYISKYUZ1,STKFIYISKYUZ2,STKFIYISKYUZ3,STKFIYISKYUZ4,STKFIYISKYUZ5,STKFIYISKTUT1,STKFIYISKTUT2,STKFIYISKTUT3,STKFIYISKTUT4,STKFIYISKTUT5,STKFIYKDVNO," &
-                                      vbCrLf & "STKFIYKDVFLAG,STKFIYODEGUN,STKFIYBASTAR,STKFIYBASSAAT,STKFIYBITTAR,STKFIYBITSAAT,STKFIYKONTFLAG,STKFIYODEKOD) VALUES('" & _StkKod & "','" & item.STKFIYDEPKOD & "'," &
-                                      vbCrLf & "'" & item.STKFIYNO & "','" & item.STKFIYITEMNO & "','" & Con.DecimalToSting(item.STKFIYTUTAR) & "','" & item.STKFIYDOVKOD & "','" & item.STKFIYDOVTUR & "'," &
+                                      vbCrLf & "STKFIYKDVFLAG,STKFIYODEGUN,STKFIYBASTAR,STKFIYBASSAAT,STKFIYBITTAR,STKFIYBITSAAT,STKFIYKONTFLAG,STKFIYODEKOD) VALUES(@STKFIYSTKKOD,@STKFIYDEPKOD," &
+                                      vbCrLf & "@STKFIYNO,'" & item.STKFIYITEMNO & "','" & Con.DecimalToSting(item.STKFIYTUTAR) & "',@STKFIYDOVKOD,@STKFIYDOVTUR," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKFIYISKYUZ1) & "','" & Con.DecimalToSting(item.STKFIYISKYUZ2) & "','" & Con.DecimalToSting(item.STKFIYISKYUZ3) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKFIYISKYUZ4) & "','" & Con.DecimalToSting(item.STKFIYISKYUZ5) & "','" & Con.DecimalToSting(item.STKFIYISKTUT1) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKFIYISKTUT2) & "','" & Con.DecimalToSting(item.STKFIYISKTUT3) & "','" & Con.DecimalToSting(item.STKFIYISKTUT4) & "'," &
                                       vbCrLf & "'" & Con.DecimalToSting(item.STKFIYISKTUT5) & "','" & item.STKFIYKDVNO & "','" & item.STKFIYKDVFLAG & "','" & item.STKFIYODEGUN & "','" & Con.DateToSting(item.STKFIYBASTAR) & "'," &
-                                      vbCrLf & "'" & item.STKFIYBASSAAT & "','" & Con.DateToSting(item.STKFIYBITTAR) & "','" & item.STKFIYBITSAAT & "','" & item.STKFIYKONTFLAG & "','" & item.STKFIYODEKOD & "')"
+                                      vbCrLf & "@STKFIYBASSAAT,'" & Con.DateToSting(item.STKFIYBITTAR) & "',@STKFIYBITSAAT,'" & item.STKFIYKONTFLAG & "',@STKFIYODEKOD)"
+                Command.Parameters.AddWithValue("@STKFIYSTKKOD", If(_StkKod, ""))
+                Command.Parameters.AddWithValue("@STKFIYDEPKOD", If(item.STKFIYDEPKOD, ""))
+                Command.Parameters.AddWithValue("@STKFIYNO", If(item.STKFIYNO, ""))
+                Command.Parameters.AddWithValue("@STKFIYDOVKOD", If(item.STKFIYDOVKOD, ""))
+                Command.Parameters.AddWithValue("@STKFIYDOVTUR", If(item.STKFIYDOVTUR, ""))
+                Command.Parameters.AddWithValue("@STKFIYBASSAAT", If(item.STKFIYBASSAAT, ""))
+                Command.Parameters.AddWithValue("@STKFIYBITSAAT", If(item.STKFIYBITSAAT, ""))
+                Command.Parameters.AddWithValue("@STKFIYODEKOD", If(item.STKFIYODEKOD, ""))
                 Command.ExecuteNonQuery()
             Next
         Catch ex As Exception
@@ -267,10 +346,19 @@ Public Class ManageStok
             Dim SiraNo As Integer = 1
 
             For Each item As EBATLAR In _Ebatlar
+                Command.Parameters.Clear()
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..EBATLAR(EBATMODUL,EBATKONU,EBATKOD,EBATSIRANO,EBATMIK1,EBATBIR1,EBATMIK2,EBATBIR2,EBATMIK3,EBATBIR3,EBATMIK4,EBATBIR4,EBATMIK5,EBATBIR5,EBATMIK6,EBATBIR6,EBATMIK7,EBATBIR7)" &
-                                      vbCrLf & "VALUES('" & 1 & "','" & 1 & "','" & _StkKod & "','" & SiraNo & "','" & Con.DecimalToSting(item.EBATMIK1) & "','" & item.EBATBIR1 & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.EBATMIK2) & "','" & item.EBATBIR2 & "','" & Con.DecimalToSting(item.EBATMIK3) & "','" & item.EBATBIR3 & "','" & Con.DecimalToSting(item.EBATMIK4) & "','" & item.EBATBIR4 & "'," &
-                                      vbCrLf & "'" & Con.DecimalToSting(item.EBATMIK5) & "','" & item.EBATBIR5 & "','" & Con.DecimalToSting(item.EBATMIK6) & "','" & item.EBATBIR6 & "','" & Con.DecimalToSting(item.EBATMIK7) & "','" & item.EBATBIR7 & "')"
+                                      vbCrLf & "VALUES('" & 1 & "','" & 1 & "',@EBATKOD,'" & SiraNo & "','" & Con.DecimalToSting(item.EBATMIK1) & "',@EBATBIR1," &
+                                      vbCrLf & "'" & Con.DecimalToSting(item.EBATMIK2) & "',@EBATBIR2,'" & Con.DecimalToSting(item.EBATMIK3) & "',@EBATBIR3,'" & Con.DecimalToSting(item.EBATMIK4) & "',@EBATBIR4," &
+                                      vbCrLf & "'" & Con.DecimalToSting(item.EBATMIK5) & "',@EBATBIR5,'" & Con.DecimalToSting(item.EBATMIK6) & "',@EBATBIR6,'" & Con.DecimalToSting(item.EBATMIK7) & "',@EBATBIR7)"
+                Command.Parameters.AddWithValue("@EBATKOD", If(_StkKod, ""))
+                Command.Parameters.AddWithValue("@EBATBIR1", If(item.EBATBIR1, ""))
+                Command.Parameters.AddWithValue("@EBATBIR2", If(item.EBATBIR2, ""))
+                Command.Parameters.AddWithValue("@EBATBIR3", If(item.EBATBIR3, ""))
+                Command.Parameters.AddWithValue("@EBATBIR4", If(item.EBATBIR4, ""))
+                Command.Parameters.AddWithValue("@EBATBIR5", If(item.EBATBIR5, ""))
+                Command.Parameters.AddWithValue("@EBATBIR6", If(item.EBATBIR6, ""))
+                Command.Parameters.AddWithValue("@EBATBIR7", If(item.EBATBIR7, ""))
                 Command.ExecuteNonQuery()
                 SiraNo += 1
             Next
@@ -282,8 +370,11 @@ Public Class ManageStok
     Public Sub InsertGenelOzellikler(_stkgenel As List(Of TSTKGENEL))
         Try
             For Each item As TSTKGENEL In _stkgenel
+                Command.Parameters.Clear()
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..TSTKGENEL(GENSTKKOD,GENMODUL,GENKONU,GENINT,GENSTR,GENDBL,GENDATE) " &
-                                      vbCrLf & "VALUES('" & item.GENSTKKOD & "','" & 1 & "','" & 1 & "','" & item.GENINT & "','" & item.GENSTR & "','" & Con.DecimalToSting(item.GENDBL) & "','" & item.GENDATE & "')"
+                                      vbCrLf & "VALUES(@GENSTKKOD,'" & 1 & "','" & 1 & "','" & item.GENINT & "',@GENSTR,'" & Con.DecimalToSting(item.GENDBL) & "','" & item.GENDATE & "')"
+                Command.Parameters.AddWithValue("@GENSTKKOD", If(item.GENSTKKOD, ""))
+                Command.Parameters.AddWithValue("@GENSTR", If(item.GENSTR, ""))
                 Command.ExecuteNonQuery()
             Next
         Catch ex As Exception
