@@ -80,6 +80,15 @@ Public Class ManageStokFisTests
     End Sub
 
     <Fact>
+    Public Sub InsertStokFis_TirnakliSatirMetinleriOlduguGibiYazilir()
+        Tip(10, 1, 0)
+        Dim s = Satir("S1", 2, 5, "Ali'nin deposu")
+        s.STKHARSTKCINS = "O'Ring" : s.STKHARACIKLAMA = "O'Brien'e teslim" : s.STKHAREKCHAR1 = "Kırmızı, büyük"
+        Kayit(Fis(10, s))
+        Assert.Equal({"Ali'nin deposu/O'Ring/O'Brien'e teslim/Kırmızı, büyük"}, Liste("SELECT STKHARANADEPO, STKHARSTKCINS, STKHARACIKLAMA, STKHAREKCHAR1 FROM STKHAR"))
+    End Sub
+
+    <Fact>
     Public Sub InsertStokFis_RefNoIleYenidenYazar_DeleteStokFisSiler()
         Tip(10, 1, 0)
         Dim r = Kayit(Fis(10, Satir("S1", 10, 1), Satir("S2", 4, 1)))

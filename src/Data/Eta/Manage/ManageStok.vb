@@ -819,6 +819,7 @@ Public Class ManageStok
                     End If
 
 
+                    Command.Parameters.Clear()
                     Command.CommandText = "INSERT INTO " & sirketname & "..STKHAR(STKHARTAR,STKHARREFNO,STKHARTIPI,
 STKHARGCFLAG,STKHARKAYONC,STKHARDEPO,STKHAROZELFIS,STKHARIADE,STKHARKAYNAK,STKHARCARKOD,STKHARREFNO2,
 STKHARANADEPO,STKHARKARDEPO,STKHARSTKKOD,STKHARSTKCINS,STKHARSTKBRM,STKHARBARKOD,STKHAROZDESKOD,STKHARBENZERKOD,
@@ -834,16 +835,16 @@ STKHAREKDATE2,STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT
 STKHAREKORAN2,STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) VALUES('" & Tarih & "',
 '" & RefNo & "','" & MdlFisTipGenel.STKGENFTNO & "','" & TIPI & "',
 '" & KAYONC & "','" & DepoFlag & "','" & OZELFIS & "',
-'" & MdlFisTipGenel.STKGENFTIADE & "','" & item.STKFISKAYNAK & "','" & CARKOD & "','" & KarRefNo & "',
-'" & ANADEPO & "','" & KARDEPO & "','" & subItem.STKHARSTKKOD & "',
-'" & subItem.STKHARSTKCINS & "','" & subItem.STKHARSTKBRM & "',
-'" & subItem.STKHARBARKOD & "','" & subItem.STKHAROZDESKOD & "',
-'" & subItem.STKHARBENZERKOD & "','" & Con.DecimalToSting(subItem.STKHARMIKTAR) & "',
+'" & MdlFisTipGenel.STKGENFTIADE & "','" & item.STKFISKAYNAK & "',@STKHARCARKOD,'" & KarRefNo & "',
+@STKHARANADEPO,@STKHARKARDEPO,@STKHARSTKKOD,
+@STKHARSTKCINS,@STKHARSTKBRM,
+@STKHARBARKOD,@STKHAROZDESKOD,
+@STKHARBENZERKOD,'" & Con.DecimalToSting(subItem.STKHARMIKTAR) & "',
 '" & Con.DecimalToSting(subItem.STKHARMIKTAR2) & "','" & Con.DecimalToSting(subItem.STKHARMIKTAR3) & "',
 '" & Con.DecimalToSting(subItem.STKHARMIKTAR4) & "','" & Con.DecimalToSting(subItem.STKHARMIKTAR5) & "',
 '" & Con.DecimalToSting(subItem.STKHARFIYAT) & "','" & Con.DecimalToSting(Hesapla.Tutar) & "',
-'" & DOVKOD & "','" & subItem.STKHARDOVTUR & "','" & Con.DecimalToSting(subItem.STKHARDOVTUTAR) & "',
-'" & subItem.STKHAROZKOD & "','" & subItem.STKHARACIKLAMA & "',
+@STKHARDOVKOD,@STKHARDOVTUR,'" & Con.DecimalToSting(subItem.STKHARDOVTUTAR) & "',
+@STKHAROZKOD,@STKHARACIKLAMA,
 '" & Con.DecimalToSting(subItem.STKHARKDVYUZ) & "','" & Con.DecimalToSting(subItem.STKHARISKYUZ1) & "',
 '" & Con.DecimalToSting(subItem.STKHARISKYUZ2) & "',
 '" & Con.DecimalToSting(subItem.STKHARISKYUZ3) & "','" & Con.DecimalToSting(subItem.STKHARISKYUZ4) & "',
@@ -856,11 +857,11 @@ STKHAREKORAN2,STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) VALUES('" & Tarih & "',
 '" & Con.DecimalToSting(Hesapla.ToplamIskonto) & "',
 '" & Con.DecimalToSting(Hesapla.KdvMatrahi) & "','" & Con.DecimalToSting(Hesapla.KdvTutari) & "',
 '" & Con.DecimalToSting(Hesapla.ToplamTutar) & "','" & Con.DateToSting(subItem.STKHARVADETAR) & "',
-'" & subItem.STKHARACIKLAMA1 & "','" & subItem.STKHARACIKLAMA2 & "','" & subItem.STKHARACIKLAMA3 & "',
-'" & subItem.STKHARPARTINO & "','" & MASMER & "','" & subItem.STKHARSERINO1 & "',
-'" & subItem.STKHARSERINO2 & "','" & subItem.STKHARRB1 & "','" & subItem.STKHARRB2 & "',
+@STKHARACIKLAMA1,@STKHARACIKLAMA2,@STKHARACIKLAMA3,
+@STKHARPARTINO,@STKHARMASMER,@STKHARSERINO1,
+@STKHARSERINO2,'" & subItem.STKHARRB1 & "','" & subItem.STKHARRB2 & "',
 '" & subItem.STKHARRB3 & "','" & subItem.STKHARRB4 & "','" & subItem.STKHARRB5 & "',
-'" & subItem.STKHARFIYTIP & "','" & StkSatirNo & "','" & Con.DecimalToSting(subItem.STKHARTOPLAMMAS) & "',
+@STKHARFIYTIP,'" & StkSatirNo & "','" & Con.DecimalToSting(subItem.STKHARTOPLAMMAS) & "',
 '" & Con.DecimalToSting(Hesapla.NetTutar) & "','" & Con.DecimalToSting(Hesapla.NetFiyat) & "',
 '" & Con.DecimalToSting(subItem.STKHARMALIYET) & "','" & Con.DecimalToSting(Hesapla.OtvMatrahi) & "',
 '" & Con.DecimalToSting(subItem.STKHAROTVORAN) & "','" & Con.DecimalToSting(subItem.STKHAROTVFIYAT) & "',
@@ -868,14 +869,38 @@ STKHAREKORAN2,STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) VALUES('" & Tarih & "',
 '" & Con.DecimalToSting(subItem.STKHARDOVFIYAT) & "','" & Con.DecimalToSting(subItem.STKHAREBTEN) & "',
 '" & Con.DecimalToSting(subItem.STKHAREBTBOY) & "','" & Con.DecimalToSting(subItem.STKHAREBTYUK) & "',
 '" & Con.DecimalToSting(subItem.STKHAREBTHCM) & "','" & Con.DecimalToSting(subItem.STKHAREBTAGR) & "',
-'" & Con.DecimalToSting(subItem.STKHAREKCHAR1) & "','" & Con.DecimalToSting(subItem.STKHAREKCHAR2) & "',
+@STKHAREKCHAR1,@STKHAREKCHAR2,
 '" & Con.DecimalToSting(subItem.STKHAREKINT1) & "','" & Con.DecimalToSting(subItem.STKHAREKINT2) & "',
 '" & Con.DateToSting(subItem.STKHAREKDATE1) & "','" & Con.DateToSting(subItem.STKHAREKDATE2) & "',
 '" & Con.DecimalToSting(subItem.STKHAREKTUT1) & "','" & Con.DecimalToSting(subItem.STKHAREKTUT2) & "',
 '" & Con.DecimalToSting(subItem.STKHAREKMIK1) & "','" & Con.DecimalToSting(subItem.STKHAREKMIK2) & "',
 '" & Con.DecimalToSting(subItem.STKHAREKDOVTUT1) & "','" & Con.DecimalToSting(subItem.STKHAREKDOVTUT2) & "',
 '" & Con.DecimalToSting(subItem.STKHAREKORAN1) & "','" & Con.DecimalToSting(subItem.STKHAREKORAN2) & "',
-'" & Con.DecimalToSting(subItem.STKHARDOVKUR) & "','" & subItem.STKHARDISTIP & "','" & subItem.STKHARDISKOD & "')"
+'" & Con.DecimalToSting(subItem.STKHARDOVKUR) & "','" & subItem.STKHARDISTIP & "',@STKHARDISKOD)"
+                    Command.Parameters.AddWithValue("@STKHARCARKOD", If(CARKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARANADEPO", If(ANADEPO, ""))
+                    Command.Parameters.AddWithValue("@STKHARKARDEPO", If(KARDEPO, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKKOD", If(subItem.STKHARSTKKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKCINS", If(subItem.STKHARSTKCINS, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKBRM", If(subItem.STKHARSTKBRM, ""))
+                    Command.Parameters.AddWithValue("@STKHARBARKOD", If(subItem.STKHARBARKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHAROZDESKOD", If(subItem.STKHAROZDESKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARBENZERKOD", If(subItem.STKHARBENZERKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARDOVKOD", If(DOVKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARDOVTUR", If(subItem.STKHARDOVTUR, ""))
+                    Command.Parameters.AddWithValue("@STKHAROZKOD", If(subItem.STKHAROZKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA", If(subItem.STKHARACIKLAMA, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA1", If(subItem.STKHARACIKLAMA1, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA2", If(subItem.STKHARACIKLAMA2, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA3", If(subItem.STKHARACIKLAMA3, ""))
+                    Command.Parameters.AddWithValue("@STKHARPARTINO", If(subItem.STKHARPARTINO, ""))
+                    Command.Parameters.AddWithValue("@STKHARMASMER", If(MASMER, ""))
+                    Command.Parameters.AddWithValue("@STKHARSERINO1", If(subItem.STKHARSERINO1, ""))
+                    Command.Parameters.AddWithValue("@STKHARSERINO2", If(subItem.STKHARSERINO2, ""))
+                    Command.Parameters.AddWithValue("@STKHARFIYTIP", If(subItem.STKHARFIYTIP, ""))
+                    Command.Parameters.AddWithValue("@STKHAREKCHAR1", If(subItem.STKHAREKCHAR1, ""))
+                    Command.Parameters.AddWithValue("@STKHAREKCHAR2", If(subItem.STKHAREKCHAR2, ""))
+                    Command.Parameters.AddWithValue("@STKHARDISKOD", If(subItem.STKHARDISKOD, ""))
                     Command.ExecuteNonQuery()
 
                     StkSatirNo += 1
