@@ -184,4 +184,18 @@ Public Class ManageStokFisTests
         Assert.Equal(#5/3/2024#, CDate(db.Deger("SELECT STKHARTAR FROM STKHAR WHERE STKHARREFNO=3")))
     End Sub
 
+    <Fact>
+    Public Sub FaturaVeIrsaliyedenStokFisi_TirnakliMetinler()
+        db.Yaz("INSERT INTO FATFISTIP(FATFTNO, FATFTSTKFTNO) VALUES (5, 30)")
+        db.Yaz("INSERT INTO IRSFISTIP(IRSFTNO, IRSFTSTKFTNO) VALUES (7, 31)")
+        Dim fat As New ModelFaturaGrup.FATFIS With {.FATFISTIPI = 5, .FATFISTAR = #5/2/2024#, .FATFISACIKLAMA1 = "O'Brien faturası",
+            .FATHAREKET = New List(Of ModelFaturaGrup.FATHAR) From {New ModelFaturaGrup.FATHAR With {.FATHARSIRANO = 1, .FATHARSTKKOD = "S1", .FATHARACIKLAMA = "Ali'nin siparişi"}}}
+        Assert.NotNull(m.FaturaToStok(fat))
+        Dim irs As New ModelIrsaliyeGrup.IRSFIS With {.IRSFISTIPI = 7, .IRSFISTAR = #5/3/2024#, .IRSFISACIKLAMA1 = "Ali'nin irsaliyesi",
+            .IRSHAREKET = New List(Of ModelIrsaliyeGrup.IRSHAR) From {New ModelIrsaliyeGrup.IRSHAR With {.IRSHARSIRANO = 1, .IRSHARSTKKOD = "S2", .IRSHARSTKCINS = "O'Ring"}}}
+        Assert.NotNull(m.IrsaliyeToStok(irs))
+        Assert.Equal({"O'Brien faturası", "Ali'nin irsaliyesi"}, Liste("SELECT STKFISACIKLAMA1 FROM STKFIS ORDER BY STKFISREFNO"))
+        Assert.Equal({"S1/Ali'nin siparişi/", "S2//O'Ring"}, Liste("SELECT STKHARSTKKOD, STKHARACIKLAMA, STKHARSTKCINS FROM STKHAR ORDER BY STKHARREFNO"))
+    End Sub
+
 End Class

@@ -1128,6 +1128,7 @@ CASE WHEN STKHARDEPO=1 THEN STKHARANADEPO ELSE [STKHARKARDEPO] END,[STKHARSTKKOD
             Dim Fat As Models.MdlFisTip.Fatura = ManageFisTip.ParamFisTip.Fatura
 
             Try
+                Command.Parameters.Clear()
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..STKFIS(STKFISTAR,STKFISREFNO,STKFISTIPI,STKFISGCFLAG,STKFISKAYONC,STKFISDEPO,STKFISOZELFIS,STKFISIADE,STKFISKAYNAK,STKFISCARKOD,STKFISREFNO2,STKFISANADEPO,
 STKFISKARDEPO,STKFISOZKOD1,STKFISOZKOD2,STKFISOZKOD3,STKFISACIKLAMA1,STKFISACIKLAMA2,STKFISACIKLAMA3,STKFISEVRAKNO1,STKFISEVRAKNO2,STKFISEVRAKNO3,STKFISDOVTAR,
 STKFISPARTIKOD,STKFISMASMER,STKFISTOPBTUT,STKFISTOPISK,STKFISTOPNTUT,STKFISTOPKDV,STKFISTOPKTUT,STKFISSEVNO,STKFISISYKOD,STKFISOTVFLAG,STKFISTOPOTV,STKFISTOPOTUT,
@@ -1142,45 +1143,63 @@ STKFISDOVKOD,STKFISDOVTUR,STKFISDOVKUR,STKFISDOVTOP,STKFISTRNTAR,STKFISTRNREFNO,
 '" & Fatura.FATFISOZELFIS & "',
 '" & Fatura.FATFISIADEFLAG & "',
 '" & 3 & "',
-'" & Fatura.FATFISCARKOD & "',
+@STKFISCARKOD,
   " & 0 & " ,
-'" & Fatura.FATFISANADEPO & "',
+@STKFISANADEPO,
 '',
-'" & Fatura.FATFISOZKOD1 & "',
-'" & Fatura.FATFISOZKOD2 & "',
-'" & Fatura.FATFISOZKOD3 & "',
-'" & Fatura.FATFISACIKLAMA1 & "',
-'" & Fatura.FATFISACIKLAMA2 & "',
-'" & Fatura.FATFISACIKLAMA3 & "',
-'" & Fatura.FATFISEVRAKNO1 & "',
-'" & Fatura.FATFISEVRAKNO2 & "',
-'" & Fatura.FATFISEVRAKNO3 & "',
+@STKFISOZKOD1,
+@STKFISOZKOD2,
+@STKFISOZKOD3,
+@STKFISACIKLAMA1,
+@STKFISACIKLAMA2,
+@STKFISACIKLAMA3,
+@STKFISEVRAKNO1,
+@STKFISEVRAKNO2,
+@STKFISEVRAKNO3,
 '" & Con.DateToSting(Fatura.FATFISDOVTAR) & "',
-'" & Fatura.FATFISPARTIKOD & "',
-'" & Fatura.FATFISMASMER & "',
+@STKFISPARTIKOD,
+@STKFISMASMER,
 '" & Con.DecimalToSting(Fatura.FATFISBRUTTOPLAM) & "',
 '" & Con.DecimalToSting(Fatura.FATFISGENINDTOP) & "',
 '" & Con.DecimalToSting(Fatura.FATFISKDVMATRAHI) & "',
 '" & Con.DecimalToSting(Fatura.FATFISKDVTUTARI) & "',
 '" & Con.DecimalToSting(Fatura.FATFISMALTOP) & "',
 '" & Fatura.FATFISSEVNO & "',
-'" & Fatura.FATFISISYKOD & "',
+@STKFISISYKOD,
 '" & Fatura.FATFISOTVFLAG & "',
 '" & Con.DecimalToSting(Fatura.FATFISTOPOTV) & "',
 '" & Con.DecimalToSting(Fatura.FATFISTOPOTUT) & "',
-'" & Fatura.FATFISDOVKOD & "',
-'" & Fatura.FATFISDOVTUR & "',
+@STKFISDOVKOD,
+@STKFISDOVTUR,
 '" & Con.DecimalToSting(Fatura.FATFISDOVKUR) & "',
 '" & Con.DecimalToSting(Fatura.FATFISGENDOVTOP) & "',
 '" & Con.DateToSting(Fatura.FATFISTRNTAR) & "',
 '" & Fatura.FATFISTRNREFNO & "',
 '" & Fatura.FATFISTRNTIPI & "',
 '" & Fatura.FATFISDISTIP & "',
-'" & Fatura.FATFISDISKOD & "',
+@STKFISDISKOD,
 '" & Fatura.FATFISMUHREFNO & "' )"
+                Command.Parameters.AddWithValue("@STKFISCARKOD", If(Fatura.FATFISCARKOD, ""))
+                Command.Parameters.AddWithValue("@STKFISANADEPO", If(Fatura.FATFISANADEPO, ""))
+                Command.Parameters.AddWithValue("@STKFISOZKOD1", If(Fatura.FATFISOZKOD1, ""))
+                Command.Parameters.AddWithValue("@STKFISOZKOD2", If(Fatura.FATFISOZKOD2, ""))
+                Command.Parameters.AddWithValue("@STKFISOZKOD3", If(Fatura.FATFISOZKOD3, ""))
+                Command.Parameters.AddWithValue("@STKFISACIKLAMA1", If(Fatura.FATFISACIKLAMA1, ""))
+                Command.Parameters.AddWithValue("@STKFISACIKLAMA2", If(Fatura.FATFISACIKLAMA2, ""))
+                Command.Parameters.AddWithValue("@STKFISACIKLAMA3", If(Fatura.FATFISACIKLAMA3, ""))
+                Command.Parameters.AddWithValue("@STKFISEVRAKNO1", If(Fatura.FATFISEVRAKNO1, ""))
+                Command.Parameters.AddWithValue("@STKFISEVRAKNO2", If(Fatura.FATFISEVRAKNO2, ""))
+                Command.Parameters.AddWithValue("@STKFISEVRAKNO3", If(Fatura.FATFISEVRAKNO3, ""))
+                Command.Parameters.AddWithValue("@STKFISPARTIKOD", If(Fatura.FATFISPARTIKOD, ""))
+                Command.Parameters.AddWithValue("@STKFISMASMER", If(Fatura.FATFISMASMER, ""))
+                Command.Parameters.AddWithValue("@STKFISISYKOD", If(Fatura.FATFISISYKOD, ""))
+                Command.Parameters.AddWithValue("@STKFISDOVKOD", If(Fatura.FATFISDOVKOD, ""))
+                Command.Parameters.AddWithValue("@STKFISDOVTUR", If(Fatura.FATFISDOVTUR, ""))
+                Command.Parameters.AddWithValue("@STKFISDISKOD", If(Fatura.FATFISDISKOD, ""))
                 Command.ExecuteNonQuery()
 
                 For Each FatHar As Models.ModelFaturaGrup.FATHAR In Fatura.FATHAREKET.OrderBy(Function(x) x.FATHARSIRANO)
+                    Command.Parameters.Clear()
                     Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..STKHAR(STKHARTAR,STKHARREFNO,STKHARTIPI,STKHARGCFLAG,STKHARKAYONC,STKHARDEPO,STKHAROZELFIS,
 STKHARIADE,STKHARKAYNAK,STKHARCARKOD,STKHARREFNO2,STKHARANADEPO,STKHARKARDEPO,
 STKHARSTKKOD,STKHARSTKCINS,STKHARSTKBRM,STKHARBARKOD,STKHAROZDESKOD,STKHARBENZERKOD,
@@ -1206,16 +1225,16 @@ STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT1,STKHAREKDOVT
 0 ,
 '" & FatHar.FATHARIADE & "',
 '" & 3 & "',
-'" & FatHar.FATHARCARKOD & "',
+@STKHARCARKOD,
 0 ,
-'" & FatHar.FATHARDEPOKOD & "',
+@STKHARANADEPO,
 '',
-'" & FatHar.FATHARSTKKOD & "',
-'" & FatHar.FATHARSTKCINS & "',
-'" & FatHar.FATHARSTKBRM & "',
-'" & FatHar.FATHARBARKOD & "',
-'" & FatHar.FATHAROZDESKOD & "',
-'" & FatHar.FATHARBENZERKOD & "',
+@STKHARSTKKOD,
+@STKHARSTKCINS,
+@STKHARSTKBRM,
+@STKHARBARKOD,
+@STKHAROZDESKOD,
+@STKHARBENZERKOD,
 '" & Con.DecimalToSting(FatHar.FATHARMIKTAR) & "',
 '" & Con.DecimalToSting(FatHar.FATHARMIKTAR2) & "',
 '" & Con.DecimalToSting(FatHar.FATHARMIKTAR3) & "',
@@ -1223,11 +1242,11 @@ STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT1,STKHAREKDOVT
 '" & Con.DecimalToSting(FatHar.FATHARMIKTAR5) & "',
 '" & Con.DecimalToSting(FatHar.FATHARFIYAT) & "',
 '" & Con.DecimalToSting(FatHar.FATHARTUTAR) & "',
-'" & FatHar.FATHARDOVKOD & "',
-'" & FatHar.FATHARDOVTUR & "',
+@STKHARDOVKOD,
+@STKHARDOVTUR,
 '" & Con.DecimalToSting(FatHar.FATHARDOVTUTAR) & "',
-'" & FatHar.FATHAROZKOD & "',
-'" & FatHar.FATHARACIKLAMA & "',
+@STKHAROZKOD,
+@STKHARACIKLAMA,
 '" & Con.DecimalToSting(FatHar.FATHARKDVYUZ) & "',
 '" & Con.DecimalToSting(FatHar.FATHARISKYUZ1) & "',
 '" & Con.DecimalToSting(FatHar.FATHARISKYUZ2) & "',
@@ -1250,19 +1269,19 @@ STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT1,STKHAREKDOVT
 '" & Con.DecimalToSting(FatHar.FATHARKDVTUTAR) & "',
 '" & Con.DecimalToSting(FatHar.FATHARTOPLAMTUT) & "',
 '" & Con.DateToSting(FatHar.FATHARVADETAR) & "',
-'" & FatHar.FATHARACIKLAMA1 & "',
-'" & FatHar.FATHARACIKLAMA2 & "',
-'" & FatHar.FATHARACIKLAMA3 & "',
-'" & FatHar.FATHARPARTINO & "',
-'" & FatHar.FATHARMASMER & "',
-'" & FatHar.FATHARSERINO1 & "',
-'" & FatHar.FATHARSERINO2 & "',
+@STKHARACIKLAMA1,
+@STKHARACIKLAMA2,
+@STKHARACIKLAMA3,
+@STKHARPARTINO,
+@STKHARMASMER,
+@STKHARSERINO1,
+@STKHARSERINO2,
 '" & FatHar.FATHARRB1 & "',
 '" & FatHar.FATHARRB2 & "',
 '" & FatHar.FATHARRB3 & "',
 '" & FatHar.FATHARRB4 & "',
 '" & FatHar.FATHARRB5 & "',
-'" & FatHar.FATHARFIYTIP & "',
+@STKHARFIYTIP,
 '" & FatHar.FATHARSIRANO & "',
 '" & Con.DecimalToSting(FatHar.FATHARTOPLAMMAS) & "',
 '" & Con.DecimalToSting(FatHar.FATHARNETTUTAR) & "',
@@ -1279,8 +1298,8 @@ STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT1,STKHAREKDOVT
 '" & Con.DecimalToSting(FatHar.FATHAREBTYUK) & "',
 '" & Con.DecimalToSting(FatHar.FATHAREBTHCM) & "',
 '" & Con.DecimalToSting(FatHar.FATHAREBTAGR) & "',
-'" & FatHar.FATHAREKCHAR1 & "',
-'" & FatHar.FATHAREKCHAR2 & "',
+@STKHAREKCHAR1,
+@STKHAREKCHAR2,
 '" & FatHar.FATHAREKINT1 & "',
 '" & FatHar.FATHAREKINT2 & "',
 '" & Con.DateToSting(FatHar.FATHAREKDATE1) & "',
@@ -1295,7 +1314,30 @@ STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT1,STKHAREKDOVT
 '" & Con.DecimalToSting(FatHar.FATHAREKORAN2) & "',
 '" & Con.DecimalToSting(FatHar.FATHARDOVKUR) & "',
 '" & FatHar.FATHARDISTIP & "',
-'" & FatHar.FATHARDISKOD & "')"
+@STKHARDISKOD)"
+                    Command.Parameters.AddWithValue("@STKHARCARKOD", If(FatHar.FATHARCARKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARANADEPO", If(FatHar.FATHARDEPOKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKKOD", If(FatHar.FATHARSTKKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKCINS", If(FatHar.FATHARSTKCINS, ""))
+                    Command.Parameters.AddWithValue("@STKHARBARKOD", If(FatHar.FATHARBARKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKBRM", If(FatHar.FATHARSTKBRM, ""))
+                    Command.Parameters.AddWithValue("@STKHAROZDESKOD", If(FatHar.FATHAROZDESKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARBENZERKOD", If(FatHar.FATHARBENZERKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARDOVKOD", If(FatHar.FATHARDOVKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARDOVTUR", If(FatHar.FATHARDOVTUR, ""))
+                    Command.Parameters.AddWithValue("@STKHAROZKOD", If(FatHar.FATHAROZKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA", If(FatHar.FATHARACIKLAMA, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA1", If(FatHar.FATHARACIKLAMA1, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA2", If(FatHar.FATHARACIKLAMA2, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA3", If(FatHar.FATHARACIKLAMA3, ""))
+                    Command.Parameters.AddWithValue("@STKHARPARTINO", If(FatHar.FATHARPARTINO, ""))
+                    Command.Parameters.AddWithValue("@STKHARMASMER", If(FatHar.FATHARMASMER, ""))
+                    Command.Parameters.AddWithValue("@STKHARSERINO1", If(FatHar.FATHARSERINO1, ""))
+                    Command.Parameters.AddWithValue("@STKHARSERINO2", If(FatHar.FATHARSERINO2, ""))
+                    Command.Parameters.AddWithValue("@STKHARFIYTIP", If(FatHar.FATHARFIYTIP, ""))
+                    Command.Parameters.AddWithValue("@STKHAREKCHAR1", If(FatHar.FATHAREKCHAR1, ""))
+                    Command.Parameters.AddWithValue("@STKHAREKCHAR2", If(FatHar.FATHAREKCHAR2, ""))
+                    Command.Parameters.AddWithValue("@STKHARDISKOD", If(FatHar.FATHARDISKOD, ""))
                     Command.ExecuteNonQuery()
                 Next
 
@@ -1323,6 +1365,7 @@ STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT1,STKHAREKDOVT
             Dim Irs As Models.MdlFisTip.Irsaliye = ManageFisTip.ParamFisTip.Irsaliye
 
             Try
+                Command.Parameters.Clear()
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..STKFIS(STKFISTAR,STKFISREFNO,STKFISTIPI,STKFISGCFLAG,STKFISKAYONC,STKFISDEPO,STKFISOZELFIS,
 STKFISIADE,STKFISKAYNAK,STKFISCARKOD,STKFISREFNO2,STKFISANADEPO,STKFISKARDEPO,STKFISOZKOD1,STKFISOZKOD2,STKFISOZKOD3,
 STKFISACIKLAMA1,STKFISACIKLAMA2,STKFISACIKLAMA3,STKFISEVRAKNO1,STKFISEVRAKNO2,STKFISEVRAKNO3,STKFISDOVTAR,STKFISPARTIKOD,
@@ -1338,42 +1381,59 @@ VALUES (
 '" & Irsaliye.IRSFISOZELFIS & "',
 '" & Irsaliye.IRSFISIADEFLAG & "',
 '" & 6 & "',
-'" & Irsaliye.IRSFISCARKOD & "',
+@STKFISCARKOD,
 0 ,
-'" & Irsaliye.IRSFISANADEPO & "',
+@STKFISANADEPO,
 ''  ,
-'" & Irsaliye.IRSFISOZKOD1 & "',
-'" & Irsaliye.IRSFISOZKOD2 & "',
-'" & Irsaliye.IRSFISOZKOD3 & "',
-'" & Irsaliye.IRSFISACIKLAMA1 & "',
-'" & Irsaliye.IRSFISACIKLAMA2 & "',
-'" & Irsaliye.IRSFISACIKLAMA3 & "',
-'" & Irsaliye.IRSFISEVRAKNO1 & "',
-'" & Irsaliye.IRSFISEVRAKNO2 & "',
-'" & Irsaliye.IRSFISEVRAKNO3 & "',
+@STKFISOZKOD1,
+@STKFISOZKOD2,
+@STKFISOZKOD3,
+@STKFISACIKLAMA1,
+@STKFISACIKLAMA2,
+@STKFISACIKLAMA3,
+@STKFISEVRAKNO1,
+@STKFISEVRAKNO2,
+@STKFISEVRAKNO3,
 '" & Con.DateToSting(Irsaliye.IRSFISDOVTAR) & "',
-'" & Irsaliye.IRSFISPARTIKOD & "',
-'" & Irsaliye.IRSFISMASMER & "',
+@STKFISPARTIKOD,
+@STKFISMASMER,
 '" & Con.DecimalToSting(Irsaliye.IRSFISBRUTTOPLAM) & "', 
 '" & Con.DecimalToSting(Irsaliye.IRSFISGENINDTOP) & "', 
 '" & Con.DecimalToSting(Irsaliye.IRSFISKDVMATRAHI) & "', 
 '" & Con.DecimalToSting(Irsaliye.IRSFISKDVTUTARI) & "', 
 '" & Con.DecimalToSting(Irsaliye.IRSFISMALTOP) & "',
 '" & Irsaliye.IRSFISSEVNO & "',
-'" & Irsaliye.IRSFISISYKOD & "',
+@STKFISISYKOD,
 '" & Irsaliye.IRSFISOTVFLAG & "',
 '" & Con.DecimalToSting(Irsaliye.IRSFISTOPOTV) & "',
 '" & Con.DecimalToSting(Irsaliye.IRSFISTOPOTUT) & "',
-'" & Irsaliye.IRSFISDOVKOD & "',
-'" & Irsaliye.IRSFISDOVTUR & "',
+@STKFISDOVKOD,
+@STKFISDOVTUR,
 '" & Con.DecimalToSting(Irsaliye.IRSFISDOVKUR) & "',
 '" & Con.DecimalToSting(Irsaliye.IRSFISGENDOVTOP) & "',
 '" & Con.DateToSting(Irsaliye.IRSFISTRNTAR) & "',
 '" & Irsaliye.IRSFISTRNREFNO & "',
 '" & Irsaliye.IRSFISTRNTIPI & "',
 '" & Irsaliye.IRSFISDISTIP & "',
-'" & Irsaliye.IRSFISDISKOD & "',
+@STKFISDISKOD,
 0 ) "
+                Command.Parameters.AddWithValue("@STKFISCARKOD", If(Irsaliye.IRSFISCARKOD, ""))
+                Command.Parameters.AddWithValue("@STKFISANADEPO", If(Irsaliye.IRSFISANADEPO, ""))
+                Command.Parameters.AddWithValue("@STKFISOZKOD1", If(Irsaliye.IRSFISOZKOD1, ""))
+                Command.Parameters.AddWithValue("@STKFISOZKOD2", If(Irsaliye.IRSFISOZKOD2, ""))
+                Command.Parameters.AddWithValue("@STKFISOZKOD3", If(Irsaliye.IRSFISOZKOD3, ""))
+                Command.Parameters.AddWithValue("@STKFISACIKLAMA1", If(Irsaliye.IRSFISACIKLAMA1, ""))
+                Command.Parameters.AddWithValue("@STKFISACIKLAMA2", If(Irsaliye.IRSFISACIKLAMA2, ""))
+                Command.Parameters.AddWithValue("@STKFISACIKLAMA3", If(Irsaliye.IRSFISACIKLAMA3, ""))
+                Command.Parameters.AddWithValue("@STKFISEVRAKNO1", If(Irsaliye.IRSFISEVRAKNO1, ""))
+                Command.Parameters.AddWithValue("@STKFISEVRAKNO2", If(Irsaliye.IRSFISEVRAKNO2, ""))
+                Command.Parameters.AddWithValue("@STKFISEVRAKNO3", If(Irsaliye.IRSFISEVRAKNO3, ""))
+                Command.Parameters.AddWithValue("@STKFISPARTIKOD", If(Irsaliye.IRSFISPARTIKOD, ""))
+                Command.Parameters.AddWithValue("@STKFISMASMER", If(Irsaliye.IRSFISMASMER, ""))
+                Command.Parameters.AddWithValue("@STKFISISYKOD", If(Irsaliye.IRSFISISYKOD, ""))
+                Command.Parameters.AddWithValue("@STKFISDOVKOD", If(Irsaliye.IRSFISDOVKOD, ""))
+                Command.Parameters.AddWithValue("@STKFISDOVTUR", If(Irsaliye.IRSFISDOVTUR, ""))
+                Command.Parameters.AddWithValue("@STKFISDISKOD", If(Irsaliye.IRSFISDISKOD, ""))
                 Command.ExecuteNonQuery()
 
                 For Each IrsHar As Models.ModelIrsaliyeGrup.IRSHAR In Irsaliye.IRSHAREKET.OrderBy(Function(x) x.IRSHARSIRANO)
@@ -1388,6 +1448,7 @@ VALUES (
                         IrsHar.IRSHARKAYONC = IrsGenel.IRSGENFTKAYONC
                     End If
 
+                    Command.Parameters.Clear()
                     Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..STKHAR(STKHARTAR,STKHARREFNO,STKHARTIPI,STKHARGCFLAG,STKHARKAYONC,
 STKHARKAYNAK,STKHARIADE,STKHARCARKOD,STKHARSIRANO,STKHARSTKKOD,STKHARSTKCINS,
 STKHARSTKBRM,STKHARANADEPO,STKHARBARKOD,STKHAROZDESKOD,STKHARBENZERKOD,STKHARMIKTAR,STKHARMIKTAR2,STKHARMIKTAR3,STKHARMIKTAR4,STKHARMIKTAR5,
@@ -1406,28 +1467,28 @@ STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) values (
 '" & IrsHar.IRSHARKAYONC & "',
 '" & 6 & "',
 '" & IrsHar.IRSHARIADE & "',
-'" & IrsHar.IRSHARCARKOD & "',
+@STKHARCARKOD,
 '" & IrsHar.IRSHARSIRANO & "',
-'" & IrsHar.IRSHARSTKKOD & "',
-'" & IrsHar.IRSHARSTKCINS & "',
-'" & IrsHar.IRSHARSTKBRM & "',
-'" & IrsHar.IRSHARDEPOKOD & "',
-'" & IrsHar.IRSHARBARKOD & "',
-'" & IrsHar.IRSHAROZDESKOD & "',
-'" & IrsHar.IRSHARBENZERKOD & "',
+@STKHARSTKKOD,
+@STKHARSTKCINS,
+@STKHARSTKBRM,
+@STKHARANADEPO,
+@STKHARBARKOD,
+@STKHAROZDESKOD,
+@STKHARBENZERKOD,
 '" & Con.DecimalToSting(IrsHar.IRSHARMIKTAR) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARMIKTAR2) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARMIKTAR3) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARMIKTAR4) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARMIKTAR5) & "',
-'" & IrsHar.IRSHARFIYTIP & "',
+@STKHARFIYTIP,
 '" & Con.DecimalToSting(IrsHar.IRSHARFIYAT) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARTUTAR) & "',
-'" & IrsHar.IRSHARDOVKOD & "',
-'" & IrsHar.IRSHARDOVTUR & "',
+@STKHARDOVKOD,
+@STKHARDOVTUR,
 '" & Con.DecimalToSting(IrsHar.IRSHARDOVTUTAR) & "',
-'" & IrsHar.IRSHAROZKOD & "',
-'" & IrsHar.IRSHARACIKLAMA & "',
+@STKHAROZKOD,
+@STKHARACIKLAMA,
 '" & Con.DecimalToSting(IrsHar.IRSHARKDVYUZ) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARISKYUZ1) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARISKYUZ2) & "',
@@ -1450,13 +1511,13 @@ STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) values (
 '" & Con.DecimalToSting(IrsHar.IRSHARKDVTUTAR) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARTOPLAMTUT) & "',
 '" & Con.DateToSting(IrsHar.IRSHARVADETAR) & "',
-'" & IrsHar.IRSHARACIKLAMA1 & "',
-'" & IrsHar.IRSHARACIKLAMA2 & "',
-'" & IrsHar.IRSHARACIKLAMA3 & "',
-'" & IrsHar.IRSHARPARTINO & "',
-'" & IrsHar.IRSHARMASMER & "',
-'" & IrsHar.IRSHARSERINO1 & "',
-'" & IrsHar.IRSHARSERINO2 & "',
+@STKHARACIKLAMA1,
+@STKHARACIKLAMA2,
+@STKHARACIKLAMA3,
+@STKHARPARTINO,
+@STKHARMASMER,
+@STKHARSERINO1,
+@STKHARSERINO2,
 '" & IrsHar.IRSHARRB1 & "',
 '" & IrsHar.IRSHARRB2 & "',
 '" & IrsHar.IRSHARRB3 & "',
@@ -1477,8 +1538,8 @@ STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) values (
 '" & Con.DecimalToSting(IrsHar.IRSHAREBTYUK) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHAREBTHCM) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHAREBTAGR) & "',
-'" & IrsHar.IRSHAREKCHAR1 & "',
-'" & IrsHar.IRSHAREKCHAR2 & "',
+@STKHAREKCHAR1,
+@STKHAREKCHAR2,
 '" & IrsHar.IRSHAREKINT1 & "',
 '" & IrsHar.IRSHAREKINT2 & "',
 '" & Con.DateToSting(IrsHar.IRSHAREKDATE1) & "',
@@ -1493,7 +1554,30 @@ STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) values (
 '" & Con.DecimalToSting(IrsHar.IRSHAREKORAN2) & "',
 '" & Con.DecimalToSting(IrsHar.IRSHARDOVKUR) & "',
 '" & IrsHar.IRSHARDISTIP & "',
-'" & IrsHar.IRSHARDISKOD & "')"
+@STKHARDISKOD)"
+                    Command.Parameters.AddWithValue("@STKHARCARKOD", If(IrsHar.IRSHARCARKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKKOD", If(IrsHar.IRSHARSTKKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKCINS", If(IrsHar.IRSHARSTKCINS, ""))
+                    Command.Parameters.AddWithValue("@STKHARSTKBRM", If(IrsHar.IRSHARSTKBRM, ""))
+                    Command.Parameters.AddWithValue("@STKHARANADEPO", If(IrsHar.IRSHARDEPOKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARBARKOD", If(IrsHar.IRSHARBARKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHAROZDESKOD", If(IrsHar.IRSHAROZDESKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARBENZERKOD", If(IrsHar.IRSHARBENZERKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARFIYTIP", If(IrsHar.IRSHARFIYTIP, ""))
+                    Command.Parameters.AddWithValue("@STKHARDOVKOD", If(IrsHar.IRSHARDOVKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARDOVTUR", If(IrsHar.IRSHARDOVTUR, ""))
+                    Command.Parameters.AddWithValue("@STKHAROZKOD", If(IrsHar.IRSHAROZKOD, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA", If(IrsHar.IRSHARACIKLAMA, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA1", If(IrsHar.IRSHARACIKLAMA1, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA2", If(IrsHar.IRSHARACIKLAMA2, ""))
+                    Command.Parameters.AddWithValue("@STKHARACIKLAMA3", If(IrsHar.IRSHARACIKLAMA3, ""))
+                    Command.Parameters.AddWithValue("@STKHARPARTINO", If(IrsHar.IRSHARPARTINO, ""))
+                    Command.Parameters.AddWithValue("@STKHARMASMER", If(IrsHar.IRSHARMASMER, ""))
+                    Command.Parameters.AddWithValue("@STKHARSERINO1", If(IrsHar.IRSHARSERINO1, ""))
+                    Command.Parameters.AddWithValue("@STKHARSERINO2", If(IrsHar.IRSHARSERINO2, ""))
+                    Command.Parameters.AddWithValue("@STKHAREKCHAR1", If(IrsHar.IRSHAREKCHAR1, ""))
+                    Command.Parameters.AddWithValue("@STKHAREKCHAR2", If(IrsHar.IRSHAREKCHAR2, ""))
+                    Command.Parameters.AddWithValue("@STKHARDISKOD", If(IrsHar.IRSHARDISKOD, ""))
                     Command.ExecuteNonQuery()
                 Next
 
