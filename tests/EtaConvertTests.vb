@@ -103,6 +103,37 @@ Public Class EtaConvertTests
     End Sub
 
     <Fact>
+    Public Sub Kasa_BaskaSirketeHerFisYeniNumarayla()
+        Dim hedef = HedefSirket()
+        db.Ekle("KASFISTIP", "KASFTNO, KASFTCARFTNO", 4, 6)
+        db.Ekle(hedef & "..CARKART", "CARKOD, CARUNVAN", "C1", "Bir")
+        For Each no In {9, 11}
+            db.Ekle("KASAFIS", "KASFISREFNO, KASFISTAR, KASFISTIPI, KASFISGCFLAG, KASFISKAYNAK, KASFISKAYONC, KASFISOZELFIS, KASFISEVRAKNO1", no, #7/2/2024#, 4, 1, 38, 1, 0, "K-" & no)
+            db.Ekle("KASAHAR", "KASHARREFNO, KASHARTAR, KASHARTIPI, KASHARKAYONC, KASHAROZELFIS, KASHARCARKOD, KASHARCARUNVAN, KASHARGCFLAG, KASHARTUTAR", no, #7/2/2024#, 4, 1, 0, "C1", "Bir", 1, no * 10)
+            Assert.Equal(no, New EtaConvert.Kasa(db.Command, db.Sirket, no, hedef, 0, True, True).Cari())
+        Next
+        ' Each cash voucher gets its own account voucher number in the target company.
+        Assert.Equal({"1 K-9 90", "2 K-11 110"}, Satirlar("SELECT CARFISREFNO, CARFISEVRAKNO1, CARFISALACAKTOP FROM " & hedef & "..CARFIS ORDER BY 1"))
+        Assert.Equal({"1 90", "2 110"}, Satirlar("SELECT CARHARREFNO, CARHARTUTAR FROM " & hedef & "..CARHAR ORDER BY 1"))
+    End Sub
+
+    <Fact>
+    Public Sub Banka_BaskaSirketeHerFisYeniNumarayla()
+        Dim hedef = HedefSirket()
+        db.Ekle("BANFISTIP", "BANFTNO, BANFTCARFTNO", 3, 5)
+        db.Ekle(hedef & "..CARKART", "CARKOD, CARUNVAN", "C1", "Bir")
+        For Each no In {4, 6}
+            db.Ekle("BANKAFIS", "BANFISREFNO, BANFISTAR, BANFISTIPI, BANFISGCFLAG, BANFISKAYONC, BANFISOZELFIS, BANFISEVRAKNO1", no, #8/3/2024#, 3, 1, 2, 0, "B-" & no)
+            db.Ekle("BANKAHAR", "BANHARREFNO, BANHARTAR, BANHARTIPI, BANHARKAYONC, BANHAROZELFIS, BANHARISTIPNO, BANHARKARTIP, BANHARKARKOD, BANHARKARUNVAN, BANHARGCFLAG, BANHARTUTAR, BANHARDOVTUTAR",
+                    no, #8/3/2024#, 3, 2, 0, 5, 1, "C1", "Bir", 1, no * 10, 0)
+            Assert.Equal(no, New EtaConvert.Banka(db.Command, db.Sirket, no, hedef, 0, True, True).Cari())
+        Next
+        ' Each bank voucher gets its own account voucher number in the target company.
+        Assert.Equal({"1 B-4 40", "2 B-6 60"}, Satirlar("SELECT CARFISREFNO, CARFISEVRAKNO1, CARFISALACAKTOP FROM " & hedef & "..CARFIS ORDER BY 1"))
+        Assert.Equal({"1 40", "2 60"}, Satirlar("SELECT CARHARREFNO, CARHARTUTAR FROM " & hedef & "..CARHAR ORDER BY 1"))
+    End Sub
+
+    <Fact>
     Public Sub Banka_CariFisiniYazarVeBankaFisineBaglar()
         db.Ekle("BANFISTIP", "BANFTNO, BANFTCARFTNO", 3, 5)
         db.Ekle("CARKART", "CARKOD, CARUNVAN", "C1", "Bir")

@@ -410,10 +410,13 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
                     CarUnvan = rdr("KASHARCARUNVAN").ToString.Trim
                     HedefFisTipi = rdr("KASFTCARFTNO").ToString.Trim
                     rdr.Close()
-                    ' When no number is given, the current account counter value is used.
+                    ' When no number is given, the current account counter value is used and the
+                    ' counter is advanced past it (this overload stores the number after the one
+                    ' given), so the next conversion gets a fresh number.
                     If HedefRefNo = 0 Then
                         Dim gnl As New Data.Eta.Genel(Komut)
                         HedefRefNo = gnl.GetEtaRefNo(Enums.Moduller.Cari)
+                        gnl.SetEtaRefNo(Enums.Moduller.Cari, HedefRefNo)
                     End If
                     ' The header is written before the lines; both use the same HedefRefNo and
                     ' HedefFisTipi read above.
@@ -546,10 +549,13 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
                     CarUnvan = rdr("BANHARKARUNVAN").ToString.Trim
                     HedefFisTipi = rdr("BANFTCARFTNO").ToString.Trim
                     rdr.Close()
-                    ' When no number is given, the current account counter value is used.
+                    ' When no number is given, the current account counter value is used and the
+                    ' counter is advanced past it (this overload stores the number after the one
+                    ' given), so the next conversion gets a fresh number.
                     If HedefRefNo = 0 Then
                         Dim gnl As New Data.Eta.Genel(Komut)
                         HedefRefNo = gnl.GetEtaRefNo(Enums.Moduller.Cari)
+                        gnl.SetEtaRefNo(Enums.Moduller.Cari, HedefRefNo)
                     End If
                     ' The header is written first, then the single account line; both use the
                     ' number and type read above.
