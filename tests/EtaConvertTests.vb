@@ -115,6 +115,9 @@ Public Class EtaConvertTests
         ' Each cash voucher gets its own account voucher number in the target company.
         Assert.Equal({"1 K-9 90", "2 K-11 110"}, Satirlar("SELECT CARFISREFNO, CARFISEVRAKNO1, CARFISALACAKTOP FROM " & hedef & "..CARFIS ORDER BY 1"))
         Assert.Equal({"1 90", "2 110"}, Satirlar("SELECT CARHARREFNO, CARHARTUTAR FROM " & hedef & "..CARHAR ORDER BY 1"))
+        ' The source cash vouchers are linked to them, and the balance is rebuilt in the target.
+        Assert.Equal({"9 1", "11 2", "9 1", "11 2"}, Satirlar("SELECT KASFISREFNO, KASFISTOPCARREFNO FROM KASAFIS UNION ALL SELECT KASHARREFNO, KASHARTOPCARREFNO FROM KASAHAR"))
+        Assert.Equal("0 200 -200", Bakiye(hedef, "C1"))
     End Sub
 
     <Fact>
@@ -131,6 +134,9 @@ Public Class EtaConvertTests
         ' Each bank voucher gets its own account voucher number in the target company.
         Assert.Equal({"1 B-4 40", "2 B-6 60"}, Satirlar("SELECT CARFISREFNO, CARFISEVRAKNO1, CARFISALACAKTOP FROM " & hedef & "..CARFIS ORDER BY 1"))
         Assert.Equal({"1 40", "2 60"}, Satirlar("SELECT CARHARREFNO, CARHARTUTAR FROM " & hedef & "..CARHAR ORDER BY 1"))
+        ' The source bank vouchers are linked to them, and the balance is rebuilt in the target.
+        Assert.Equal({"4 1", "6 2", "4 1", "6 2"}, Satirlar("SELECT BANFISREFNO, BANFISTOPCARREFNO FROM BANKAFIS UNION ALL SELECT BANHARREFNO, BANHARTOPCARREFNO FROM BANKAHAR"))
+        Assert.Equal("0 100 -100", Bakiye(hedef, "C1"))
     End Sub
 
     <Fact>

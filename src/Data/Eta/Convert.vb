@@ -425,14 +425,14 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
                     ' When enabled, the target account number is written back on the cash voucher
                     ' header and its lines, linking them to the new account voucher.
                     If KasFisCarRefYaz = True Then
-                        Komut.CommandText = "UPDATE " & HedefSirket & "..KASAFIS SET KASFISTOPCARREFNO='" & HedefRefNo & "' WHERE KASFISREFNO='" & KaynakRefNo & "'" & vbCrLf &
-                                            "UPDATE KASAHAR SET KASHARTOPCARREFNO='" & HedefRefNo & "' WHERE KASHARREFNO='" & KaynakRefNo & "'"
+                        Komut.CommandText = "UPDATE " & KaynakSirket & "..KASAFIS SET KASFISTOPCARREFNO='" & HedefRefNo & "' WHERE KASFISREFNO='" & KaynakRefNo & "'" & vbCrLf &
+                                            "UPDATE " & KaynakSirket & "..KASAHAR SET KASHARTOPCARREFNO='" & HedefRefNo & "' WHERE KASHARREFNO='" & KaynakRefNo & "'"
                         Komut.ExecuteNonQuery()
                     End If
                     ' The account balance is refreshed only when KartHareket is set, and only for
                     ' the code from the first line.
                     If KartHareket = True Then
-                        mzn.Cari(CarKod)
+                        mzn.Cari(CarKod, HedefSirket)
                     End If
                     Return KaynakRefNo
                 End If
@@ -564,13 +564,13 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
                     ' When enabled, the target account number is written back on the bank voucher
                     ' header and its lines.
                     If BanFisCarRefYaz = True Then
-                        Komut.CommandText = "UPDATE " & HedefSirket & "..BANKAFIS SET BANFISTOPCARREFNO='" & HedefRefNo & "' WHERE BANFISREFNO='" & KaynakRefNo & "'" & vbCrLf &
-                                            "UPDATE BANKAHAR SET BANHARTOPCARREFNO='" & HedefRefNo & "' WHERE BANHARREFNO='" & KaynakRefNo & "'"
+                        Komut.CommandText = "UPDATE " & KaynakSirket & "..BANKAFIS SET BANFISTOPCARREFNO='" & HedefRefNo & "' WHERE BANFISREFNO='" & KaynakRefNo & "'" & vbCrLf &
+                                            "UPDATE " & KaynakSirket & "..BANKAHAR SET BANHARTOPCARREFNO='" & HedefRefNo & "' WHERE BANHARREFNO='" & KaynakRefNo & "'"
                         Komut.ExecuteNonQuery()
                     End If
                     ' The account balance is refreshed only when KartHareket is set.
                     If KartHareket = True Then
-                        mzn.Cari(CarKod)
+                        mzn.Cari(CarKod, HedefSirket)
                     End If
                     ' The source bank voucher number is returned, as in Kasa.
                     Return KaynakRefNo
