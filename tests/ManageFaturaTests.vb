@@ -101,14 +101,14 @@ Public Class ManageFaturaTests
         Assert.Equal({"1:6:6:C1:126:2024-07-01"}, Satirlar("SELECT BANHARREFNO, BANHARISTIPNO, BANHARKARTIP, BANHARKARKOD, BANHARTUTAR, BANHARVADETAR FROM BANKAHAR"))
         Assert.Equal({"1:1", "2:1", "2:2", "3:1", "3:2", "4:1"}, Satirlar("SELECT SIRLOGMODUL, SIRLOGKYTREFNO FROM SIRKETLOG ORDER BY 1, 2"))
 
-        ' Saving the first invoice again replaces its header, lines, totals and linked vouchers (the cash voucher stays).
+        ' Saving the first invoice again replaces its header, lines, totals and linked vouchers, the cash voucher too.
         f1.FATHAREKET.Remove(b)
         a.FATHARMIKTAR = 7
         Assert.Equal({"1:F0041:3:3:1:0:0"}, Kaydet(f1))
         Assert.Equal({"1:3:3:1:0:0:180:36", "2:0:2:0:0:0:50:10"}, Satirlar("SELECT FATFISREFNO, FATFISSTKREFNO, FATFISCARREFNO, FATFISMUHREFNO, FATFISKASREFNO, FATFISBANREFNO, FATFISKDVMATRAHI, FATFISKDVTUTARI FROM FATFIS ORDER BY 1"))
         Assert.Equal({"3:A:7"}, Satirlar("SELECT STKHARREFNO, STKHARSTKKOD, STKHARMIKTAR FROM STKHAR"))
         Assert.Equal({"2", "3"}, Satirlar("SELECT CARFISREFNO FROM CARFIS ORDER BY 1"))
-        Assert.Equal("2:2:41:1:1:2:2:1:2:1:1:0:0", Sayilar())
+        Assert.Equal("2:2:41:1:1:2:2:1:2:0:0:0:0", Sayilar())
         ' The invoice keeps its document number; the rewritten ledger voucher takes a new one.
         Assert.Equal({"2:7", "3:42", "4:7", "38:2", "39:2"}, Satirlar("SELECT EVRNOMODUL, EVRNO FROM EVRAKNO ORDER BY 1"))
     End Sub

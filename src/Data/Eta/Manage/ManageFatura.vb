@@ -250,6 +250,10 @@ Public Class ManageFatura
                         Dim BankaDelete As New ManageBanka(Command, MasterName, KulKod)
                         BankaDelete.DeleteBankaFis(fat.FATFISBANREFNO)
                     End If
+                    If fat.FATFISKASREFNO <> 0 Then
+                        Dim KasaDelete As New ManageKasa(Command, MasterName, KulKod)
+                        KasaDelete.DeleteKasaFis(fat.FATFISKASREFNO, True)
+                    End If
                     If fat.FATFISMUHREFNO <> 0 Then
                         Dim MuhasebeDelete As New ManageMuhasebe(Command, MasterName, KulKod)
                         MuhasebeDelete.DeleteMuhasebeFis(fat.FATFISMUHREFNO)
