@@ -114,6 +114,20 @@ Public Class ManageFaturaTests
     End Sub
 
     <Fact>
+    Public Sub CreateFatura_VerilenSirketeYazar()
+        ' The manager was built for another company, which set the shared company name.
+        Dim onceki = "ONCEKI" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Veritabani.Calistir("master", "CREATE DATABASE " & onceki)
+        Veritabani.Betik(onceki, "stubs/SqlServer/eta/sirket.sql")
+        Dim m As New ManageFatura(db.Command, db.Master, "AYSE", onceki)
+        ' The invoice given for this company goes there whole: header, line and totals.
+        Dim f = Fis(New FATHAR With {.FATHARSTKKOD = "H1", .FATHARKODTIP = 2, .FATHARMIKTAR = 1, .FATHARTUTAR = 50, .FATHARKDVMATRAH = 50})
+        Assert.Equal({"1:F0041:1"}, m.CreateFatura(db.Sirket, New List(Of FATFIS) From {f}).Select(Function(r) $"{r.RefNo}:{r.EvrakNo}:{r.CarRefNo}"))
+        Assert.Equal({"1:H1"}, Satirlar("SELECT FATHARREFNO, FATHARSTKKOD FROM FATHAR"))
+        Assert.Equal(0, CInt(db.Deger("SELECT (SELECT COUNT(*) FROM " & onceki & "..FATHAR) + (SELECT COUNT(*) FROM " & onceki & "..FATFISTOPLAM)")))
+    End Sub
+
+    <Fact>
     Public Sub SelectFatFisToplam_AdresSatirlariSilmelerVeHatalar()
         Dim f = Fis(New FATHAR With {.FATHARSTKKOD = "A", .FATHARKODTIP = 1, .FATHARMIKTAR = 1, .FATHARTUTAR = 10, .FATHARKDVMATRAH = 10})
         With f

@@ -152,11 +152,11 @@ Public Class ManageFatura
     ''' </summary>
     Public Function CreateFatura(sirketname As String, fatura As List(Of FATFIS)) As List(Of IResult)
         Try
-            ' Only the first non-empty company name is kept. Later calls with a different
-            ' sirketname leave Islemler.SirketName unchanged. The header SELECT, INSERT and UPDATE
-            ' here use the sirketname parameter, while the line, totals and delete statements use
-            ' Islemler.SirketName.
-            If Islemler.SirketName Is Nothing Then
+            ' A company name given becomes Islemler.SirketName, also when an earlier call or
+            ' constructor set another one. The header SELECT, INSERT and UPDATE here use the
+            ' sirketname parameter, while the line, totals and delete statements and the linked
+            ' records use Islemler.SirketName, so both must name the same database.
+            If sirketname <> "" Then
                 Islemler.SirketName = sirketname
             End If
             Dim Mm As ManageFisTip
