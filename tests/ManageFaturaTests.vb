@@ -111,6 +111,10 @@ Public Class ManageFaturaTests
         Assert.Equal("2:2:41:1:1:2:2:1:2:0:0:0:0", Sayilar())
         ' The invoice keeps its document number; the rewritten ledger voucher takes a new one.
         Assert.Equal({"2:7", "3:42", "4:7", "38:2", "39:2"}, Satirlar("SELECT EVRNOMODUL, EVRNO FROM EVRAKNO ORDER BY 1"))
+        ' Saved again under a type that makes no stock voucher: the old one is deleted, and its number with it.
+        db.Yaz("UPDATE FATFISTIP SET FATFTSTKFTNO=0")
+        Assert.Equal("0", Kaydet(f1).Single().Split(":"c)(2))
+        Assert.Equal("0:0", Satirlar("SELECT FATFISSTKREFNO, (SELECT COUNT(*) FROM STKFIS) FROM FATFIS WHERE FATFISREFNO=1").Single())
     End Sub
 
     <Fact>

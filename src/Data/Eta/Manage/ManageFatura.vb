@@ -240,10 +240,11 @@ Public Class ManageFatura
                     End If
                     If fat.FATFISSTKREFNO <> 0 Then
                         ' The old stock record is only deleted under the same flag that allows a
-                        ' new one to be created.
+                        ' new one to be created, and its number goes with it.
                         If StokTekrarBaglanti = True Then
                             Dim StokDelete As New ManageStok(Command, MasterName, KulKod)
                             StokDelete.DeleteStokFis(fat.FATFISSTKREFNO, sirketname)
+                            fat.FATFISSTKREFNO = 0
                         End If
                     End If
                     If fat.FATFISBANREFNO <> 0 Then
