@@ -214,4 +214,31 @@ Public Class ManageBankaTests
         Assert.Equal(1, db.Oku("SELECT * FROM BANKAFIS").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub TirnakliMetinler_HesapFisVeFaturadanFis()
+        Hazirla()
+        Dim m = Yeni()
+        ' A quote in an account's name or description is plain text.
+        m.CreateBankaHesap(New List(Of BANKHESAP) From {New BANKHESAP With {.BANHESKOD = "H3", .BANHESADI = "Ali'nin hesabı", .BANHESACIK1 = "O'Brien"}})
+        Assert.Equal({"Ali'nin hesabı O'Brien"}, Satirlar("SELECT BANHESADI, BANHESACIK1 FROM BANKHESAP WHERE BANHESKOD='H3'"))
+        ' So is one in a voucher's or a line's description and party name, on both sides of a transfer.
+        Dim h = Har(1, 0, "", 2, 500)
+        h.BANHARACIKLAMA = "Ali'nin payı" : h.BANHARKARUNVAN = "O'Brien"
+        Dim f = Fis(1, 2, h)
+        f.BANFISACIKLAMA1 = "Ali'nin virmanı"
+        Dim metinler As New List(Of String)
+        Cevapla(MesajKutusu(DialogResult.OK, metinler))
+        Assert.Equal({"1 2 B0001 0 0"}, Kaydet(f))
+        Assert.Empty(metinler)
+        Assert.Equal({"1 Ali'nin virmanı", "2 Ali'nin virmanı"}, Satirlar("SELECT BANFISREFNO, BANFISACIKLAMA1 FROM BANKAFIS ORDER BY 1"))
+        Assert.Equal({"1 Ali'nin payı O'Brien", "2 Ali'nin payı O'Brien"}, Satirlar("SELECT BANHARREFNO, BANHARACIKLAMA, BANHARKARUNVAN FROM BANKAHAR ORDER BY 1"))
+        ' And one in an invoice's party name or in the name of the account it is paid to.
+        db.Ekle("FATFISTIP", "FATFTNO, FATFTBANFTNO, FATFTACIKLAMA", 4, 3, "SATIŞ")
+        db.Ekle("FATFISTOPLAM", "FFTREFNO, FFTTAMSAYI2, FFTKARTKOD, FFTTUTAR, FFTVADETAR", 9, 6, "H3", 400, #6/30/2024#)
+        Dim r As ManageBanka.IResult = m.FaturatoBanka(New ModelFaturaGrup.FATFIS With {.FATFISREFNO = 9, .FATFISTIPI = 4, .FATFISTAR = #5/10/2024#, .FATFISGCFLAG = 2,
+            .FATFISEVRAKNO1 = "F-9", .FATFISCARKOD = "C1", .FATFISCARUNVAN = "O'Brien"})
+        Assert.Equal({"Ali'nin hesabı"}, Satirlar("SELECT BANFISHESADI FROM BANKAFIS WHERE BANFISREFNO=@0", r.RefNo))
+        Assert.Equal({"Ali'nin hesabı O'Brien F-9 NO LU SATIŞ İLE O'Brien"}, Satirlar("SELECT BANHARHESADI, BANHARKARUNVAN, BANHARACIKLAMA FROM BANKAHAR WHERE BANHARREFNO=@0", r.RefNo))
+    End Sub
+
 End Class

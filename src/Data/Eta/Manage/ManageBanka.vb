@@ -90,6 +90,45 @@ Namespace Data.Eta.Manage
         Public Sub InsertBankaHesap(BanHes As BANKHESAP)
             Try
 
+                Command.Parameters.Clear()
+                Command.Parameters.AddWithValue("@BANHESKOD", If(BanHes.BANHESKOD, ""))
+                Command.Parameters.AddWithValue("@BANHESADI", If(BanHes.BANHESADI, ""))
+                Command.Parameters.AddWithValue("@BANHESADI2", If(BanHes.BANHESADI2, ""))
+                Command.Parameters.AddWithValue("@BANHESADI3", If(BanHes.BANHESADI3, ""))
+                Command.Parameters.AddWithValue("@BANHESTIPKOD", If(BanHes.BANHESTIPKOD, ""))
+                Command.Parameters.AddWithValue("@BANHESBANKOD", If(BanHes.BANHESBANKOD, ""))
+                Command.Parameters.AddWithValue("@BANHESSUBKOD", If(BanHes.BANHESSUBKOD, ""))
+                Command.Parameters.AddWithValue("@BANHESOZKOD1", If(BanHes.BANHESOZKOD1, ""))
+                Command.Parameters.AddWithValue("@BANHESOZKOD2", If(BanHes.BANHESOZKOD2, ""))
+                Command.Parameters.AddWithValue("@BANHESOZKOD3", If(BanHes.BANHESOZKOD3, ""))
+                Command.Parameters.AddWithValue("@BANHESOZKOD4", If(BanHes.BANHESOZKOD4, ""))
+                Command.Parameters.AddWithValue("@BANHESOZKOD5", If(BanHes.BANHESOZKOD5, ""))
+                Command.Parameters.AddWithValue("@BANHESDOVKOD", If(BanHes.BANHESDOVKOD, ""))
+                Command.Parameters.AddWithValue("@BANHESDOVTUR", If(BanHes.BANHESDOVTUR, ""))
+                Command.Parameters.AddWithValue("@BANHESACIK1", If(BanHes.BANHESACIK1, ""))
+                Command.Parameters.AddWithValue("@BANHESACIK2", If(BanHes.BANHESACIK2, ""))
+                Command.Parameters.AddWithValue("@BANHESACIK3", If(BanHes.BANHESACIK3, ""))
+                Command.Parameters.AddWithValue("@BANHESACIK4", If(BanHes.BANHESACIK4, ""))
+                Command.Parameters.AddWithValue("@BANHESACIK5", If(BanHes.BANHESACIK5, ""))
+                Command.Parameters.AddWithValue("@BANHESHESAPNO", If(BanHes.BANHESHESAPNO, ""))
+                Command.Parameters.AddWithValue("@BANHESTEMINATNOT", If(BanHes.BANHESTEMINATNOT, ""))
+                Command.Parameters.AddWithValue("@BANHESMUHKODU", If(BanHes.BANHESMUHKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESTAKASKOD", If(BanHes.BANHESTAKASKOD, ""))
+                Command.Parameters.AddWithValue("@BANHESCEKMUHKODU", If(BanHes.BANHESCEKMUHKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPTAKKIRKODU", If(BanHes.BANHESPTAKKIRKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTEKKENBLKGUNKODU", If(BanHes.BANHESPOSTEKKENBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTEKDIGBLKGUNKODU", If(BanHes.BANHESPOSTEKDIGBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTEKYDSBLKGUNKODU", If(BanHes.BANHESPOSTEKYDSBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTAKKENBLKGUNKODU", If(BanHes.BANHESPOSTAKKENBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTAKKENKIRKODU", If(BanHes.BANHESPOSTAKKENKIRKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTAKDIGBLKGUNKODU", If(BanHes.BANHESPOSTAKDIGBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTAKDIGKIRKODU", If(BanHes.BANHESPOSTAKDIGKIRKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTAKYDSBLKGUNKODU", If(BanHes.BANHESPOSTAKYDSBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSTAKYDSKIRKODU", If(BanHes.BANHESPOSTAKYDSKIRKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSATMKENBLKGUNKODU", If(BanHes.BANHESPOSATMKENBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSATMDIGBLKGUNKODU", If(BanHes.BANHESPOSATMDIGBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESPOSATMYDSBLKGUNKODU", If(BanHes.BANHESPOSATMYDSBLKGUNKODU, ""))
+                Command.Parameters.AddWithValue("@BANHESHESAPIBANNO", If(BanHes.BANHESHESAPIBANNO, ""))
                 Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKHESAP(BANHESKOD,BANHESADI,BANHESADI2,BANHESADI3,BANHESTIPKOD,BANHESBANKOD,
 BANHESSUBKOD,BANHESOZKOD1,BANHESOZKOD2,BANHESOZKOD3,BANHESOZKOD4,BANHESOZKOD5,BANHESDOVKOD,BANHESDOVTUR,BANHESACIK1,BANHESACIK2,
 BANHESACIK3,BANHESACIK4,BANHESACIK5,BANHESHESAPNO,BANHESCEKEVRAKNO,BANHESVADEGUN,BANHESKOMTUTAR,BANHESKOMORAN,BANHESFAIZORAN,
@@ -109,48 +148,45 @@ BANHESPOSATMKENBLKGUN,BANHESPOSATMKENBLKGUNKODU,BANHESPOSATMKENKOMORAN,BANHESPOS
 BANHESPOSATMDIGBLKGUN,BANHESPOSATMDIGBLKGUNKODU,BANHESPOSATMDIGKOMORAN,BANHESPOSATMDIGPUANORAN,BANHESPOSATMDIGPUANBLKGUN,BANHESPOSATMDIGSLEMORAN,
 BANHESPOSATMYDSBLKGUN,BANHESPOSATMYDSBLKGUNKODU,BANHESPOSATMYDSKOMORAN,BANHESPOSATMYDSPUANORAN,BANHESPOSATMYDSPUANBLKGUN,BANHESPOSATMYDSSLEMORAN,
 BANHESPOSTEKPUANBLKGUN,BANHESPOSTEKPUANKOMORAN,BANHESPOSKULUCRET,BANHESPOSVALGUNTIP,BANHESPOSYUVARLAMATIP,BANHESPOSKIRDIRMASEKLI,BANHESHESAPIBANNO)
-VALUES('" & BanHes.BANHESKOD & "','" & BanHes.BANHESADI & "','" & BanHes.BANHESADI2 & "','" & BanHes.BANHESADI3 & "','" & BanHes.BANHESTIPKOD & "',
-'" & BanHes.BANHESBANKOD & "','" & BanHes.BANHESSUBKOD & "','" & BanHes.BANHESOZKOD1 & "','" & BanHes.BANHESOZKOD2 & "',
-'" & BanHes.BANHESOZKOD3 & "','" & BanHes.BANHESOZKOD4 & "','" & BanHes.BANHESOZKOD5 & "','" & BanHes.BANHESDOVKOD & "',
-'" & BanHes.BANHESDOVTUR & "','" & BanHes.BANHESACIK1 & "','" & BanHes.BANHESACIK2 & "','" & BanHes.BANHESACIK3 & "','" & BanHes.BANHESACIK4 & "',
-'" & BanHes.BANHESACIK5 & "','" & BanHes.BANHESHESAPNO & "','" & BanHes.BANHESCEKEVRAKNO & "','" & BanHes.BANHESVADEGUN & "',
+VALUES(@BANHESKOD,@BANHESADI,@BANHESADI2,@BANHESADI3,@BANHESTIPKOD,
+@BANHESBANKOD,@BANHESSUBKOD,@BANHESOZKOD1,@BANHESOZKOD2,
+@BANHESOZKOD3,@BANHESOZKOD4,@BANHESOZKOD5,@BANHESDOVKOD,
+@BANHESDOVTUR,@BANHESACIK1,@BANHESACIK2,@BANHESACIK3,@BANHESACIK4,
+@BANHESACIK5,@BANHESHESAPNO,'" & BanHes.BANHESCEKEVRAKNO & "','" & BanHes.BANHESVADEGUN & "',
 '" & con.DecimalToSting(BanHes.BANHESKOMTUTAR) & "','" & con.DecimalToSting(BanHes.BANHESKOMORAN) & "',
 '" & con.DecimalToSting(BanHes.BANHESFAIZORAN) & "','" & con.DecimalToSting(BanHes.BANHESFAIZKOMTUTAR) & "',
 '" & con.DecimalToSting(BanHes.BANHESFAIZKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESFAIZDVORAN) & "',
 '" & con.DecimalToSting(BanHes.BANHESBSMVORAN) & "','" & con.DecimalToSting(BanHes.BANHESKAYKULORAN) & "',
 '" & con.DateToSting(BanHes.BANHESMUTABAKATTAR) & "','" & con.DecimalToSting(BanHes.BANHESMUTABAKATTUT) & "',
 '" & con.DateToSting(BanHes.BANHESTEMINATTAR) & "','" & con.DecimalToSting(BanHes.BANHESTEMINATTUT) & "',
-'" & BanHes.BANHESTEMINATNOT & "','" & BanHes.BANHESMUHKODU & "','" & con.DecimalToSting(BanHes.BANHESMINTUT) & "',
+@BANHESTEMINATNOT,@BANHESMUHKODU,'" & con.DecimalToSting(BanHes.BANHESMINTUT) & "',
 '" & con.DecimalToSting(BanHes.BANHESMAXTUT) & "','" & con.DecimalToSting(BanHes.BANHESGIRMINTUT) & "',
 '" & con.DecimalToSting(BanHes.BANHESGIRMAXTUT) & "','" & con.DecimalToSting(BanHes.BANHESCIKMINTUT) & "',
 '" & con.DecimalToSting(BanHes.BANHESCIKMAXTUT) & "','" & BanHes.BANHESCALFLAG & "','" & BanHes.BANHESTERSBAK & "','" & BanHes.BANHESTARKONT & "','" & con.DateToSting(BanHes.BANHESSONGIRTAR) & "','" & con.DateToSting(BanHes.BANHESSONCIKTAR) & "','" &
-con.DecimalToSting(BanHes.BANHESBORCTOP) & "','" & con.DecimalToSting(BanHes.BANHESALACAKTOP) & "','" & con.DecimalToSting(BanHes.BANHESBAKIYE) & "','" &
-BanHes.BANHESTAKASKOD & "','" & BanHes.BANHESSEVNO & "','" & BanHes.BANHESCEKMUHKODU & "','" &
+con.DecimalToSting(BanHes.BANHESBORCTOP) & "','" & con.DecimalToSting(BanHes.BANHESALACAKTOP) & "','" & con.DecimalToSting(BanHes.BANHESBAKIYE) & "',@BANHESTAKASKOD,'" & BanHes.BANHESSEVNO & "',@BANHESCEKMUHKODU,'" &
 con.DecimalToSting(BanHes.BANHESOZELBORCTOP) & "','" & con.DecimalToSting(BanHes.BANHESOZELALACAKTOP) & "','" & con.DecimalToSting(BanHes.BANHESOZELBAKIYE) & "','" & con.DecimalToSting(BanHes.BANHESPKOMORAN) & "','" &
-BanHes.BANHESPTAKKIRFLAG & "','" & BanHes.BANHESPTAKKIRKODU & "','" & con.DecimalToSting(BanHes.BANHESPTEKPUANORAN) & "','" &
-con.DecimalToSting(BanHes.BANHESPTAKPUANORAN) & "','" & BanHes.BANHESPOSTEKKENBLKGUN & "','" & BanHes.BANHESPOSTEKKENBLKGUNKODU & "','" &
-con.DecimalToSting(BanHes.BANHESPOSTEKKENKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKKENPUANORAN) & "','" & BanHes.BANHESPOSTEKKENPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKKENISLEMORAN) & "','" & BanHes.BANHESPOSTEKDIGBLKGUN & "','" &
-BanHes.BANHESPOSTEKDIGBLKGUNKODU & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKDIGKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKDIGPUANORAN) & "','" &
-BanHes.BANHESPOSTEKDIGPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKDIGISLEMORAN) & "','" & BanHes.BANHESPOSTEKYDSBLKGUN & "','" & BanHes.BANHESPOSTEKYDSBLKGUNKODU & "','" &
+BanHes.BANHESPTAKKIRFLAG & "',@BANHESPTAKKIRKODU,'" & con.DecimalToSting(BanHes.BANHESPTEKPUANORAN) & "','" &
+con.DecimalToSting(BanHes.BANHESPTAKPUANORAN) & "','" & BanHes.BANHESPOSTEKKENBLKGUN & "',@BANHESPOSTEKKENBLKGUNKODU,'" &
+con.DecimalToSting(BanHes.BANHESPOSTEKKENKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKKENPUANORAN) & "','" & BanHes.BANHESPOSTEKKENPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKKENISLEMORAN) & "','" & BanHes.BANHESPOSTEKDIGBLKGUN & "',@BANHESPOSTEKDIGBLKGUNKODU,'" & con.DecimalToSting(BanHes.BANHESPOSTEKDIGKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKDIGPUANORAN) & "','" &
+BanHes.BANHESPOSTEKDIGPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKDIGISLEMORAN) & "','" & BanHes.BANHESPOSTEKYDSBLKGUN & "',@BANHESPOSTEKYDSBLKGUNKODU,'" &
 con.DecimalToSting(BanHes.BANHESPOSTEKYDSKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKYDSPUANORAN) & "','" & BanHes.BANHESPOSTEKYDSPUANBLKGUN & "','" &
-con.DecimalToSting(BanHes.BANHESPOSTEKYDSISLEMORAN) & "','" & BanHes.BANHESPOSTAKKENIBLKGUN & "','" & BanHes.BANHESPOSTAKKENDBLKGUN & "','" & BanHes.BANHESPOSTAKKENBLKGUNKODU & "','" &
+con.DecimalToSting(BanHes.BANHESPOSTEKYDSISLEMORAN) & "','" & BanHes.BANHESPOSTAKKENIBLKGUN & "','" & BanHes.BANHESPOSTAKKENDBLKGUN & "',@BANHESPOSTAKKENBLKGUNKODU,'" &
 con.DecimalToSting(BanHes.BANHESPOSTAKKENKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESPOSTAKKENPUANORAN) & "','" & BanHes.BANHESPOSTAKKENPUANBLKGUN & "','" &
-con.DecimalToSting(BanHes.BANHESPOSTAKKENISLEMORAN) & "','" & BanHes.BANHESPOSTAKKENKIRFLAG & "','" & BanHes.BANHESPOSTAKKENKIRKODU & "','" & BanHes.BANHESPOSTAKDIGIBLKGUN & "','" &
-BanHes.BANHESPOSTAKDIGDBLKGUN & "','" & BanHes.BANHESPOSTAKDIGBLKGUNKODU & "','" & con.DecimalToSting(BanHes.BANHESPOSTAKDIGKOMORAN) & "','" &
+con.DecimalToSting(BanHes.BANHESPOSTAKKENISLEMORAN) & "','" & BanHes.BANHESPOSTAKKENKIRFLAG & "',@BANHESPOSTAKKENKIRKODU,'" & BanHes.BANHESPOSTAKDIGIBLKGUN & "','" &
+BanHes.BANHESPOSTAKDIGDBLKGUN & "',@BANHESPOSTAKDIGBLKGUNKODU,'" & con.DecimalToSting(BanHes.BANHESPOSTAKDIGKOMORAN) & "','" &
 con.DecimalToSting(BanHes.BANHESPOSTAKDIGPUANORAN) & "','" & BanHes.BANHESPOSTAKDIGPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSTAKDIGISLEMORAN) & "','" &
-BanHes.BANHESPOSTAKDIGKIRFLAG & "','" & BanHes.BANHESPOSTAKDIGKIRKODU & "','" & BanHes.BANHESPOSTAKYDSIBLKGUN & "','" & BanHes.BANHESPOSTAKYDSDBLKGUN & "','" &
-BanHes.BANHESPOSTAKYDSBLKGUNKODU & "','" & con.DecimalToSting(BanHes.BANHESPOSTAKYDSKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESPOSTAKYDSPUANORAN) & "','" &
-BanHes.BANHESPOSTAKYDSPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSTAKYDSISLEMORAN) & "','" & BanHes.BANHESPOSTAKYDSKIRFLAG & "','" &
-BanHes.BANHESPOSTAKYDSKIRKODU & "','" & BanHes.BANHESPOSATMKENBLKGUN & "','" & BanHes.BANHESPOSATMKENBLKGUNKODU & "','" & con.DecimalToSting(BanHes.BANHESPOSATMKENKOMORAN) & "','" &
+BanHes.BANHESPOSTAKDIGKIRFLAG & "',@BANHESPOSTAKDIGKIRKODU,'" & BanHes.BANHESPOSTAKYDSIBLKGUN & "','" & BanHes.BANHESPOSTAKYDSDBLKGUN & "',@BANHESPOSTAKYDSBLKGUNKODU,'" & con.DecimalToSting(BanHes.BANHESPOSTAKYDSKOMORAN) & "','" & con.DecimalToSting(BanHes.BANHESPOSTAKYDSPUANORAN) & "','" &
+BanHes.BANHESPOSTAKYDSPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSTAKYDSISLEMORAN) & "','" & BanHes.BANHESPOSTAKYDSKIRFLAG & "',@BANHESPOSTAKYDSKIRKODU,'" & BanHes.BANHESPOSATMKENBLKGUN & "',@BANHESPOSATMKENBLKGUNKODU,'" & con.DecimalToSting(BanHes.BANHESPOSATMKENKOMORAN) & "','" &
 con.DecimalToSting(BanHes.BANHESPOSATMKENPUANORAN) & "','" & BanHes.BANHESPOSATMKENPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSATMKENSLEMORAN) & "','" &
-BanHes.BANHESPOSATMDIGBLKGUN & "','" & BanHes.BANHESPOSATMDIGBLKGUNKODU & "','" & con.DecimalToSting(BanHes.BANHESPOSATMDIGKOMORAN) & "','" &
+BanHes.BANHESPOSATMDIGBLKGUN & "',@BANHESPOSATMDIGBLKGUNKODU,'" & con.DecimalToSting(BanHes.BANHESPOSATMDIGKOMORAN) & "','" &
 con.DecimalToSting(BanHes.BANHESPOSATMDIGPUANORAN) & "','" & BanHes.BANHESPOSATMDIGPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSATMDIGSLEMORAN) & "','" &
-BanHes.BANHESPOSATMYDSBLKGUN & "','" & BanHes.BANHESPOSATMYDSBLKGUNKODU & "','" & con.DecimalToSting(BanHes.BANHESPOSATMYDSKOMORAN) & "','" &
+BanHes.BANHESPOSATMYDSBLKGUN & "',@BANHESPOSATMYDSBLKGUNKODU,'" & con.DecimalToSting(BanHes.BANHESPOSATMYDSKOMORAN) & "','" &
 con.DecimalToSting(BanHes.BANHESPOSATMYDSPUANORAN) & "','" & BanHes.BANHESPOSATMYDSPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSATMYDSSLEMORAN) & "','" &
 BanHes.BANHESPOSTEKPUANBLKGUN & "','" & con.DecimalToSting(BanHes.BANHESPOSTEKPUANKOMORAN) & "','" &
 con.DecimalToSting(BanHes.BANHESPOSKULUCRET) & "','" & BanHes.BANHESPOSVALGUNTIP & "','" & BanHes.BANHESPOSYUVARLAMATIP & "','" &
-BanHes.BANHESPOSKIRDIRMASEKLI & "','" & BanHes.BANHESHESAPIBANNO & "')"
+BanHes.BANHESPOSKIRDIRMASEKLI & "',@BANHESHESAPIBANNO)"
                 Command.ExecuteNonQuery()
+                Command.Parameters.Clear()
 
             Catch e As Exception
                 Throw e
@@ -191,6 +227,43 @@ BanHes.BANHESPOSKIRDIRMASEKLI & "','" & BanHes.BANHESHESAPIBANNO & "')"
         Public Sub InsertBankaHareket(BankHar As List(Of BANKAHAR))
             Try
                 For Each bHar As BANKAHAR In BankHar
+                    Command.Parameters.Clear()
+                    Command.Parameters.AddWithValue("@BANHARHESKOD", If(bHar.BANHARHESKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARHESADI", If(bHar.BANHARHESADI, ""))
+                    Command.Parameters.AddWithValue("@BANHARHESKARSIKOD", If(bHar.BANHARHESKARSIKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARHESKARSIADI", If(bHar.BANHARHESKARSIADI, ""))
+                    Command.Parameters.AddWithValue("@BANHARISTIPKOD", If(bHar.BANHARISTIPKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARKOD", If(bHar.BANHARKARKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARUNVAN", If(bHar.BANHARKARUNVAN, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARMUHKOD", If(bHar.BANHARKARMUHKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARMUHADI", If(bHar.BANHARMUHADI, ""))
+                    Command.Parameters.AddWithValue("@BANHAREVRAKNO", If(bHar.BANHAREVRAKNO, ""))
+                    Command.Parameters.AddWithValue("@BANHARACIKLAMA", If(bHar.BANHARACIKLAMA, ""))
+                    Command.Parameters.AddWithValue("@BANHARDOVKOD", If(bHar.BANHARDOVKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARDOVTUR", If(bHar.BANHARDOVTUR, ""))
+                    Command.Parameters.AddWithValue("@BANHAROZKOD", If(bHar.BANHAROZKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARACIKLAMA1", If(bHar.BANHARACIKLAMA1, ""))
+                    Command.Parameters.AddWithValue("@BANHARACIKLAMA2", If(bHar.BANHARACIKLAMA2, ""))
+                    Command.Parameters.AddWithValue("@BANHARACIKLAMA3", If(bHar.BANHARACIKLAMA3, ""))
+                    Command.Parameters.AddWithValue("@BANHARMASMER", If(bHar.BANHARMASMER, ""))
+                    Command.Parameters.AddWithValue("@BANHARMASMUHKOD", If(bHar.BANHARMASMUHKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARSTPMUHKOD", If(bHar.BANHARSTPMUHKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARFONMUHKOD", If(bHar.BANHARFONMUHKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHAREKCHAR1", If(bHar.BANHAREKCHAR1, ""))
+                    Command.Parameters.AddWithValue("@BANHAREKCHAR2", If(bHar.BANHAREKCHAR2, ""))
+                    Command.Parameters.AddWithValue("@BANHARDOVKOD2", If(bHar.BANHARDOVKOD2, ""))
+                    Command.Parameters.AddWithValue("@BANHARDOVTUR2", If(bHar.BANHARDOVTUR2, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARBANKOD", If(bHar.BANHARKARBANKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARSUBKOD", If(bHar.BANHARKARSUBKOD, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARHESAPNO", If(bHar.BANHARKARHESAPNO, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARIBANNO", If(bHar.BANHARKARIBANNO, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARFIRADRES", If(bHar.BANHARKARFIRADRES, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARFIRTEL", If(bHar.BANHARKARFIRTEL, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARFIRVERADI", If(bHar.BANHARKARFIRVERADI, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARFIRVERNO", If(bHar.BANHARKARFIRVERNO, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARFIRTCNO", If(bHar.BANHARKARFIRTCNO, ""))
+                    Command.Parameters.AddWithValue("@BANHARKARKARTNO", If(bHar.BANHARKARKARTNO, ""))
+                    Command.Parameters.AddWithValue("@BANHARDISKOD", If(bHar.BANHARDISKOD, ""))
                     Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAHAR(BANHARTAR,BANHARREFNO,BANHARTIPI,BANHARKAYONC,
 BANHAROZELFIS,BANHARKAYNAK,BANHARGCFLAG,BANHARKARREFNO,BANHARMUHREFNO,BANHARHESKOD,BANHARHESADI,BANHARHESKARSIKOD,
 BANHARHESKARSIADI,BANHARSIRANO,BANHARISTIPNO,BANHARISTIPKOD,BANHARKARTIP,BANHARKARKOD,BANHARKARUNVAN,BANHARKARMUHKOD,
@@ -203,31 +276,32 @@ BANHARDOVKUR,BANHARDOVKUR2,BANHARKARBANKOD,BANHARKARSUBKOD,BANHARKARHESAPNO,BANH
 BANHARKARFIRVERADI,BANHARKARFIRVERNO,BANHARKARFIRTCNO,BANHARKARKARTNO,BANHARNETTUTAR,BANHARODEREFNO,BANHARODESIRANO,BANHARDISTIP,
 BANHARDISKOD) VALUES('" & bHar.BANHARTAR.ToString("yyyyMMdd") & "','" & bHar.BANHARREFNO & "','" & bHar.BANHARTIPI & "',
 '" & bHar.BANHARKAYONC & "','" & bHar.BANHAROZELFIS & "','" & bHar.BANHARKAYNAK & "','" & bHar.BANHARGCFLAG & "',
-'" & bHar.BANHARKARREFNO & "','" & bHar.BANHARMUHREFNO & "','" & bHar.BANHARHESKOD & "','" & bHar.BANHARHESADI & "',
-'" & bHar.BANHARHESKARSIKOD & "','" & bHar.BANHARHESKARSIADI & "','" & bHar.BANHARSIRANO & "','" & bHar.BANHARISTIPNO & "',
-'" & bHar.BANHARISTIPKOD & "','" & bHar.BANHARKARTIP & "','" & bHar.BANHARKARKOD & "','" & bHar.BANHARKARUNVAN & "',
-'" & bHar.BANHARKARMUHKOD & "','" & bHar.BANHARMUHADI & "','" & bHar.BANHAREVRAKNO & "','" & bHar.BANHARACIKLAMA & "',
-'" & con.DecimalToSting(If(bHar.BANHARBORC > 0, bHar.BANHARBORC, bHar.BANHARALACAK)) & "','" & bHar.BANHARDOVKOD & "','" & bHar.BANHARDOVTUR & "',
+'" & bHar.BANHARKARREFNO & "','" & bHar.BANHARMUHREFNO & "',@BANHARHESKOD,@BANHARHESADI,
+@BANHARHESKARSIKOD,@BANHARHESKARSIADI,'" & bHar.BANHARSIRANO & "','" & bHar.BANHARISTIPNO & "',
+@BANHARISTIPKOD,'" & bHar.BANHARKARTIP & "',@BANHARKARKOD,@BANHARKARUNVAN,
+@BANHARKARMUHKOD,@BANHARMUHADI,@BANHAREVRAKNO,@BANHARACIKLAMA,
+'" & con.DecimalToSting(If(bHar.BANHARBORC > 0, bHar.BANHARBORC, bHar.BANHARALACAK)) & "',@BANHARDOVKOD,@BANHARDOVTUR,
 '" & con.DecimalToSting(If(bHar.BANHARDOVBORC > 0, bHar.BANHARDOVBORC, bHar.BANHARDOVALACAK)) & "','" & con.DateToSting(bHar.BANHARVALORTAR) & "',
-'" & con.DateToSting(bHar.BANHARVADETAR) & "','" & bHar.BANHAROZKOD & "','" & bHar.BANHARACIKLAMA1 & "',
-'" & bHar.BANHARACIKLAMA2 & "','" & bHar.BANHARACIKLAMA3 & "','" & bHar.BANHARMASMER & "',
-'" & con.DecimalToSting(bHar.BANHARMASYUZ) & "','" & con.DecimalToSting(bHar.BANHARMASTUT) & "','" & bHar.BANHARMASMUHKOD & "',
-'" & con.DecimalToSting(bHar.BANHARSTPYUZ) & "','" & con.DecimalToSting(bHar.BANHARSTPTUT) & "','" & bHar.BANHARSTPMUHKOD & "',
-'" & con.DecimalToSting(bHar.BANHARFONYUZ) & "','" & con.DecimalToSting(bHar.BANHARFONTUT) & "','" & bHar.BANHARFONMUHKOD & "',
-'" & bHar.BANHARTOPCARREFNO & "','" & bHar.BANHARTOPKASREFNO & "','" & bHar.BANHARODENDI & "','" & bHar.BANHAREKCHAR1 & "',
-'" & bHar.BANHAREKCHAR2 & "','" & bHar.BANHAREKINT1 & "','" & bHar.BANHAREKINT2 & "','" & con.DateToSting(bHar.BANHAREKDATE1) & "',
+'" & con.DateToSting(bHar.BANHARVADETAR) & "',@BANHAROZKOD,@BANHARACIKLAMA1,
+@BANHARACIKLAMA2,@BANHARACIKLAMA3,@BANHARMASMER,
+'" & con.DecimalToSting(bHar.BANHARMASYUZ) & "','" & con.DecimalToSting(bHar.BANHARMASTUT) & "',@BANHARMASMUHKOD,
+'" & con.DecimalToSting(bHar.BANHARSTPYUZ) & "','" & con.DecimalToSting(bHar.BANHARSTPTUT) & "',@BANHARSTPMUHKOD,
+'" & con.DecimalToSting(bHar.BANHARFONYUZ) & "','" & con.DecimalToSting(bHar.BANHARFONTUT) & "',@BANHARFONMUHKOD,
+'" & bHar.BANHARTOPCARREFNO & "','" & bHar.BANHARTOPKASREFNO & "','" & bHar.BANHARODENDI & "',@BANHAREKCHAR1,
+@BANHAREKCHAR2,'" & bHar.BANHAREKINT1 & "','" & bHar.BANHAREKINT2 & "','" & con.DateToSting(bHar.BANHAREKDATE1) & "',
 '" & con.DateToSting(bHar.BANHAREKDATE2) & "','" & con.DecimalToSting(bHar.BANHAREKTUT1) & "',
 '" & con.DecimalToSting(bHar.BANHAREKTUT2) & "','" & con.DecimalToSting(bHar.BANHAREKMIK1) & "',
 '" & con.DecimalToSting(bHar.BANHAREKMIK2) & "','" & con.DecimalToSting(bHar.BANHAREKDOVTUT1) & "',
 '" & con.DecimalToSting(bHar.BANHAREKDOVTUT2) & "','" & con.DecimalToSting(bHar.BANHAREKORAN1) & "',
-'" & con.DecimalToSting(bHar.BANHAREKORAN2) & "','" & bHar.BANHARDOVKOD2 & "','" & bHar.BANHARDOVTUR2 & "',
+'" & con.DecimalToSting(bHar.BANHAREKORAN2) & "',@BANHARDOVKOD2,@BANHARDOVTUR2,
 '" & con.DecimalToSting(bHar.BANHARDOVTUTAR2) & "','" & con.DecimalToSting(bHar.BANHARDOVKUR) & "',
-'" & con.DecimalToSting(bHar.BANHARDOVKUR2) & "','" & bHar.BANHARKARBANKOD & "','" & bHar.BANHARKARSUBKOD & "',
-'" & bHar.BANHARKARHESAPNO & "','" & bHar.BANHARKARIBANNO & "','" & bHar.BANHARKARFIRADRES & "','" & bHar.BANHARKARFIRTEL & "',
-'" & bHar.BANHARKARFIRVERADI & "','" & bHar.BANHARKARFIRVERNO & "','" & bHar.BANHARKARFIRTCNO & "','" & bHar.BANHARKARKARTNO & "',
+'" & con.DecimalToSting(bHar.BANHARDOVKUR2) & "',@BANHARKARBANKOD,@BANHARKARSUBKOD,
+@BANHARKARHESAPNO,@BANHARKARIBANNO,@BANHARKARFIRADRES,@BANHARKARFIRTEL,
+@BANHARKARFIRVERADI,@BANHARKARFIRVERNO,@BANHARKARFIRTCNO,@BANHARKARKARTNO,
 '" & con.DecimalToSting(bHar.BANHARNETTUTAR) & "','" & bHar.BANHARODEREFNO & "','" & bHar.BANHARODESIRANO & "',
-'" & bHar.BANHARDISTIP & "','" & bHar.BANHARDISKOD & "')"
+'" & bHar.BANHARDISTIP & "',@BANHARDISKOD)"
                     Command.ExecuteNonQuery()
+                    Command.Parameters.Clear()
                 Next
             Catch e As Exception
                 Throw e
@@ -475,6 +549,30 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                                 BanFisKarHar.Add(BHar)
                             End If
                         Next
+                        Command.Parameters.Clear()
+                        Command.Parameters.AddWithValue("@BANFISHESKARSIKOD", If(BFis.BANFISHESKARSIKOD, ""))
+                        Command.Parameters.AddWithValue("@BANFISHESKARSIADI", If(BFis.BANFISHESKARSIADI, ""))
+                        Command.Parameters.AddWithValue("@BANFISHESKOD", If(BFis.BANFISHESKOD, ""))
+                        Command.Parameters.AddWithValue("@BANFISHESADI", If(BFis.BANFISHESADI, ""))
+                        Command.Parameters.AddWithValue("@BANFISOZKOD1", If(BFis.BANFISOZKOD1, ""))
+                        Command.Parameters.AddWithValue("@BANFISOZKOD2", If(BFis.BANFISOZKOD2, ""))
+                        Command.Parameters.AddWithValue("@BANFISOZKOD3", If(BFis.BANFISOZKOD3, ""))
+                        Command.Parameters.AddWithValue("@BANFISACIKLAMA1", If(BFis.BANFISACIKLAMA1, ""))
+                        Command.Parameters.AddWithValue("@BANFISACIKLAMA2", If(BFis.BANFISACIKLAMA2, ""))
+                        Command.Parameters.AddWithValue("@BANFISACIKLAMA3", If(BFis.BANFISACIKLAMA3, ""))
+                        Command.Parameters.AddWithValue("@BANFISEVRAKNO1", If(BanFisEvrakNo, ""))
+                        Command.Parameters.AddWithValue("@BANFISEVRAKNO2", If(BFis.BANFISEVRAKNO2, ""))
+                        Command.Parameters.AddWithValue("@BANFISEVRAKNO3", If(BFis.BANFISEVRAKNO3, ""))
+                        Command.Parameters.AddWithValue("@BANFISHAZKOD", If(BFis.BANFISHAZKOD, ""))
+                        Command.Parameters.AddWithValue("@BANFISHAZNOT", If(BFis.BANFISHAZNOT, ""))
+                        Command.Parameters.AddWithValue("@BANFISKONTKOD", If(BFis.BANFISKONTKOD, ""))
+                        Command.Parameters.AddWithValue("@BANFISKONTNOT", If(BFis.BANFISKONTNOT, ""))
+                        Command.Parameters.AddWithValue("@BANFISONAYKOD", If(BFis.BANFISONAYKOD, ""))
+                        Command.Parameters.AddWithValue("@BANFISONAYNOT", If(BFis.BANFISONAYNOT, ""))
+                        Command.Parameters.AddWithValue("@BANFISMASMER", If(BFis.BANFISMASMER, ""))
+                        Command.Parameters.AddWithValue("@BANFISISYKOD", If(BFis.BANFISISYKOD, ""))
+                        Command.Parameters.AddWithValue("@BANFISDOVKOD", If(BFis.BANFISDOVKOD, ""))
+                        Command.Parameters.AddWithValue("@BANFISDOVTUR", If(BFis.BANFISDOVTUR, ""))
                         Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAFIS(
             BANFISTAR,BANFISREFNO,BANFISTIPI,BANFISKAYONC,
             BANFISOZELFIS,BANFISKAYNAK,BANFISGCFLAG,BANFISKARREFNO,
@@ -498,27 +596,52 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
             '" & Conv.DateToSting(BFis.BANFISTAR) & "','" & KarBanFisRefNo & "','" & BFis.BANFISTIPI & "','" & FisTipGen.BANGENFTKAYONC & "',
             '" & BANFISOZELFIS & "','" & BFis.BANFISKAYNAK & "','" & BFis.BANFISGCFLAG & "','" & BanFisRefNo & "',
             '" & BanFisMuhRefNo & "',
-            '" & BFis.BANFISHESKARSIKOD & "','" & BFis.BANFISHESKARSIADI & "',/*Virman İşlemi ters*/
-            '" & BFis.BANFISHESKOD & "','" & BFis.BANFISHESADI & "',          /*Virman İşlemi ters*/
+            @BANFISHESKARSIKOD,@BANFISHESKARSIADI,/*Virman İşlemi ters*/
+            @BANFISHESKOD,@BANFISHESADI,          /*Virman İşlemi ters*/
 
-            '" & BFis.BANFISOZKOD1 & "','" & BFis.BANFISOZKOD2 & "','" & BFis.BANFISOZKOD3 & "',
-            '" & BFis.BANFISACIKLAMA1 & "','" & BFis.BANFISACIKLAMA2 & "','" & BFis.BANFISACIKLAMA3 & "','" & BanFisEvrakNo & "',
-            '" & BFis.BANFISEVRAKNO2 & "','" & BFis.BANFISEVRAKNO3 & "','" & Conv.DateToSting(BFis.BANFISDOVTAR) & "',
+            @BANFISOZKOD1,@BANFISOZKOD2,@BANFISOZKOD3,
+            @BANFISACIKLAMA1,@BANFISACIKLAMA2,@BANFISACIKLAMA3,@BANFISEVRAKNO1,
+            @BANFISEVRAKNO2,@BANFISEVRAKNO3,'" & Conv.DateToSting(BFis.BANFISDOVTAR) & "',
             '" & Conv.DecimalToSting(HarToplamAlacak) & "',/*Virman İşlemi ters*/
             '" & Conv.DecimalToSting(HarToplamBorc) & "',/*Virman İşlemi ters*/
             '" & Conv.DecimalToSting(HarToplamDovAlacak) & "',/*Virman İşlemi ters*/
             '" & Conv.DecimalToSting(HarToplamDovBorc) & "',/*Virman İşlemi ters*/
-            '" & BFis.BANFISHAZKOD & "',
-            '" & Conv.DateToSting(BFis.BANFISHAZTAR) & "','" & BFis.BANFISHAZNOT & "','" & BFis.BANFISKONTKOD & "','" & Conv.DateToSting(BFis.BANFISKONTTAR) & "',
-            '" & BFis.BANFISKONTNOT & "','" & BFis.BANFISONAYKOD & "','" & Conv.DateToSting(BFis.BANFISONAYTAR) & "','" & BFis.BANFISONAYNOT & "',
-            '" & BFis.BANFISMASMER & "','" & BFis.BANFISTOPCARREFNO & "','" & BFis.BANFISTOPKASREFNO & "','" & BFis.BANFISSEVNO & "',
-            '" & BFis.BANFISISYKOD & "','" & BFis.BANFISDOVKOD & "','" & BFis.BANFISDOVTUR & "','" & Conv.DecimalToSting(BFis.BANFISDOVKUR) & "',
+            @BANFISHAZKOD,
+            '" & Conv.DateToSting(BFis.BANFISHAZTAR) & "',@BANFISHAZNOT,@BANFISKONTKOD,'" & Conv.DateToSting(BFis.BANFISKONTTAR) & "',
+            @BANFISKONTNOT,@BANFISONAYKOD,'" & Conv.DateToSting(BFis.BANFISONAYTAR) & "',@BANFISONAYNOT,
+            @BANFISMASMER,'" & BFis.BANFISTOPCARREFNO & "','" & BFis.BANFISTOPKASREFNO & "','" & BFis.BANFISSEVNO & "',
+            @BANFISISYKOD,@BANFISDOVKOD,@BANFISDOVTUR,'" & Conv.DecimalToSting(BFis.BANFISDOVKUR) & "',
             '" & Conv.DecimalToSting(BFis.BANFISKARTDOVTOP) & "','" & Conv.DateToSting(BFis.BANFISTRNTAR) & "','" & BFis.BANFISTRNREFNO & "','" & BFis.BANFISTRNTIPI & "')"
                         Command.ExecuteNonQuery()
+                        Command.Parameters.Clear()
 
                         InsertBankaHareket(BanFisKarHar)
                     End If
 
+                    Command.Parameters.Clear()
+                    Command.Parameters.AddWithValue("@BANFISHESKOD", If(BFis.BANFISHESKOD, ""))
+                    Command.Parameters.AddWithValue("@BANFISHESADI", If(BFis.BANFISHESADI, ""))
+                    Command.Parameters.AddWithValue("@BANFISHESKARSIKOD", If(BFis.BANFISHESKARSIKOD, ""))
+                    Command.Parameters.AddWithValue("@BANFISHESKARSIADI", If(BFis.BANFISHESKARSIADI, ""))
+                    Command.Parameters.AddWithValue("@BANFISOZKOD1", If(BFis.BANFISOZKOD1, ""))
+                    Command.Parameters.AddWithValue("@BANFISOZKOD2", If(BFis.BANFISOZKOD2, ""))
+                    Command.Parameters.AddWithValue("@BANFISOZKOD3", If(BFis.BANFISOZKOD3, ""))
+                    Command.Parameters.AddWithValue("@BANFISACIKLAMA1", If(BFis.BANFISACIKLAMA1, ""))
+                    Command.Parameters.AddWithValue("@BANFISACIKLAMA2", If(BFis.BANFISACIKLAMA2, ""))
+                    Command.Parameters.AddWithValue("@BANFISACIKLAMA3", If(BFis.BANFISACIKLAMA3, ""))
+                    Command.Parameters.AddWithValue("@BANFISEVRAKNO1", If(BanFisEvrakNo, ""))
+                    Command.Parameters.AddWithValue("@BANFISEVRAKNO2", If(BFis.BANFISEVRAKNO2, ""))
+                    Command.Parameters.AddWithValue("@BANFISEVRAKNO3", If(BFis.BANFISEVRAKNO3, ""))
+                    Command.Parameters.AddWithValue("@BANFISHAZKOD", If(BFis.BANFISHAZKOD, ""))
+                    Command.Parameters.AddWithValue("@BANFISHAZNOT", If(BFis.BANFISHAZNOT, ""))
+                    Command.Parameters.AddWithValue("@BANFISKONTKOD", If(BFis.BANFISKONTKOD, ""))
+                    Command.Parameters.AddWithValue("@BANFISKONTNOT", If(BFis.BANFISKONTNOT, ""))
+                    Command.Parameters.AddWithValue("@BANFISONAYKOD", If(BFis.BANFISONAYKOD, ""))
+                    Command.Parameters.AddWithValue("@BANFISONAYNOT", If(BFis.BANFISONAYNOT, ""))
+                    Command.Parameters.AddWithValue("@BANFISMASMER", If(BFis.BANFISMASMER, ""))
+                    Command.Parameters.AddWithValue("@BANFISISYKOD", If(BFis.BANFISISYKOD, ""))
+                    Command.Parameters.AddWithValue("@BANFISDOVKOD", If(BFis.BANFISDOVKOD, ""))
+                    Command.Parameters.AddWithValue("@BANFISDOVTUR", If(BFis.BANFISDOVTUR, ""))
                     Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAFIS(
             BANFISTAR,BANFISREFNO,BANFISTIPI,BANFISKAYONC,
             BANFISOZELFIS,BANFISKAYNAK,BANFISGCFLAG,BANFISKARREFNO,
@@ -535,21 +658,22 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
             VALUES(
             '" & Conv.DateToSting(BFis.BANFISTAR) & "','" & BanFisRefNo & "','" & BFis.BANFISTIPI & "','" & FisTipGen.BANGENFTKAYONC & "',
             '" & BANFISOZELFIS & "','" & BFis.BANFISKAYNAK & "','" & BFis.BANFISGCFLAG & "','" & KarBanFisRefNo & "',
-            '" & BanFisMuhRefNo & "','" & BFis.BANFISHESKOD & "','" & BFis.BANFISHESADI & "','" & BFis.BANFISHESKARSIKOD & "',
-            '" & BFis.BANFISHESKARSIADI & "','" & BFis.BANFISOZKOD1 & "','" & BFis.BANFISOZKOD2 & "','" & BFis.BANFISOZKOD3 & "',
-            '" & BFis.BANFISACIKLAMA1 & "','" & BFis.BANFISACIKLAMA2 & "','" & BFis.BANFISACIKLAMA3 & "','" & BanFisEvrakNo & "',
-            '" & BFis.BANFISEVRAKNO2 & "','" & BFis.BANFISEVRAKNO3 & "','" & Conv.DateToSting(BFis.BANFISDOVTAR) & "',
+            '" & BanFisMuhRefNo & "',@BANFISHESKOD,@BANFISHESADI,@BANFISHESKARSIKOD,
+            @BANFISHESKARSIADI,@BANFISOZKOD1,@BANFISOZKOD2,@BANFISOZKOD3,
+            @BANFISACIKLAMA1,@BANFISACIKLAMA2,@BANFISACIKLAMA3,@BANFISEVRAKNO1,
+            @BANFISEVRAKNO2,@BANFISEVRAKNO3,'" & Conv.DateToSting(BFis.BANFISDOVTAR) & "',
             '" & Conv.DecimalToSting(HarToplamBorc) & "',
             '" & Conv.DecimalToSting(HarToplamAlacak) & "',
             '" & Conv.DecimalToSting(HarToplamDovBorc) & "',
             '" & Conv.DecimalToSting(HarToplamDovAlacak) & "',
-            '" & BFis.BANFISHAZKOD & "',
-            '" & Conv.DateToSting(BFis.BANFISHAZTAR) & "','" & BFis.BANFISHAZNOT & "','" & BFis.BANFISKONTKOD & "','" & Conv.DateToSting(BFis.BANFISKONTTAR) & "',
-            '" & BFis.BANFISKONTNOT & "','" & BFis.BANFISONAYKOD & "','" & Conv.DateToSting(BFis.BANFISONAYTAR) & "','" & BFis.BANFISONAYNOT & "',
-            '" & BFis.BANFISMASMER & "','" & BFis.BANFISTOPCARREFNO & "','" & BFis.BANFISTOPKASREFNO & "','" & BFis.BANFISSEVNO & "',
-            '" & BFis.BANFISISYKOD & "','" & BFis.BANFISDOVKOD & "','" & BFis.BANFISDOVTUR & "','" & Conv.DecimalToSting(BFis.BANFISDOVKUR) & "',
+            @BANFISHAZKOD,
+            '" & Conv.DateToSting(BFis.BANFISHAZTAR) & "',@BANFISHAZNOT,@BANFISKONTKOD,'" & Conv.DateToSting(BFis.BANFISKONTTAR) & "',
+            @BANFISKONTNOT,@BANFISONAYKOD,'" & Conv.DateToSting(BFis.BANFISONAYTAR) & "',@BANFISONAYNOT,
+            @BANFISMASMER,'" & BFis.BANFISTOPCARREFNO & "','" & BFis.BANFISTOPKASREFNO & "','" & BFis.BANFISSEVNO & "',
+            @BANFISISYKOD,@BANFISDOVKOD,@BANFISDOVTUR,'" & Conv.DecimalToSting(BFis.BANFISDOVKUR) & "',
             '" & Conv.DecimalToSting(BFis.BANFISKARTDOVTOP) & "','" & Conv.DateToSting(BFis.BANFISTRNTAR) & "','" & BFis.BANFISTRNREFNO & "','" & BFis.BANFISTRNTIPI & "')"
                     Command.ExecuteNonQuery()
+                    Command.Parameters.Clear()
 
                     BFis.BANFISEVRAKNO1 = BanFisEvrakNo
 
@@ -699,6 +823,21 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
 
                     Dim BanHesKod As String = DrTable(0)("BANHESKOD").ToString
                     Dim BanHesAdi As String = DrTable(0)("BANHESADI").ToString
+                    Command.Parameters.Clear()
+                    Command.Parameters.AddWithValue("@BanHesKod", If(BanHesKod, ""))
+                    Command.Parameters.AddWithValue("@BanHesAdi", If(BanHesAdi, ""))
+                    Command.Parameters.AddWithValue("@EtaEvrakNo", If(EtaEvrakNo, ""))
+                    Command.Parameters.AddWithValue("@FATFISEVRAKNO1", If(Fatura.FATFISEVRAKNO1, ""))
+                    Command.Parameters.AddWithValue("@FATFISEVRAKNO3", If(Fatura.FATFISEVRAKNO3, ""))
+                    Command.Parameters.AddWithValue("@FATFISHAZNOT", If(Fatura.FATFISHAZNOT, ""))
+                    Command.Parameters.AddWithValue("@FATFISKONTKOD", If(Fatura.FATFISKONTKOD, ""))
+                    Command.Parameters.AddWithValue("@FATFISKONTNOT", If(Fatura.FATFISKONTNOT, ""))
+                    Command.Parameters.AddWithValue("@FATFISONAYKOD", If(Fatura.FATFISONAYKOD, ""))
+                    Command.Parameters.AddWithValue("@FATFISONAYNOT", If(Fatura.FATFISONAYNOT, ""))
+                    Command.Parameters.AddWithValue("@FATFISMASMER", If(Fatura.FATFISMASMER, ""))
+                    Command.Parameters.AddWithValue("@FATFISISYKOD", If(Fatura.FATFISISYKOD, ""))
+                    Command.Parameters.AddWithValue("@FATFISDOVKOD", If(Fatura.FATFISDOVKOD, ""))
+                    Command.Parameters.AddWithValue("@FATFISDOVTUR", If(Fatura.FATFISDOVTUR, ""))
                     Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAFIS(
 BANFISTAR,BANFISREFNO,BANFISTIPI,BANFISKAYONC,
 BANFISOZELFIS,BANFISKAYNAK,BANFISGCFLAG,
@@ -716,18 +855,19 @@ BANFISTRNTAR,BANFISTRNREFNO,BANFISTRNTIPI)
 VALUES(
 '" & con.DateToSting(Fatura.FATFISTAR) & "','" & EtaRefNo & "','" & FPFFT.FATFTBANFTNO & "','" & Fatura.FATFISKAYONC & "',
 '" & Fatura.FATFISOZELFIS & "','" & 3 & "','" & If(Fatura.FATFISGCFLAG = 1, "2", "1") & "',
-'" & Fatura.FATFISMUHREFNO & "','" & BanHesKod & "','" & BanHesAdi & "','" & EtaEvrakNo & "',
-'" & Fatura.FATFISEVRAKNO1 & "','" & Fatura.FATFISEVRAKNO3 & "','" & con.DateToSting(Fatura.FATFISDOVTAR) & "',
+'" & Fatura.FATFISMUHREFNO & "',@BanHesKod,@BanHesAdi,@EtaEvrakNo,
+@FATFISEVRAKNO1,@FATFISEVRAKNO3,'" & con.DateToSting(Fatura.FATFISDOVTAR) & "',
 '" & If(Fatura.FATFISGCFLAG = 2, con.DecimalToSting(Fatura.FATFISGENTOPLAM), "0") & "',
 '" & If(Fatura.FATFISGCFLAG = 1, con.DecimalToSting(Fatura.FATFISGENTOPLAM), "0") & "',
 '" & If(Fatura.FATFISGCFLAG = 2, con.DecimalToSting(Fatura.FATFISGENDOVTOP), "0") & "',
 '" & If(Fatura.FATFISGCFLAG = 1, con.DecimalToSting(Fatura.FATFISGENDOVTOP), "0") & "',
-'" & con.DateToSting(Fatura.FATFISHAZTAR) & "','" & Fatura.FATFISHAZNOT & "','" & Fatura.FATFISKONTKOD & "','" & con.DateToSting(Fatura.FATFISKONTTAR) & "',
-'" & Fatura.FATFISKONTNOT & "','" & Fatura.FATFISONAYKOD & "','" & con.DateToSting(Fatura.FATFISONAYTAR) & "','" & Fatura.FATFISONAYNOT & "',
-'" & Fatura.FATFISMASMER & "','" & Fatura.FATFISSEVNO & "',
-'" & Fatura.FATFISISYKOD & "','" & Fatura.FATFISDOVKOD & "','" & Fatura.FATFISDOVTUR & "','" & con.DecimalToSting(Fatura.FATFISDOVKUR) & "',
+'" & con.DateToSting(Fatura.FATFISHAZTAR) & "',@FATFISHAZNOT,@FATFISKONTKOD,'" & con.DateToSting(Fatura.FATFISKONTTAR) & "',
+@FATFISKONTNOT,@FATFISONAYKOD,'" & con.DateToSting(Fatura.FATFISONAYTAR) & "',@FATFISONAYNOT,
+@FATFISMASMER,'" & Fatura.FATFISSEVNO & "',
+@FATFISISYKOD,@FATFISDOVKOD,@FATFISDOVTUR,'" & con.DecimalToSting(Fatura.FATFISDOVKUR) & "',
 '" & con.DateToSting(Fatura.FATFISTRNTAR) & "','" & Fatura.FATFISTRNREFNO & "','" & Fatura.FATFISTRNTIPI & "')"
                     Command.ExecuteNonQuery()
+                    Command.Parameters.Clear()
 
                     Dim FaturaHaraketNo As Integer = 0
 
@@ -749,6 +889,16 @@ VALUES(
 
                         Dim _BANHARBASLİK As String = DrTable(i)("FFTBASLIK").ToString
 
+                        Command.Parameters.Clear()
+                        Command.Parameters.AddWithValue("@BanHesKod", If(BanHesKod, ""))
+                        Command.Parameters.AddWithValue("@BanHesAdi", If(BanHesAdi, ""))
+                        Command.Parameters.AddWithValue("@BANHARBASLIK", If(_BANHARBASLİK, ""))
+                        Command.Parameters.AddWithValue("@FATFISCARKOD", If(Fatura.FATFISCARKOD, ""))
+                        Command.Parameters.AddWithValue("@FATFISCARUNVAN", If(Fatura.FATFISCARUNVAN, ""))
+                        Command.Parameters.AddWithValue("@FFTEVRAKNO1", If(FFTEVRAKNO1, ""))
+                        Command.Parameters.AddWithValue("@FFTACIKLAMA", If(FFTACIKLAMA, ""))
+                        Command.Parameters.AddWithValue("@FFTDOVKOD", If(FFTDOVKOD, ""))
+                        Command.Parameters.AddWithValue("@FFTDOVTUR", If(FFTDOVTUR, ""))
                         Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAHAR(
 BANHARTAR,BANHARREFNO,BANHARTIPI,BANHARKAYONC,
 BANHAROZELFIS,BANHARKAYNAK,BANHARGCFLAG,
@@ -761,13 +911,14 @@ BANHARVADETAR)
 VALUES(
 '" & con.DateToSting(Fatura.FATFISTAR) & "','" & EtaRefNo & "','" & FPFFT.FATFTBANFTNO & "','" & Fatura.FATFISKAYONC & "',
 '" & Fatura.FATFISOZELFIS & "','" & 3 & "','" & If(Fatura.FATFISGCFLAG = 1, "2", "1") & "',
-'" & Fatura.FATFISMUHREFNO & "','" & BanHesKod & "','" & BanHesAdi & "',
-'" & FaturaHaraketNo & "','" & FFTTAMSAYI2 & "','" & _BANHARBASLİK & "',
-'" & FFTTAMSAYI2 & "','" & Fatura.FATFISCARKOD & "','" & Fatura.FATFISCARUNVAN & "','" & Fatura.FATFISMUHREFNO & "',
-'" & FFTEVRAKNO1 & "','" & FFTACIKLAMA & "','" & con.DecimalToSting(FFTTUTAR) & "',
-'" & FFTDOVKOD & "','" & FFTDOVTUR & "','" & con.DecimalToSting(FFTDOVTUTAR) & "','" & con.DateToSting(Fatura.FATFISTAR) & "',
+'" & Fatura.FATFISMUHREFNO & "',@BanHesKod,@BanHesAdi,
+'" & FaturaHaraketNo & "','" & FFTTAMSAYI2 & "',@BANHARBASLIK,
+'" & FFTTAMSAYI2 & "',@FATFISCARKOD,@FATFISCARUNVAN,'" & Fatura.FATFISMUHREFNO & "',
+@FFTEVRAKNO1,@FFTACIKLAMA,'" & con.DecimalToSting(FFTTUTAR) & "',
+@FFTDOVKOD,@FFTDOVTUR,'" & con.DecimalToSting(FFTDOVTUTAR) & "','" & con.DateToSting(Fatura.FATFISTAR) & "',
 '" & con.DateToSting(FFTVADETAR) & "')"
                         Command.ExecuteNonQuery()
+                        Command.Parameters.Clear()
                     Next
                     Dim M As New Mizan(Command)
                     For Each Kod As String In DrTable.AsEnumerable().Select(Function(r) r("BANHESKOD").ToString).Distinct()
