@@ -60,6 +60,8 @@ Public Class ManageKasaTests
         ' Type, order and direction come from the type; the source defaults to the cash module; totals from the lines.
         Assert.Equal({"1 1 3 38 1 1 K1 K0005 MM 110 40"}, Satirlar("SELECT KASFISREFNO, KASFISTIPI, KASFISKAYONC, KASFISKAYNAK, KASFISGCFLAG, KASFISMUHREFNO, KASFISKASKOD, KASFISEVRAKNO1, KASFISMASMER, KASFISBORCTOP, KASFISALACAKTOP FROM KASAFIS"))
         Assert.Equal({"1 1 K1 1 100 K0005 MM", "1 2 K2 2 40 K0005 MM", "1 3 K1 1 10 K0005 MM"}, Satirlar("SELECT KASHARREFNO, KASHARSIRANO, KASHARKASKOD, KASHARGCFLAG, KASHARTUTAR, KASHAREVRAKNO, KASHARMASMER FROM KASAHAR ORDER BY KASHARSIRANO"))
+        ' The lines carry the new ledger voucher's number, as the header does.
+        Assert.Equal({"1", "1", "1"}, Satirlar("SELECT KASHARMUHREFNO FROM KASAHAR"))
         ' Each line with a counter account gives two ledger lines: the card's account in the line's direction, the counter account opposite.
         Assert.Equal({"1 M0001 7 38 140 140"}, Satirlar("SELECT MUHFISREFNO, MUHFISNO, MUHFISCINSI, MUHFISKAYNAK, MUHFISBORCTOP, MUHFISALACAKTOP FROM MUHFIS"))
         Assert.Equal({"1 100 01 1 100", "1 320 01 2 100", "2 100 02 2 40", "2 320 01 1 40"}, Satirlar("SELECT MUHHARSIRANO, MUHHARMUHKOD, MUHHARBATIPI, MUHHARTUTAR FROM MUHHAR ORDER BY MUHHARSIRANO, MUHHARMUHKOD"))

@@ -442,10 +442,11 @@ Namespace Data.Eta.Manage
                     Command.ExecuteNonQuery()
                     Command.Parameters.Clear()
 
-                    ' The number must be set on fs before the lines are inserted, because every
-                    ' line takes its voucher number from fs.
+                    ' The numbers must be set on fs before the lines are inserted, because every
+                    ' line takes its voucher and ledger numbers from fs.
                     fs.KASFISREFNO = KasaRefNo
                     fs.KASFISKARREFNO = KasaKarRefNo
+                    fs.KASFISMUHREFNO = MuhRefNo
                     InsertKasaHareket(fs)
 
                     ' The paired voucher mirrors this one under KasaKarRefNo, as InsertBankaFis
