@@ -132,6 +132,17 @@ Public Class ManageBankaTests
     End Sub
 
     <Fact>
+    Public Sub InsertBankaFis_EvrakNosuzFisSeridenNumaraAlir()
+        Hazirla()
+        ' A voucher given no document number at all takes the next of its series, as a blank one does.
+        Dim f = Fis(1, 2, Har(1, 0, "", 2, 500))
+        f.BANFISEVRAKNO1 = Nothing
+        Cevapla(MesajKutusu(DialogResult.OK))
+        Assert.Equal({"1 2 B0001 0 0"}, Kaydet(f))
+        Assert.Equal({"B0001", "B0001"}, Satirlar("SELECT BANFISEVRAKNO1 FROM BANKAFIS"))
+    End Sub
+
+    <Fact>
     Public Sub InsertBankaFis_MuhasebeFisi()
         Hazirla()
         ' Bank type 5 posts to ledger type 7; account H1 is on ledger account 102 01.

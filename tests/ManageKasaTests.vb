@@ -85,6 +85,17 @@ Public Class ManageKasaTests
     End Sub
 
     <Fact>
+    Public Sub InsertKasaFis_EvrakNosuzFisSeridenNumaraAlir()
+        Hazirla()
+        ' A voucher given no document number at all takes the next of its series, as a blank one does.
+        Dim f = Fis(1, Satir("", 1, 5))
+        f.KASFISEVRAKNO1 = Nothing
+        Cevapla(MesajKutusu(DialogResult.OK))
+        Assert.Equal("K0005", Kaydet(f).Single().EvrakNo)
+        Assert.Equal({"K0005"}, Satirlar("SELECT KASFISEVRAKNO1 FROM KASAFIS"))
+    End Sub
+
+    <Fact>
     Public Sub InsertKasaFis_KarsiNumaraKaynakVeHatalar()
         Hazirla()
         ' A type with pairing reserves the next number too and gives blank line counter codes the header's.

@@ -381,7 +381,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                     Dim BANFISKARTBANKA As Integer = FisTipGen.BANGENFTKARSI
                     Dim BANFISOZELFIS As Integer = FisTipGen.BANGENFTOZELFIS
 
-                    Dim BanFisEvrakNo As String = BFis.BANFISEVRAKNO1.Trim
+                    Dim BanFisEvrakNo As String = If(BFis.BANFISEVRAKNO1, "").Trim
                     Dim FisDUZELTME As Boolean = False
 
                     If BanFisRefNo = 0 Then 'Kayıt

@@ -128,7 +128,7 @@ Namespace Data.Eta.Manage
                         Guncelleme As Boolean = False,
                         KarsiHarekeEtsin As Integer = ParamKasaGen.KASGENFTKARSI,
                         HerEvrakTekFis As Integer = ParamKasaGen.KASGENFTOZELFIS,
-                        EvrakNo1 As String = fs.KASFISEVRAKNO1.Trim,
+                        EvrakNo1 As String = If(fs.KASFISEVRAKNO1, "").Trim,
                         EvrakTar As String = Con.DateToSting(fs.KASFISTAR),
                         KasaCariEkle As Integer = ParamKasaGen.KASGENFTCAR,
                         KasaMuhEkle As Integer = ParamKasaGen.KASGENFTMUH,
