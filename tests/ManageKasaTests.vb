@@ -119,9 +119,10 @@ Public Class ManageKasaTests
         Assert.Equal("0 0 0", Bakiye("K2"))
         Assert.Equal("0 20 -20", Bakiye("K3"))
 
-        ' A card without a ledger account stops the save silently: Nothing, nothing written.
+        ' A card without a ledger account stops the save silently: Nothing, nothing written, the lock released.
         Assert.Null(Kaydet(Fis(1, Satir("K3", 1, 5, "320 01"))))
         Assert.Equal(3, db.Oku("SELECT * FROM KASAFIS").Rows.Count)
+        Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=38").Rows.Count)
 
         ' A failure (here an unreachable master database) is shown, not thrown, and gives Nothing.
         Islemler.ApplicationServerPath = GeciciKlasor()

@@ -270,8 +270,9 @@ Namespace Data.Eta.Manage
                                         OncekiMuhKod = Har.KASHARKASMUHKOD
                                         Command.Parameters.Clear()
 
-                                        ' Exit Function here returns Nothing to the caller.
-                                        If Not ControlsManage.Muhasebe(Har.KASHARKASMUHKOD) Then Exit Function
+                                        ' Exit Function here returns Nothing to the caller, with the
+                                        ' module lock released.
+                                        If Not ControlsManage.Muhasebe(Har.KASHARKASMUHKOD) Then Genel.SetLockTable(Moduller.Kasa, Command) : Exit Function
                                     End If
                                     If Har.KASHARKASMUHKOD = "" Then Har.KASHARKASMUHKOD = OncekiMuhKod
 
