@@ -357,6 +357,35 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The text values of a bank voucher header, for both the header and its transfer mirror.
+        ''' </summary>
+        Private Sub SetBanFisParameters(BFis As BANKAFIS, BanFisEvrakNo As String)
+            Command.Parameters.Clear()
+            Command.Parameters.AddWithValue("@BANFISHESKOD", If(BFis.BANFISHESKOD, ""))
+            Command.Parameters.AddWithValue("@BANFISHESADI", If(BFis.BANFISHESADI, ""))
+            Command.Parameters.AddWithValue("@BANFISHESKARSIKOD", If(BFis.BANFISHESKARSIKOD, ""))
+            Command.Parameters.AddWithValue("@BANFISHESKARSIADI", If(BFis.BANFISHESKARSIADI, ""))
+            Command.Parameters.AddWithValue("@BANFISOZKOD1", If(BFis.BANFISOZKOD1, ""))
+            Command.Parameters.AddWithValue("@BANFISOZKOD2", If(BFis.BANFISOZKOD2, ""))
+            Command.Parameters.AddWithValue("@BANFISOZKOD3", If(BFis.BANFISOZKOD3, ""))
+            Command.Parameters.AddWithValue("@BANFISACIKLAMA1", If(BFis.BANFISACIKLAMA1, ""))
+            Command.Parameters.AddWithValue("@BANFISACIKLAMA2", If(BFis.BANFISACIKLAMA2, ""))
+            Command.Parameters.AddWithValue("@BANFISACIKLAMA3", If(BFis.BANFISACIKLAMA3, ""))
+            Command.Parameters.AddWithValue("@BANFISEVRAKNO1", If(BanFisEvrakNo, ""))
+            Command.Parameters.AddWithValue("@BANFISEVRAKNO2", If(BFis.BANFISEVRAKNO2, ""))
+            Command.Parameters.AddWithValue("@BANFISEVRAKNO3", If(BFis.BANFISEVRAKNO3, ""))
+            Command.Parameters.AddWithValue("@BANFISHAZKOD", If(BFis.BANFISHAZKOD, ""))
+            Command.Parameters.AddWithValue("@BANFISHAZNOT", If(BFis.BANFISHAZNOT, ""))
+            Command.Parameters.AddWithValue("@BANFISKONTKOD", If(BFis.BANFISKONTKOD, ""))
+            Command.Parameters.AddWithValue("@BANFISKONTNOT", If(BFis.BANFISKONTNOT, ""))
+            Command.Parameters.AddWithValue("@BANFISONAYKOD", If(BFis.BANFISONAYKOD, ""))
+            Command.Parameters.AddWithValue("@BANFISONAYNOT", If(BFis.BANFISONAYNOT, ""))
+            Command.Parameters.AddWithValue("@BANFISMASMER", If(BFis.BANFISMASMER, ""))
+            Command.Parameters.AddWithValue("@BANFISISYKOD", If(BFis.BANFISISYKOD, ""))
+            Command.Parameters.AddWithValue("@BANFISDOVKOD", If(BFis.BANFISDOVKOD, ""))
+            Command.Parameters.AddWithValue("@BANFISDOVTUR", If(BFis.BANFISDOVTUR, ""))
+        End Sub
         Public Function InsertBankaFis(Optional BankaFis As List(Of BANKAFIS) = Nothing) As List(Of IResult)
             Dim IResultList As New List(Of IResult)
             Genel.GetLockTable(Moduller.Banka, Command)
@@ -549,30 +578,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                                 BanFisKarHar.Add(BHar)
                             End If
                         Next
-                        Command.Parameters.Clear()
-                        Command.Parameters.AddWithValue("@BANFISHESKARSIKOD", If(BFis.BANFISHESKARSIKOD, ""))
-                        Command.Parameters.AddWithValue("@BANFISHESKARSIADI", If(BFis.BANFISHESKARSIADI, ""))
-                        Command.Parameters.AddWithValue("@BANFISHESKOD", If(BFis.BANFISHESKOD, ""))
-                        Command.Parameters.AddWithValue("@BANFISHESADI", If(BFis.BANFISHESADI, ""))
-                        Command.Parameters.AddWithValue("@BANFISOZKOD1", If(BFis.BANFISOZKOD1, ""))
-                        Command.Parameters.AddWithValue("@BANFISOZKOD2", If(BFis.BANFISOZKOD2, ""))
-                        Command.Parameters.AddWithValue("@BANFISOZKOD3", If(BFis.BANFISOZKOD3, ""))
-                        Command.Parameters.AddWithValue("@BANFISACIKLAMA1", If(BFis.BANFISACIKLAMA1, ""))
-                        Command.Parameters.AddWithValue("@BANFISACIKLAMA2", If(BFis.BANFISACIKLAMA2, ""))
-                        Command.Parameters.AddWithValue("@BANFISACIKLAMA3", If(BFis.BANFISACIKLAMA3, ""))
-                        Command.Parameters.AddWithValue("@BANFISEVRAKNO1", If(BanFisEvrakNo, ""))
-                        Command.Parameters.AddWithValue("@BANFISEVRAKNO2", If(BFis.BANFISEVRAKNO2, ""))
-                        Command.Parameters.AddWithValue("@BANFISEVRAKNO3", If(BFis.BANFISEVRAKNO3, ""))
-                        Command.Parameters.AddWithValue("@BANFISHAZKOD", If(BFis.BANFISHAZKOD, ""))
-                        Command.Parameters.AddWithValue("@BANFISHAZNOT", If(BFis.BANFISHAZNOT, ""))
-                        Command.Parameters.AddWithValue("@BANFISKONTKOD", If(BFis.BANFISKONTKOD, ""))
-                        Command.Parameters.AddWithValue("@BANFISKONTNOT", If(BFis.BANFISKONTNOT, ""))
-                        Command.Parameters.AddWithValue("@BANFISONAYKOD", If(BFis.BANFISONAYKOD, ""))
-                        Command.Parameters.AddWithValue("@BANFISONAYNOT", If(BFis.BANFISONAYNOT, ""))
-                        Command.Parameters.AddWithValue("@BANFISMASMER", If(BFis.BANFISMASMER, ""))
-                        Command.Parameters.AddWithValue("@BANFISISYKOD", If(BFis.BANFISISYKOD, ""))
-                        Command.Parameters.AddWithValue("@BANFISDOVKOD", If(BFis.BANFISDOVKOD, ""))
-                        Command.Parameters.AddWithValue("@BANFISDOVTUR", If(BFis.BANFISDOVTUR, ""))
+                        SetBanFisParameters(BFis, BanFisEvrakNo)
                         Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAFIS(
             BANFISTAR,BANFISREFNO,BANFISTIPI,BANFISKAYONC,
             BANFISOZELFIS,BANFISKAYNAK,BANFISGCFLAG,BANFISKARREFNO,
@@ -618,30 +624,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                         InsertBankaHareket(BanFisKarHar)
                     End If
 
-                    Command.Parameters.Clear()
-                    Command.Parameters.AddWithValue("@BANFISHESKOD", If(BFis.BANFISHESKOD, ""))
-                    Command.Parameters.AddWithValue("@BANFISHESADI", If(BFis.BANFISHESADI, ""))
-                    Command.Parameters.AddWithValue("@BANFISHESKARSIKOD", If(BFis.BANFISHESKARSIKOD, ""))
-                    Command.Parameters.AddWithValue("@BANFISHESKARSIADI", If(BFis.BANFISHESKARSIADI, ""))
-                    Command.Parameters.AddWithValue("@BANFISOZKOD1", If(BFis.BANFISOZKOD1, ""))
-                    Command.Parameters.AddWithValue("@BANFISOZKOD2", If(BFis.BANFISOZKOD2, ""))
-                    Command.Parameters.AddWithValue("@BANFISOZKOD3", If(BFis.BANFISOZKOD3, ""))
-                    Command.Parameters.AddWithValue("@BANFISACIKLAMA1", If(BFis.BANFISACIKLAMA1, ""))
-                    Command.Parameters.AddWithValue("@BANFISACIKLAMA2", If(BFis.BANFISACIKLAMA2, ""))
-                    Command.Parameters.AddWithValue("@BANFISACIKLAMA3", If(BFis.BANFISACIKLAMA3, ""))
-                    Command.Parameters.AddWithValue("@BANFISEVRAKNO1", If(BanFisEvrakNo, ""))
-                    Command.Parameters.AddWithValue("@BANFISEVRAKNO2", If(BFis.BANFISEVRAKNO2, ""))
-                    Command.Parameters.AddWithValue("@BANFISEVRAKNO3", If(BFis.BANFISEVRAKNO3, ""))
-                    Command.Parameters.AddWithValue("@BANFISHAZKOD", If(BFis.BANFISHAZKOD, ""))
-                    Command.Parameters.AddWithValue("@BANFISHAZNOT", If(BFis.BANFISHAZNOT, ""))
-                    Command.Parameters.AddWithValue("@BANFISKONTKOD", If(BFis.BANFISKONTKOD, ""))
-                    Command.Parameters.AddWithValue("@BANFISKONTNOT", If(BFis.BANFISKONTNOT, ""))
-                    Command.Parameters.AddWithValue("@BANFISONAYKOD", If(BFis.BANFISONAYKOD, ""))
-                    Command.Parameters.AddWithValue("@BANFISONAYNOT", If(BFis.BANFISONAYNOT, ""))
-                    Command.Parameters.AddWithValue("@BANFISMASMER", If(BFis.BANFISMASMER, ""))
-                    Command.Parameters.AddWithValue("@BANFISISYKOD", If(BFis.BANFISISYKOD, ""))
-                    Command.Parameters.AddWithValue("@BANFISDOVKOD", If(BFis.BANFISDOVKOD, ""))
-                    Command.Parameters.AddWithValue("@BANFISDOVTUR", If(BFis.BANFISDOVTUR, ""))
+                    SetBanFisParameters(BFis, BanFisEvrakNo)
                     Command.CommandText = "INSERT INTO " & Islemler.SirketName & "..BANKAFIS(
             BANFISTAR,BANFISREFNO,BANFISTIPI,BANFISKAYONC,
             BANFISOZELFIS,BANFISKAYNAK,BANFISGCFLAG,BANFISKARREFNO,
