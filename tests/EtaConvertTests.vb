@@ -71,6 +71,8 @@ Public Class EtaConvertTests
         db.Ekle("IRSHAR", har, 3, #3/1/2024#, 1, "D2", 1, 1, "S1", 2, 50)
         db.Ekle("IRSHAR", har, 3, #3/1/2024#, 1, "D2", 3, 3, "ACK", 0, 0)
         Dim c As New EtaConvert.Irsaliye(db.Command, db.Sirket, 3, hedef, 0, 14, Moduller.Irsaliye)
+        ' Another converter made before this one is used leaves its companies and numbers alone.
+        Dim baska As New EtaConvert.Fatura(db.Command, db.Sirket, 99, db.Sirket, 5, 1, Moduller.Fatura)
         c.StokHareket()
         Assert.Equal(1, c.StokFis())
         Assert.Equal({"1 1 14 1 6 S1 2 50 D2", "1 2 14 1 6 S2 4 40 D2"},

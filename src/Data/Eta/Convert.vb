@@ -1,18 +1,16 @@
 Namespace Data.Eta
 Public Class Convert
     ''' <summary>
-    ''' These properties are Shared, so every constructor below overwrites the values all nested
-    ''' converters read. The last converter constructed decides the companies and numbers used by
-    ''' every other instance. Kasa and Banka keep their own HedefRefNo and HedefFisTipi fields but
-    ''' still write the shared company and source number.
+    ''' Each converter below inherits these, so it keeps its own companies and numbers however many
+    ''' converters are in use. Kasa and Banka keep their own HedefRefNo and HedefFisTipi fields.
     ''' </summary>
-    Public Shared Property Kmt As SqlClient.SqlCommand
-    Public Shared Property KaynakSirket As String
-    Public Shared Property KaynakRefNo As Integer
-    Public Shared Property HedefSirket As String
-    Public Shared Property HedefRefNo As Integer
-    Public Shared Property HedefFisTipi As Integer
-    Public Shared Property Kaynak As Obredex.Enums.Moduller
+    Public Property Kmt As SqlClient.SqlCommand
+    Public Property KaynakSirket As String
+    Public Property KaynakRefNo As Integer
+    Public Property HedefSirket As String
+    Public Property HedefRefNo As Integer
+    Public Property HedefFisTipi As Integer
+    Public Property Kaynak As Obredex.Enums.Moduller
 
     ''' <summary>
     ''' This converts an invoice into stock and account entries in the target company. The calls are
@@ -20,6 +18,7 @@ Public Class Convert
     ''' HedefRefNo.
     ''' </summary>
     Public Class Fatura
+        Inherits Convert
         Public Sub New(_Kmt As SqlClient.SqlCommand, _KaynakSirket As String, _KaynakRefNo As Integer, _HedefSirket As String, _HedefRefNo As Integer, _HedefFisTipi As Integer, _Kaynak As Obredex.Enums.Moduller)
             Kmt = _Kmt
             KaynakSirket = _KaynakSirket
@@ -276,6 +275,7 @@ Public Class Convert
     ''' as Fatura.
     ''' </summary>
     Public Class Irsaliye
+        Inherits Convert
 
         Public Sub New(_Kmt As SqlClient.SqlCommand, _KaynakSirket As String, _KaynakRefNo As Integer, _HedefSirket As String, _HedefRefNo As Integer, _HedefFisTipi As Integer, _Kaynak As Obredex.Enums.Moduller)
             Kmt = _Kmt
@@ -366,15 +366,16 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
 
     ''' <summary>
     ''' This converts a cash voucher into an account voucher with its lines. The number and type are
-    ''' kept in private fields, but the company names and source number are the shared ones.
+    ''' kept in private fields, and the company names and source number in the inherited ones.
     ''' </summary>
     Public Class Kasa
+        Inherits Convert
 
         ''' <summary>
-        ''' These private fields hide the shared HedefFisTipi and HedefRefNo inside this class.
+        ''' These private fields hide the inherited HedefFisTipi and HedefRefNo inside this class.
         ''' </summary>
-        Private HedefFisTipi As Integer = 0
-        Private HedefRefNo As Integer = 0
+        Private Shadows HedefFisTipi As Integer = 0
+        Private Shadows HedefRefNo As Integer = 0
         Private Komut As SqlClient.SqlCommand
         Private CarKod As String = ""
         Private CarUnvan As String = ""
@@ -517,8 +518,9 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
     ''' only bank lines whose counterparty type is 1 take part.
     ''' </summary>
     Public Class Banka
-        Private HedefFisTipi As Integer = 0
-        Private HedefRefNo As Integer = 0
+        Inherits Convert
+        Private Shadows HedefFisTipi As Integer = 0
+        Private Shadows HedefRefNo As Integer = 0
         Private Komut As SqlClient.SqlCommand
         Private CarKod As String = ""
         Private CarUnvan As String = ""
@@ -646,9 +648,10 @@ IRSFISTRNREFNO,IRSFISTRNTIPI,IRSFISDISTIP,IRSFISDISKOD,0 MUHREF FROM " & KaynakS
     End Class
 
     Public Class Siparis
+        Inherits Convert
 
-        Private HedefFisTipi As Integer = 0
-        Private HedefRefNo As Integer = 0
+        Private Shadows HedefFisTipi As Integer = 0
+        Private Shadows HedefRefNo As Integer = 0
         Private Komut As SqlClient.SqlCommand
         Private CarKod As String = ""
         Private CarUnvan As String = ""
