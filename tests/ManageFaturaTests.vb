@@ -102,6 +102,8 @@ Public Class ManageFaturaTests
         Assert.Equal({"1:1", "2:1", "2:2", "3:1", "3:2", "4:1"}, Satirlar("SELECT SIRLOGMODUL, SIRLOGKYTREFNO FROM SIRKETLOG ORDER BY 1, 2"))
 
         ' Saving the first invoice again replaces its header, lines, totals and linked vouchers, the cash voucher too.
+        ' The type no longer links cash or bank, so their old numbers go with the deleted vouchers.
+        db.Yaz("UPDATE " & db.Master & "..FATGENFISTIP SET FATGENFTKAS=0, FATGENFTBAN=0")
         f1.FATHAREKET.Remove(b)
         a.FATHARMIKTAR = 7
         Assert.Equal({"1:F0041:3:3:1:0:0"}, Kaydet(f1))
@@ -111,10 +113,11 @@ Public Class ManageFaturaTests
         Assert.Equal("2:2:41:1:1:2:2:1:2:0:0:0:0", Sayilar())
         ' The invoice keeps its document number; the rewritten ledger voucher takes a new one.
         Assert.Equal({"2:7", "3:42", "4:7", "38:2", "39:2"}, Satirlar("SELECT EVRNOMODUL, EVRNO FROM EVRAKNO ORDER BY 1"))
-        ' Saved again under a type that makes no stock voucher: the old one is deleted, and its number with it.
+        ' Saved again under a type that makes no stock, account or ledger voucher: the old ones are deleted, and their numbers with them.
         db.Yaz("UPDATE FATFISTIP SET FATFTSTKFTNO=0")
-        Assert.Equal("0", Kaydet(f1).Single().Split(":"c)(2))
-        Assert.Equal("0:0", Satirlar("SELECT FATFISSTKREFNO, (SELECT COUNT(*) FROM STKFIS) FROM FATFIS WHERE FATFISREFNO=1").Single())
+        db.Yaz("UPDATE " & db.Master & "..FATGENFISTIP SET FATGENFTCAR=0, FATGENFTMUH=0")
+        Assert.Equal("1:F0041:0:0:0:0:0", Kaydet(f1).Single())
+        Assert.Equal("0:0:0:0:0", Satirlar("SELECT FATFISSTKREFNO, FATFISCARREFNO, FATFISMUHREFNO, (SELECT COUNT(*) FROM STKFIS), (SELECT COUNT(*) FROM MUHFIS) FROM FATFIS WHERE FATFISREFNO=1").Single())
     End Sub
 
     <Fact>
@@ -160,14 +163,14 @@ Public Class ManageFaturaTests
         m.DeleteFatFis(2)
         Assert.Equal("1:0:0:0:0:2:1:0:0:0:0:0:0", Sayilar())
 
-        ' A line whose ledger account is unknown stops the save: Nothing comes back and only the line is written.
+        ' A line whose ledger account is unknown stops the save: Nothing comes back, and the lines written before the check are removed.
         Assert.Null(m.CreateFatura(db.Sirket, New List(Of FATFIS) From {Fis(New FATHAR With {.FATHARSTKKOD = "A", .FATHARTUTAR = 5, .FATHARMUHKOD = "999"})}))
         Assert.Equal({"1"}, Satirlar("SELECT FATFISREFNO FROM FATFIS"))
-        Assert.Equal({"2:A"}, Satirlar("SELECT FATHARREFNO, FATHARSTKKOD FROM FATHAR"))
+        Assert.Empty(Satirlar("SELECT FATHARREFNO, FATHARSTKKOD FROM FATHAR"))
         ' An invoice without a type stops before anything is written.
         f.FATFISTIPI = 0
         Assert.StartsWith("Fatura Fiş Tipi Belirtiniz ...", Assert.Throws(Of Exception)(Function() Kaydet(f)).Message)
-        Assert.Equal("1:1:0:0:0:2:1:0:0:0:0:0:0", Sayilar())
+        Assert.Equal("1:0:0:0:0:2:1:0:0:0:0:0:0", Sayilar())
     End Sub
 
 End Class

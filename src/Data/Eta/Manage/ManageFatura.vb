@@ -264,7 +264,8 @@ Public Class ManageFatura
                     DeleteFatFis(RefNo)
                 End If
                 ' These start from the header values, which are the replaced version's numbers or
-                ' the caller's. Each creation step below overwrites its own number.
+                ' the caller's. Each creation step below overwrites its own number. The account,
+                ' ledger, cash and bank numbers are set to 0 when the invoice type makes no such link.
                 Dim StokRefNo As Integer = fat.FATFISSTKREFNO
                 Dim CarRefNo As Integer = fat.FATFISCARREFNO
                 Dim MuhRefNo As Integer = fat.FATFISMUHREFNO
@@ -371,14 +372,14 @@ Public Class ManageFatura
                                 End If
                                 ' A line with a customer code and no account code is accepted as
                                 ' it is. Otherwise the account code must pass Columns.Muhasebe. A
-                                ' failed check leaves through Exit Try, so the function returns
-                                ' Nothing, and lines already inserted by CreateHareket stay in the
-                                ' table.
+                                ' failed check removes the lines already inserted by CreateHareket
+                                ' and leaves through Exit Try, so the function returns Nothing.
                                 If dr.FATHARCARKOD <> "" And dr.FATHARMUHKOD = "" Then
                                     CarKod = dr.FATHARCARKOD
                                 Else
                                     If Columns.Muhasebe(dr.FATHARMUHKOD) Then
                                     Else
+                                        DeleteFatHar(RefNo)
                                         Exit Try
                                     End If
                                 End If
@@ -476,6 +477,8 @@ Public Class ManageFatura
                     Else
                         MuhRefNo = 0
                     End If
+                Else
+                    MuhRefNo = 0
                 End If
                 ' The stock record is only created when at least one line has FATHARKODTIP 1. With
                 ' no such line, the stock flag is cleared even if the invoice type asks for stock.
@@ -837,14 +840,20 @@ FATFISEKVERGIINDTOP,FATFISEKVERGIILVTOP,FATFISEKVERGITOP,FATFISDISTIP,FATFISDISK
                         Dim Res As List(Of Global.ElleVel.Obredex.Data.Eta.Manage.IResult) = Ccrr.InsertCariFis(CarList)
                         CarRefNo = Res(0).RefNo
                     End If
+                Else
+                    CarRefNo = 0
                 End If
                 If KasFiisFlag Then
                     Dim Ccrr As New ManageKasa(Command, MasterName, KulKod)
                     KasRefNo = Ccrr.FaturaToKasa(fat).RefNo
+                Else
+                    KasRefNo = 0
                 End If
                 If BanFiisFlag Then
                     Dim Ccrr As New ManageBanka(Command, MasterName, KulKod)
                     BanRefNo = Ccrr.FaturatoBanka(fat).RefNo
+                Else
+                    BanRefNo = 0
                 End If
                 ' This writes the final linked ref numbers back onto the header inserted earlier.
                 ' It must stay after the stock, customer, cash and bank steps, because each of
