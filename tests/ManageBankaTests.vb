@@ -92,8 +92,8 @@ Public Class ManageBankaTests
         Assert.Equal({"12 Ziraat Bankası A", "15 Halk "}, bankalar())
         m.DeleteBanka("12")
         Assert.Equal({"15 Halk "}, bankalar())
-        ' A failure is swallowed.
-        Call New ManageBanka(db.Command, "YOKMASTER", "AYSE").InsertBanka(New BANKA With {.BANKNO = "20"})
+        ' A failure is passed on to the caller.
+        Assert.ThrowsAny(Of Exception)(Sub() Call New ManageBanka(db.Command, "YOKMASTER", "AYSE").InsertBanka(New BANKA With {.BANKNO = "20"}))
         Assert.Equal({"15 Halk "}, bankalar())
     End Sub
 
@@ -223,6 +223,10 @@ Public Class ManageBankaTests
         fatura.FATFISREFNO = 7
         Assert.Equal(0, CType(m.FaturatoBanka(fatura), ManageBanka.IResult).RefNo)
         Assert.Equal(1, db.Oku("SELECT * FROM BANKAFIS").Rows.Count)
+        ' A failure after the header (here a row with no due date at all) is passed on, not returned as an empty result.
+        db.Ekle("FATFISTOPLAM", "FFTREFNO, FFTTAMSAYI2, FFTKARTKOD, FFTTUTAR", 6, 6, "H1", 5)
+        fatura.FATFISREFNO = 6
+        Assert.ThrowsAny(Of Exception)(Function() m.FaturatoBanka(fatura))
     End Sub
 
     <Fact>

@@ -147,6 +147,9 @@ Public Class ManageKasaTests
         Assert.Equal(4, db.Oku("SELECT * FROM KASAKART").Rows.Count)
         Assert.Equal({"K1 AYSE", "K4 AYSE"}, Satirlar("SELECT SIRLOGKYTKODU, SIRLOGILKKULKOD FROM SIRKETLOG WHERE SIRLOGMODUL=38 AND SIRLOGKYTTIPI=1 ORDER BY 1"))
         Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=38").Rows.Count)
+        ' A card that can't be written (here a missing one) is reported to the caller, and the lock released.
+        Assert.ThrowsAny(Of Exception)(Sub() m.InsertKasa(New List(Of ModelKasaGrup.KASAKART) From {Nothing}))
+        Assert.Equal(1, db.Oku("SELECT * FROM LOCKTABLE WHERE LOCKMODUL=38").Rows.Count)
     End Sub
 
     <Fact>
@@ -253,6 +256,10 @@ Public Class ManageKasaTests
         fatura.FATFISREFNO = 7
         Assert.Equal(0, m.FaturaToKasa(fatura).RefNo)
         Assert.Equal({"1", "40"}, Satirlar("SELECT KASFISREFNO FROM KASAFIS ORDER BY 1"))
+        ' A failure after the header (here a row with no due date at all) is passed on, not returned as an empty result.
+        db.Ekle("FATFISTOPLAM", "FFTREFNO, FFTTAMSAYI2, FFTKARTKOD, FFTTUTAR", 6, 2, "K1", 5)
+        fatura.FATFISREFNO = 6
+        Assert.ThrowsAny(Of Exception)(Function() m.FaturaToKasa(fatura))
     End Sub
 
     <Fact>
@@ -292,6 +299,8 @@ Public Class ManageKasaTests
         Assert.Empty(Satirlar("SELECT KASFISREFNO FROM KASAFIS UNION ALL SELECT KASHARREFNO FROM KASAHAR"))
         Assert.Equal("0 0 0", Bakiye("K1"))
         Assert.Equal("999 0 999", Bakiye("K3"))
+        ' A failure (here a voucher with no line list) is passed on, not returned as an empty result.
+        Assert.ThrowsAny(Of Exception)(Function() m.BankaToKasa(New ModelBankaGrup.BANKAFIS With {.BANFISTIPI = 3}))
     End Sub
 
 End Class

@@ -196,6 +196,9 @@ Public Class ManageStokFisTests
         Assert.NotNull(m.IrsaliyeToStok(irs))
         Assert.Equal({"O'Brien faturası", "Ali'nin irsaliyesi"}, Liste("SELECT STKFISACIKLAMA1 FROM STKFIS ORDER BY STKFISREFNO"))
         Assert.Equal({"S1/Ali'nin siparişi/", "S2//O'Ring"}, Liste("SELECT STKHARSTKKOD, STKHARACIKLAMA, STKHARSTKCINS FROM STKHAR ORDER BY STKHARREFNO"))
+        ' A failure after the header (here an invoice or note with no line list) is passed on, not returned as Nothing.
+        Assert.ThrowsAny(Of Exception)(Function() m.FaturaToStok(New ModelFaturaGrup.FATFIS With {.FATFISTIPI = 5, .FATFISTAR = #5/2/2024#}))
+        Assert.ThrowsAny(Of Exception)(Function() m.IrsaliyeToStok(New ModelIrsaliyeGrup.IRSFIS With {.IRSFISTIPI = 7, .IRSFISTAR = #5/3/2024#}))
     End Sub
 
 End Class

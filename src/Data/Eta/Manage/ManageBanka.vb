@@ -340,7 +340,7 @@ WITH(NOLOCK) WHERE BANKNO=@BANKNO"
                 Command.ExecuteNonQuery()
                 Command.Parameters.Clear()
             Catch ex As Exception
-
+                Throw ex
             End Try
 
         End Sub
@@ -916,7 +916,7 @@ VALUES(
 
                 Return New IResult
             Catch ex As Exception
-                Return New IResult
+                Throw ex
             End Try
         End Function
 

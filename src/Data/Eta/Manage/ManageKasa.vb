@@ -83,6 +83,7 @@ Namespace Data.Eta.Manage
                 Genel.SetLockTable(Moduller.Kasa, Command)
             Catch x As Exception
                 Genel.SetLockTable(Moduller.Kasa, Command)
+                Throw x
             End Try
         End Sub
         ''' <summary>
@@ -688,9 +689,9 @@ Namespace Data.Eta.Manage
         End Sub
 
         ''' <summary>
-        ''' Builds one cash voucher from the invoice's cash-payment totals rows. With no such rows,
-        ''' or on any exception, it returns an IResult with every number at 0 and EvrakNo Nothing,
-        ''' so callers must test RefNo.
+        ''' Builds one cash voucher from the invoice's cash-payment totals rows. With no such rows it
+        ''' returns an IResult with every number at 0 and EvrakNo Nothing, so callers must test
+        ''' RefNo. An exception is passed on to the caller.
         ''' </summary>
         Public Function FaturaToKasa(ByVal Fatura As ModelFaturaGrup.FATFIS) As IResult
             Try
@@ -843,7 +844,7 @@ Namespace Data.Eta.Manage
                 End If
 
             Catch ex As Exception
-                Return New IResult
+                Throw ex
             End Try
         End Function
 
@@ -989,11 +990,11 @@ Namespace Data.Eta.Manage
                 Next
 
                 ' RefNo is the first voucher's number, which is also the shared top number. If no
-                ' line qualified, RefNo is 0, though a document number was still fetched. Any
-                ' exception yields an empty result.
+                ' line qualified, RefNo is 0, though a document number was still fetched. An
+                ' exception is passed on to the caller.
                 Return New IResult With {.RefNo = TopAna, .EvrakNo = EvrakNo, .KarRefNo = 0, .MuhRefNo = 0}
             Catch ex As Exception
-                Return New IResult
+                Throw ex
 
             End Try
         End Function

@@ -1343,10 +1343,10 @@ STKHAREKTUT1,STKHAREKTUT2,STKHAREKMIK1,STKHAREKMIK2,STKHAREKDOVTUT1,STKHAREKDOVT
 
                 Return New IResultStk With {.RefNo = StkRefNo, .EvrakNo = Fatura.FATFISEVRAKNO1}
             Catch ex As Exception
-                Return Nothing
+                Throw
             End Try
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
 
@@ -1583,10 +1583,10 @@ STKHARDOVKUR,STKHARDISTIP,STKHARDISKOD) values (
 
                 Return New IResultStk With {.RefNo = StkRefNo, .EvrakNo = Irsaliye.IRSFISEVRAKNO1}
             Catch ex As Exception
-                Return Nothing
+                Throw
             End Try
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
 
