@@ -840,9 +840,10 @@ Public Class Grid
                 dt.Rows.Add(rowValues.ToArray())
             Next
         Else
-            ' Rows are read by handle from 0 to RowCount - 1, so the order follows the view's
-            ' handles rather than the table. With no rows, only the column structure is returned.
-            For rowIndex As Integer = 0 To obj.RowCount - 1
+            ' Rows are read by data row handle from 0 to DataRowCount - 1, so group rows are left
+            ' out, rows in collapsed groups are kept, and the order follows the view's handles
+            ' rather than the table. With no rows, only the column structure is returned.
+            For rowIndex As Integer = 0 To obj.DataRowCount - 1
                 Dim rowValues As New List(Of Object)
                 For Each col As DevExpress.XtraGrid.Columns.GridColumn In colList
                     Dim value = obj.GetRowCellValue(rowIndex, col.FieldName)
